@@ -1,0 +1,4 @@
+Partial Public Class PLUS2_64_Form
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class PcPlugForm
+    Inherits System.Windows.Forms.Form
+
+End Class

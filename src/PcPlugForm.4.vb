@@ -1,0 +1,521 @@
+#Region "Imports"
+Imports System.Threading.Thread
+Imports System.IO
+Imports System.IO.Ports
+Imports System.Xml.Serialization
+Imports System.Reflection.MethodBase
+Imports System.ComponentModel
+#End Region
+
+
+''' <summary>
+''' Class for the plus sensors
+''' </summary>
+''' <remarks></remarks>
+Partial Public Class PcPlugForm
+    Inherits System.Windows.Forms.Form
+
+
+#Region "Custom Events"
+
+    Public WriteOnly Property CommunicationHandle() As Integer
+        Set(ByVal value As Integer)
+            ' OpenCommunicationPCPlug overwrites this handle with the one returned by
+            ' FT_OpenBySerialNumber.
+            COMHandle = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Property for insert device serial number (PCHUB function)
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public WriteOnly Property DeviceSerial() As String
+        Set(ByVal value As String)
+            _deviceserial = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Property for insert device number "N" (PCHUB function)
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public WriteOnly Property DeviceNumber() As Integer
+        Set(ByVal value As Integer)
+            _devicenumber = value
+        End Set
+    End Property
+
+    Public Property HeadSerial() As String
+        Get
+            Return _headserial
+        End Get
+        Set(ByVal value As String)
+            _headserial = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Property number of decimals digits (0.0, 0.000, 0.00000)
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Property Decimals() As String
+        Get
+            Return _decimals
+        End Get
+        Set(ByVal value As String)
+            _decimals = value
+
+            If (MeasureMode = 2 Or MeasureMode = 3) Then
+                ' Decimals is a .NET numeric format string. For example, 1.23456 formatted with
+                ' "0.000" gives "1.235". Only modes 2 and 3 redraw the held value at once.
+                Number.NumericValueLBL.Text = LastEnergyFITValue1.samplevalue.ToString(_decimals)
+                Graphnumber.NumValueLBL.Text = LastEnergyFITValue1.samplevalue.ToString(_decimals)
+            End If
+
+            ' The trend graph gets the same format, so both displays round alike.
+            TrendGraph.Precision = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Property measurement unit of phisical quantity (i.e. pascal etc...)
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Property MeasureUnit() As String
+        Get
+            Return _measureunit
+        End Get
+        Set(ByVal value As String)
+            _measureunit = value
+            ' These two calls run before the prefix is joined to the unit below. The controls
+            ' therefore get the prefix as it stands after them, for example "m" & "W" = "mW".
+            DefineMeasurementUnit()
+            SetGainsOnMeasureMode()
+            StatisticsCTRL1.MeasureUnit = MeasureUnitPrefix & _measureunit
+            EnergyFitChart.MeasureUnit = MeasureUnitPrefix & _measureunit
+            TrendGraph.MeasureUnit = MeasureUnitPrefix & _measureunit
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Property measurement unit prefix (i.e. milli etc...)
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Property MeasureUnitPrefix() As String
+        Get
+            Return _measureunitprefix
+        End Get
+        Set(ByVal value As String)
+            _measureunitprefix = value
+        End Set
+    End Property
+
+    Public Property SampleMultiplyFactor() As Double
+        Get
+            Return _samplemultiplyfactor
+        End Get
+        Set(ByVal value As Double)
+            _samplemultiplyfactor = value
+            ' The statistics control gets the same factor so its results match the scaled samples.
+            StatisticsCTRL1.SampleMultiplyFactor = _samplemultiplyfactor
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Property gian of sensor (i.e. 64 is the default gain of R823A)
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Property Gain() As Integer
+        Get
+            Return _gain
+        End Get
+        Set(ByVal value As Integer)
+            _gain = value
+
+        End Set
+    End Property
+
+    Public Property SelectedGain() As Integer
+        Get
+            Return _selectedgain
+
+        End Get
+        Set(ByVal value As Integer)
+            _selectedgain = value
+
+        End Set
+    End Property
+
+
+#End Region
+
+
+#Region "Properties"
+
+    ''' <summary>
+    ''' Property enabling statistics mode in a certain time (seconds) , value/s
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Property StatMode() As Integer
+        Get
+            Return _statmode
+        End Get
+        Set(ByVal value As Integer)
+            _statmode = value
+        End Set
+    End Property
+
+    Public Property StatDuration() As Integer
+        Get
+            Return _statduration
+        End Get
+        Set(ByVal value As Integer)
+            _statduration = value
+        End Set
+    End Property
+    ''' <summary>
+    ''' Property for save file directory of statistics
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Property SaveStatDir() As String
+        Get
+            Return _savestatdir
+        End Get
+        Set(ByVal value As String)
+            _savestatdir = value
+            StatisticsCTRL1.SaveFileStatDirectory = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Property for display the measure selected (1=number, 2=needle, 3=bars)
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Property DisplayMode() As Integer
+        Get
+            Return _displaymode
+        End Get
+        Set(ByVal value As Integer)
+            _displaymode = value
+        End Set
+    End Property
+
+    Public Property MeasureMode() As Integer
+        Get
+            Return _measuremode
+        End Get
+        Set(ByVal value As Integer)
+            _measuremode = value
+            ' The mode is pushed to the sample reader, statistics and data logging so all three
+            ' stay in step.
+            PcPlugSamples1.MeasureMode = value
+
+            StatisticsCTRL1.MeasureMode = value
+            DataLogging1.MeasureMode = value
+        End Set
+    End Property
+
+    Public Property Termi() As Boolean
+        Get
+            Return _termi
+        End Get
+        Set(ByVal value As Boolean)
+            _termi = value
+            ' The sample reader keeps its own copy of the flag.
+            PcPlugSamples1.TERMI = _termi
+        End Set
+    End Property
+
+    Private ReadOnly Property Settings() As System.Configuration.ApplicationSettingsBase
+        Get
+            ' One settings instance is created on first use and shared by save and restore. A
+            ' SettingsKey set on it therefore applies to both.
+            If _settings Is Nothing Then
+                _settings = New My.MySettings
+            End If
+            Return _settings
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Save the settings for the actual form
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub SaveSettingsPlus2Form()
+
+        ' Settings are stored per sensor, keyed by the head serial read in
+        ' OpenCommunicationPCPlug. The key must be set before Save, or the values land under the
+        ' previous key.
+        Settings.SettingsKey = HeadSerial 'the key will be the Sensor's serial number
+
+        plus2formSettings = Settings
+        'Selected Display
+        If (MainTabCTRL.SelectedIndex >= 0) Then
+            ' SelectedIndex is -1 when no tab is selected. Skipping the save then keeps a usable
+            ' index for the restore.
+            plus2formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
+        End If
+        plus2formSettings.NumberSelected = NumberCHKBX.Checked
+        plus2formSettings.TrendSelected = TrendCHKBX.Checked
+        plus2formSettings.NeedleSelected = NeedleCHKBX.Checked
+        plus2formSettings.BarsSelected = BarsCHKBX.Checked
+
+        plus2formSettings.DisplayMode = DisplayMode
+
+        'Save files statistics
+        plus2formSettings.StatHours = StatHoursTXT.Text
+        plus2formSettings.StatMin = StatMinTXT.Text
+        plus2formSettings.StatSec = StatSecTXT.Text
+        ' The total is in seconds. For example, 1 h, 2 min and 3 s give 3600 + 120 + 3 = 3723.
+        plus2formSettings.StatDuration = plus2formSettings.StatHours * 3600 + plus2formSettings.StatMin * 60 + plus2formSettings.StatSec
+        plus2formSettings.DirectoryFileStat = SaveStatDir
+
+        If StatModeCMB.SelectedIndex >= 0 Then
+
+            ' The stat mode is stored per measure mode. Modes 1 and 3 share PowerFitStatMode, and
+            ' mode 2 uses EnergyStatMode.
+            If (MeasureMode = 1 Or MeasureMode = 3) Then
+                plus2formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
+            End If
+            If (MeasureMode = 2) Then
+                plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+
+            End If
+        End If
+
+
+        'Selected graph
+        plus2formSettings.AccAccSelected = AccAccCHBX.Checked
+        plus2formSettings.AccNatSelected = AccNaturalCHBX.Checked
+        'Parameters of the graph
+        If Not TrendGraph Is Nothing Then
+            plus2formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
+            plus2formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
+            plus2formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
+            plus2formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
+            plus2formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
+            plus2formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
+            plus2formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
+            plus2formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
+            plus2formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
+            plus2formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex 'Save the index of the selected xinterval
+        End If
+
+        If Not EnergyFitChart Is Nothing Then
+            plus2formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
+            plus2formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
+            plus2formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
+        End If
+
+
+        plus2formSettings.MultiplyFactor = MultiplyFactor
+
+
+        plus2formSettings.ProcessLimMax = LimitsMaxTXT.Text
+        plus2formSettings.ProcessLimMin = LimitsMINTXT.Text
+
+        ' The values are written under the SettingsKey set at the top of this method.
+        Settings.Save()
+
+    End Sub
+
+
+    Private Sub ApplySettingsPlus2Form()
+        Settings.SettingsKey = HeadSerial 'the key will be the Sensor's serial number
+        ' Reload is needed after changing SettingsKey so the values of this sensor's key replace
+        ' those cached under the previous key.
+        Settings.Reload()
+        plus2formSettings = Settings
+        MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected
+        NumberCHKBX.Checked = plus2formSettings.NumberSelected
+        TrendCHKBX.Checked = plus2formSettings.TrendSelected
+        NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
+        BarsCHKBX.Checked = plus2formSettings.BarsSelected
+
+        DisplayMode = plus2formSettings.DisplayMode
+
+        AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
+        AccAccCHBX.Checked = plus2formSettings.AccAccSelected
+
+        ' Acceleration is on unless the natural option is checked.
+        If AccNaturalCHBX.Checked = True Then
+            PowerAccelerationStatus = False
+        Else : PowerAccelerationStatus = True
+        End If
+
+
+        StatHoursTXT.Text = plus2formSettings.StatHours
+        StatMinTXT.Text = plus2formSettings.StatMin
+        StatSecTXT.Text = plus2formSettings.StatSec
+        ' The combo index and StatMode are both taken from PowerFitStatMode.
+        StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
+        StatDuration = plus2formSettings.StatDuration
+        StatMode = plus2formSettings.PowerFitStatMode
+        SaveStatDir = plus2formSettings.DirectoryFileStat
+
+
+        MultiplyFactor = plus2formSettings.MultiplyFactor
+        ' The text box shows the restored factor.
+        MulFactorTXT.Text = MultiplyFactor.ToString
+
+
+        LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
+        LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+
+
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' Routine for open the communication with a R823B/Plus sensor (initialize instrument parameters, check head serial number and name, retrieve Head datas)
+    ''' </summary>
+    ''' <param name="LP_dev_serialnumber">String containers of sensor serial number</param>
+    ''' <remarks></remarks>
+    '*********OPEN COMM PLUS********************************
+    Private Sub OpenCommunicationPCPlug(ByVal LP_dev_serialnumber As String)
+
+        Dim bytesWritten As Integer
+        Dim BytesReaded As Integer
+        Dim RcvBuffer As String
+        Dim BytesReturned As Integer
+        Dim HeadStatusByte As UInt16
+        Dim binStatus As String
+
+        TableInit() 'initialize table of gain
+        FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, 1, COMHandle) 'open a communication
+        If FT_Status <> FT_OK Then
+            MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            GlobalErrorFlag = True
+            Me.Close()
+        End If
+        ' The line is set to 9600 baud, 8 data bits, 1 stop bit, no parity and no flow control.
+        FT_Status = FT_SetBaudRate(COMHandle, FT_BAUD_9600)
+        FT_Status = FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
+        FT_Status = FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
+        ' The read timeout is 500 ms and the write timeout is 100 ms.
+        FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
+        ' Clearing both queues drops stale bytes, so each reply read below belongs to the command
+        ' just sent.
+        FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
+        ' Each setup call above overwrites FT_Status, so this check sees the purge result.
+        If (FT_Status <> FT_OK) Then
+            MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            GlobalErrorFlag = True
+            Me.Close()
+        End If
+        'Check the status of the plus sensor and find the head is connected to
+        BytesReaded = 0 'variable for number of bytes readed
+
+        bytesWritten = 0 'variable for number of bytes to write
+
+        RcvBuffer = Microsoft.VisualBasic.Space(9)
+        BytesReturned = 0
+
+        FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
+        'mandare stringa 
+        FT_Status = FT_Write_String(COMHandle, "*STATUS:", 8, bytesWritten)
+        ' The pause gives the sensor time to answer, so FT_GetQueueStatus reports the full reply.
+        ' A shorter wait can report part of it.
+        Sleep(50)  'Read head Status
+        FT_Status = FT_GetQueueStatus(COMHandle, BytesReaded)
+
+        ' The buffer is sized to exactly the bytes queued, so FT_Read_String reads the whole
+        ' reply. With nothing queued, the buffer is empty and the whitespace check below fires.
+        RcvBuffer = Microsoft.VisualBasic.Space(BytesReaded)
+
+        FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
+        If (String.IsNullOrWhiteSpace(RcvBuffer)) Then
+            MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            GlobalErrorFlag = True
+            Me.Close()
+        End If
+
+        ' The reply starts with the status as three decimal digits, and the result is shown as
+        ' binary padded to 8 places. For example, "004" gives 4, then "00000100", and binStatus(5)
+        ' is "1". Index 5 is therefore the bit of value 4 while the status stays below 256. A
+        ' reply shorter than three characters, or one that is not numeric, throws here.
+        HeadStatusByte = Convert.ToInt16(RcvBuffer.Substring(0, 3))
+        binStatus = Convert.ToString(HeadStatusByte, 2).PadLeft(8, "0"c)
+
+
+        ' Only the HEADN and SERNU queries below depend on this bit. When it is clear, the head
+        ' counts as not connected and the error branch runs.
+        If binStatus(5) = "1" Then 'if third byte (start from left)=1 the head is connected send *HEADN command 
+            FT_Status = FT_Write_String(COMHandle, "*HEADN:", 7, bytesWritten)
+            Sleep(50)
+            FT_Status = FT_GetQueueStatus(COMHandle, BytesReaded)
+
+            RcvBuffer = Microsoft.VisualBasic.Space(BytesReaded)
+
+            FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
+            If (String.IsNullOrWhiteSpace(RcvBuffer)) Then
+                MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                GlobalErrorFlag = True
+                Me.Close()
+            End If
+            Sleep(50)
+            ' The first 8 characters of the reply are the head name.
+            HeadName = RcvBuffer.Substring(0, 8) 'name of the head (into 'RCVBuffer' we have received 16 bytes, first 8 bytes is the Head name, second 8 bytes is the head serial number
+            GetHeadPartNumber()
+
+            FT_Status = FT_Write_String(COMHandle, "*SERNU:", 7, bytesWritten)
+            Sleep(50)
+            FT_Status = FT_GetQueueStatus(COMHandle, BytesReaded)
+
+            RcvBuffer = Microsoft.VisualBasic.Space(BytesReaded)
+
+            FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
+            If (String.IsNullOrWhiteSpace(RcvBuffer)) Then
+                MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                GlobalErrorFlag = True
+                Me.Close()
+            End If
+            Sleep(50)
+            ' This 6-character serial becomes the key for the per-sensor settings, and it is also
+            ' shown in the title.
+            HeadSerial = RcvBuffer.Substring(0, 6) 'serial number of the head
+
+
+            Me.Text = "ORION      Sensor Name: " + HeadPN + "     Sensor Serial Number: " + _headserial
+        Else
+            MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            GlobalErrorFlag = True
+            Me.Close()
+        End If
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Raises the highlight event when the form is activated
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub Plus2FORM_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+
+        ' The serial passed is the one stored through DeviceSerial.
+        RaiseEvent HighligthInStart(_deviceserial)
+
+    End Sub
+
+
+End Class

@@ -1,0 +1,324 @@
+Partial Public Class Plus2FORMOLD
+    Inherits System.Windows.Forms.Form
+
+
+#Region " DECLARATION "
+
+    ' EVENTS HANDLERS
+
+    Public WriteOnly Property CommunicationHandle() As Integer
+        Set(ByVal value As Integer)
+            COMHandle = value
+        End Set
+    End Property
+
+    Public WriteOnly Property DeviceSerial() As String
+        Set(ByVal value As String)
+            _deviceserial = value
+        End Set
+    End Property
+
+
+    Public WriteOnly Property DeviceNumber() As Integer
+        Set(ByVal value As Integer)
+            _devicenumber = value
+        End Set
+    End Property
+
+    Dim logn As String
+
+    Public Property HeadSerial() As String
+        Get
+            Return _headserial
+        End Get
+        Set(ByVal value As String)
+            _headserial = value
+        End Set
+    End Property
+
+    Public Property Decimals() As String
+        Get
+            Return _decimals
+        End Get
+        Set(ByVal value As String)
+            _decimals = value
+            ' The string is used as a .NET numeric format, e.g. "0.000" shows 1.23456 as "1.235".
+            TrendGraph.Precision = _decimals
+            ' Only modes 2 and 3 refresh the shown value at once; the labels in other modes keep
+            ' their old format until their next update.
+            If MeasureMode = 2 Or MeasureMode = 3 Then
+                [Number].NumericValueLBL.Text = LastEnergyFITValue1.samplevalue.ToString(_decimals)
+                Graphnumber.NumValueLBL.Text = LastEnergyFITValue1.samplevalue.ToString(_decimals)
+            End If
+        End Set
+    End Property
+    Public Property MeasureUnit() As String
+        Get
+            Return _measureunit
+        End Get
+        Set(ByVal value As String)
+            _measureunit = value
+            ' The unit and gain setup runs before the prefix is read, so the controls below get
+            ' the prefix as it stands after these calls, e.g. "k" and "W" give "kW".
+            DefineMeasurementUnit()
+            SetGainsOnMeasureMode()
+            StatisticsCTRL1.MeasureUnit = MeasureUnitPrefix & _measureunit
+            EnergyFitChart.MeasureUnit = MeasureUnitPrefix & _measureunit
+            TrendGraph.MeasureUnit = MeasureUnitPrefix & _measureunit
+        End Set
+    End Property
+
+    'Measure Unit prefix (ex: k)
+    Public Property MeasureUnitPrefix() As String
+        Get
+            Return _measureunitprefix
+        End Get
+        Set(ByVal value As String)
+            _measureunitprefix = value
+        End Set
+    End Property
+
+    Public Property SampleMultiplyFactor() As Double
+        Get
+            Return _samplemultiplyfactor
+        End Get
+        Set(ByVal value As Double)
+            _samplemultiplyfactor = value
+            StatisticsCTRL1.SampleMultiplyFactor = _samplemultiplyfactor
+        End Set
+    End Property
+
+    'Gain 0=1.5A 2=15A on measure mode Current 
+    Public Property Gain() As Integer
+        Get
+            Return _gain
+        End Get
+        Set(ByVal value As Integer)
+            _gain = value
+        End Set
+    End Property
+
+    'selected Gain Low=0 High=1 on measure mode Power energy etc..
+    Public Property SelectedGain() As Integer
+        Get
+            Return _selectedgain
+        End Get
+        Set(ByVal value As Integer)
+            _selectedgain = value
+        End Set
+    End Property
+
+    Public Property StatMode() As Integer
+        Get
+            Return _statmode
+        End Get
+        Set(ByVal value As Integer)
+            _statmode = value
+        End Set
+    End Property
+
+    Public Property StatDuration() As Integer
+        Get
+            Return _statduration
+        End Get
+        Set(ByVal value As Integer)
+            _statduration = value
+        End Set
+    End Property
+
+    Public Property SaveStatDir() As String
+        Get
+            Return _savestatdir
+        End Get
+        Set(ByVal value As String)
+            _savestatdir = value
+            StatisticsCTRL1.SaveFileStatDirectory = value
+        End Set
+    End Property
+    '0=numeric 1=trend
+    Public Property DisplayMode() As Integer
+        Get
+            Return _displaymode
+        End Get
+        Set(ByVal value As Integer)
+            _displaymode = value
+        End Set
+    End Property
+
+    '0=Current 1=Power 2=Energy 3=Voltage
+    Public Property MeasureMode() As Integer
+        Get
+            Return _measuremode
+        End Get
+        Set(ByVal value As Integer)
+            ' The mode is pushed to the three child controls at once so they always match this
+            ' form's value.
+            _measuremode = value
+            Plus2Samples1OLD.MeasureMode = value
+            StatisticsCTRL1.MeasureMode = value
+            DataLogging1.MeasureMode = value
+        End Set
+    End Property
+
+    Public Property Termi() As Boolean
+        Get
+            Return _termi
+        End Get
+        Set(ByVal value As Boolean)
+            _termi = value
+        End Set
+    End Property
+
+
+    Dim retval As Integer
+    Dim i As Integer
+    ''' <summary>
+    ''' One settings instance is created on first use and reused, so SettingsKey set on it affects
+    ''' every later Save and Reload.
+    ''' </summary>
+    Private ReadOnly Property Settings() As System.Configuration.ApplicationSettingsBase
+        Get
+            If _settings Is Nothing Then
+                _settings = New My.MySettings()
+            End If
+            Return _settings
+        End Get
+    End Property
+
+#End Region
+
+
+#Region "USER SETTINGS"
+
+    Private Sub SaveSettingsPlus2Form()
+
+        ' Settings are stored under the head serial, so each head keeps its own section; Save
+        ' below writes to whichever key is set at that moment.
+        Settings.SettingsKey = HeadSerial
+
+        ' This holds the same instance as Settings, typed so the named settings can be used;
+        ' writes through either name land in one object.
+        plus2formSettings = Settings
+
+        ' Niente da registrare se abbiamo rimosso tutte le pagine al file
+        If (Not MainTabCTRL.SelectedIndex < 0) Then
+            plus2formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
+        End If
+        plus2formSettings.NumberSelected = NumberCHKBX.Checked
+        plus2formSettings.TrendSelected = TrendCHKBX.Checked
+        plus2formSettings.NeedleSelected = NeedleCHKBX.Checked
+        plus2formSettings.BarsSelected = BarsCHKBX.Checked
+
+        plus2formSettings.DisplayMode = DisplayMode
+
+        plus2formSettings.StatHours = StatHoursTXT.Text
+        plus2formSettings.StatMin = StatMinTXT.Text
+        plus2formSettings.StatSec = StatSecTXT.Text
+        ' Total statistics time in seconds, e.g. 1 h, 2 min, 3 s gives 3600 + 120 + 3 = 3723;
+        ' non-numeric text in these boxes makes the conversion throw, and Save is then never
+        ' reached.
+        plus2formSettings.StatDuration = plus2formSettings.StatHours * 3600 + plus2formSettings.StatMin * 60 + plus2formSettings.StatSec
+        plus2formSettings.DirectoryFileStat = SaveStatDir
+
+        ' Each measure mode has its own stat-mode slot: modes 1 and 3 share the power slot, mode 2
+        ' uses the energy slot, and mode 0 stores nothing.
+        If Not StatModeCMB.SelectedIndex < 0 Then
+
+            If MeasureMode = 1 Or MeasureMode = 3 Then
+                plus2formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
+            End If
+
+            If MeasureMode = 2 Then
+                plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+            End If
+
+        End If
+
+        plus2formSettings.AccAccSelected = AccAccCHBX.Checked
+        plus2formSettings.AccNatSelected = AccNaturalCHBX.Checked
+
+#Region " GRAPH MODIFICATION"
+
+        ' When a graph control is absent its block is skipped, and the values already held in the
+        ' settings object are saved unchanged.
+        If Not TrendGraph Is Nothing Then
+            plus2formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
+            plus2formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
+            plus2formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
+            plus2formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
+            plus2formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
+
+            plus2formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
+            plus2formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
+            plus2formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
+
+            plus2formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
+            plus2formSettings.GraphFixedChecked = TrendGraph.FIXED_CHBX.Checked
+            plus2formSettings.GraphScrollingChecked = TrendGraph.SCROLLING_CHBX.Checked
+            plus2formSettings.GraphAutosizingChecked = TrendGraph.AUTOSIZING_CHBX.Checked
+            plus2formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
+        End If
+
+        If Not EnergyFitChart Is Nothing Then
+            plus2formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
+            plus2formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
+            plus2formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
+        End If
+
+#End Region
+
+        plus2formSettings.MultiplyFactor = MultiplyFactor
+        plus2formSettings.ProcessLimMax = LimitsMaxTXT.Text
+        plus2formSettings.ProcessLimMin = LimitsMINTXT.Text
+
+        ' Only this call persists the values; assignments above stay in memory until it runs.
+        Settings.Save()
+
+    End Sub
+
+    Private Sub ApplySettingsPlus2Form()
+
+        ' The key must be set before Reload, and Reload must run before any read, so the values
+        ' come from this head's stored section and not from the cached values of a head loaded
+        ' earlier on the same instance.
+        Settings.SettingsKey = HeadSerial
+        Settings.Reload()
+        plus2formSettings = Settings
+
+        MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected
+        NumberCHKBX.Checked = plus2formSettings.NumberSelected
+        TrendCHKBX.Checked = plus2formSettings.TrendSelected
+        NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
+        BarsCHKBX.Checked = plus2formSettings.BarsSelected
+        DisplayMode = plus2formSettings.DisplayMode
+        AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
+        AccAccCHBX.Checked = plus2formSettings.AccAccSelected
+
+        ' Acceleration is on whenever natural mode is unchecked, so this must follow the checkbox
+        ' restore above.
+        If AccNaturalCHBX.Checked = True Then
+            PowerAccelerationStatus = False
+        Else : PowerAccelerationStatus = True
+        End If
+
+        StatHoursTXT.Text = plus2formSettings.StatHours
+        StatMinTXT.Text = plus2formSettings.StatMin
+        StatSecTXT.Text = plus2formSettings.StatSec
+        StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
+        StatDuration = plus2formSettings.StatDuration
+        StatMode = plus2formSettings.PowerFitStatMode
+        SaveStatDir = plus2formSettings.DirectoryFileStat
+        MultiplyFactor = plus2formSettings.MultiplyFactor
+        MulFactorTXT.Text = MultiplyFactor.ToString
+        LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
+        LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+
+
+        ' Lets queued messages from the control changes above be processed before returning.
+        Application.DoEvents()
+
+    End Sub
+
+#End Region
+
+End Class
