@@ -99,8 +99,8 @@ Public Class Plus2EEPROMOLD
                 ' A blank reply clears both driver buffers, tells the user, and resends the
                 ' command once. The second reply is returned as it is, even if it is blank too.
                 If String.IsNullOrWhiteSpace(COMX) Then
-                    D2XX_Unit_NET.FT_Purge(COMHDL, D2XX_Unit_NET.FT.FT_PURGE_RX)
-                    D2XX_Unit_NET.FT_Purge(COMHDL, D2XX_Unit_NET.FT.FT_PURGE_TX)
+                    D2XX_Unit_NET.FT_Purge(COMHDL, D2XX_Unit_NET.FT_PURGE_RX)
+                    D2XX_Unit_NET.FT_Purge(COMHDL, D2XX_Unit_NET.FT_PURGE_TX)
                     MessageBox.Show("ERROR ACCESS BLOCK EEPROM")
                     D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Write_String(COMHDL, Command, Command.Length, COMY)
                     Thread.Sleep(50)
