@@ -757,6 +757,7 @@ Partial Class StartForm
         Me.MaximizeBox = False
         Me.Name = "StartForm"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.KeyPreview = True
         Me.Text = "ORION - Connected Sensors"
         Me.TableLayoutPanel1.ResumeLayout(False)
         Me.Device4Panel.ResumeLayout(False)

@@ -49,9 +49,10 @@ Public Class StartForm
     Dim FTDI_Devices As Integer = 0
     Dim FTDI_DevicesOld As Integer = 0
     ''' <summary>
-    ''' Descriptions of the FTDI devices treated as meters. They are searched as text with IndexOf.
+    ''' Descriptions of the FTDI devices treated as meters, one for each family StartForm can
+    ''' launch. They are searched as text with IndexOf.
     ''' </summary>
-    Dim SymedorDevicesArray As String = "Plus2, PCPlug_V3"
+    Dim SymedorDevicesArray As String = "Plus2, PCPlug_V3, PCPlug_V2, PC-Plug, PC-Link, Calorimetro"
     Dim SymedorDevices As Integer = 0
     Dim NewFormThread As Thread
     Dim DeviceInsertRemovalthread As Thread
@@ -124,6 +125,7 @@ Public Class StartForm
     End Sub
 
     Private Sub StartForm_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
+        If e.Control And e.KeyCode = Keys.D6 Then Mode64Flag = Not Mode64Flag
     End Sub
 
     ''' <summary>
@@ -760,11 +762,12 @@ Public Class StartForm
 
                 Dim hardwareversion As Integer = Convert.ToInt16(LPReceivedBuff.Substring(3, 2))
 
-                ' Firmware 0 to 4 opens no window. Firmware 5 to 8 opens one only when the
+                ' Firmware 0 to 4 opens the old window. Firmware 5 to 8 opens one only when the
                 ' hardware value is 66. Firmware 9 always opens one. Any other value opens
                 ' nothing, and the thread then ends.
                 Select Case firmwareversion
                     Case 0, 1, 2, 3, 4
+                        LaunchPlus2OLDForm(LPDeviceSerial, DeviceNumber)
                     Case 5, 6, 7, 8
                         If hardwareversion = 56 Then '38H
                             Exit Sub
@@ -844,7 +847,14 @@ Public Class StartForm
     End Sub
 
     Private Sub LaunchPlus2_64_Form(ByVal LPDeviceSerial As String, ByVal DeviceNumber As Integer)
-
+        Dim NewPlus2Form As New PLUS2_64_Form
+        NewPlus2Form.DeviceSerial = LPDeviceSerial
+        NewPlus2Form.DeviceNumber = DeviceNumber
+        AddHandler NewPlus2Form.MeClosed, AddressOf ChildFormClosed
+        AddHandler NewPlus2Form.Device_Disconnected, AddressOf Child_Device_Disconnected
+        AddHandler NewPlus2Form.HighligthInStart, AddressOf HighlightDevice
+        AddHandler NewPlus2Form.Head_Disconnected, AddressOf HeadDisconnected
+        Application.Run(NewPlus2Form)
     End Sub
 
     Private Sub LaunchPlus2OLDForm(ByVal LPDeviceSerial As String, ByVal DeviceNumber As Integer)
@@ -889,11 +899,23 @@ Public Class StartForm
     End Sub
 
     Private Sub LaunchPcLink(ByVal LPDeviceSerial As String, ByVal DeviceNumber As Integer)
-
+        Dim NewPcLink As New PcLinkFORM
+        NewPcLink.DeviceSerial = LPDeviceSerial
+        NewPcLink.DeviceNumber = DeviceNumber
+        AddHandler NewPcLink.MeClosed, AddressOf ChildFormClosed
+        AddHandler NewPcLink.Device_Disconnected, AddressOf Child_Device_Disconnected
+        AddHandler NewPcLink.HighligthInStart, AddressOf HighlightDevice
+        Application.Run(NewPcLink)
     End Sub
 
     Private Sub LaunchCalorimetro(ByVal LPDeviceSerial As String, ByVal DeviceNumber As Integer)
-
+        Dim NewCalorimetro As New CalorimetroForm
+        NewCalorimetro.DeviceSerial = LPDeviceSerial
+        NewCalorimetro.DeviceNumber = DeviceNumber
+        AddHandler NewCalorimetro.MeClosed, AddressOf ChildFormClosed
+        AddHandler NewCalorimetro.Device_Disconnected, AddressOf Child_Device_Disconnected
+        AddHandler NewCalorimetro.HighligthInStart, AddressOf HighlightDevice
+        Application.Run(NewCalorimetro)
     End Sub
 
     '--->> Questo porta la scritta no head ed abbassa il flag di connected
