@@ -1,0 +1,28 @@
+Imports MeterSim
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' The simulated FTDI bus of the tests: one folder of meter sockets for the whole run.
+Public Module Meters
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "orion-test-meters-" & Process.GetCurrentProcess().Id)
+
+    ' Plugs in a simulated meter (no noise) and returns it; unplug it with [Stop]().
+    Public Function Plug(description As String, serial As String, headName As String, headSerial As String, firmware As String, Optional hardware As String = "66") As Meter
+        Environment.SetEnvironmentVariable("ORION_METERS", Folder)
+        Dim m As New Meter(description, serial, headName, headSerial, firmware, hardware) With {.Noise = 0}
+        m.Start()
+        Return m
+    End Function
+
+    ' Opens a meter as the program's windows do: by serial, 8N1, time-outs, purge, baud.
+    Public Function Open(serial As String, baud As Integer) As Integer
+        Dim handle As Integer
+        Assert.Equal(ORION.FT_OK, ORION.FT_OpenBySerialNumber(serial, ORION.FT_OPEN_BY_SERIAL_NUMBER, handle))
+        ORION.FT_SetDataCharacteristics(handle, ORION.FT_DATA_BITS_8, ORION.FT_STOP_BITS_1, ORION.FT_PARITY_NONE)
+        ORION.FT_SetFlowControl(handle, ORION.FT_FLOW_NONE, 0, 0)
+        ORION.FT_SetTimeouts(handle, 500, 100)
+        ORION.FT_Purge(handle, ORION.FT_PURGE_RX + ORION.FT_PURGE_TX)
+        ORION.FT_SetBaudRate(handle, baud)
+        Return handle
+    End Function
+End Module
