@@ -43,7 +43,7 @@ Public Class Flussimetro
         e.Graphics.FillRectangle(If(FluxAlarm, Brushes.Red, Brushes.DodgerBlue), tube.X, y(_value), tube.Width, tube.Bottom - y(_value))
         e.Graphics.DrawRectangle(Pens.Black, tube)
         e.Graphics.DrawLine(Pens.Black, tube.X - 6, y(NeededFlow), tube.Right + 6, y(NeededFlow))
-        TextRenderer.DrawText(e.Graphics, _value.ToString("#0.00") & " l/s", Font, New Rectangle(0, bottom + 2, ClientSize.Width, Font.Height + 4), ForeColor)
+        TextRenderer.DrawText(e.Graphics, _value.ToString("#0.00") & " l/s", Font, New Rectangle(0, bottom + 2, ClientSize.Width, Font.Height + 4), ForeColor, TextFormatFlags.HorizontalCenter)
     End Sub
 
     Private Sub Flussimetro_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize

@@ -20,7 +20,7 @@ Public Class Thermometer2
         Dim h As Integer = CInt(tube.Height * Math.Min(1, Math.Max(0, (_value - TMin) / (TMax - TMin))))
         e.Graphics.FillRectangle(Brushes.Red, tube.X, tube.Bottom - h, tube.Width, h)
         e.Graphics.DrawRectangle(Pens.Black, tube)
-        TextRenderer.DrawText(e.Graphics, _value.ToString("#0.0") & " " & ChrW(176) & "C", Font, New Rectangle(0, bottom + 2, ClientSize.Width, Font.Height + 4), ForeColor)
+        TextRenderer.DrawText(e.Graphics, _value.ToString("#0.0") & " " & ChrW(176) & "C", Font, New Rectangle(0, bottom + 2, ClientSize.Width, Font.Height + 4), ForeColor, TextFormatFlags.HorizontalCenter)
     End Sub
 
     Private Sub Thermometer2_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
