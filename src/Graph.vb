@@ -10,12 +10,10 @@ Public Class Graph
 
     Private _t As Double = 0
     Private _temp As Double = Double.NaN
-    Private _offsetval As Double = 0
     Private _measureunit As String = ""
     Private _ytitle As String = "Power"
     Private _yminvisual As Double = 0
     Private _yminreal As Double = 0
-    Private _ymaxreal As Double = 0
     Private _range As Double = 1
     Private _processlimitsactive As Boolean = False
     Private ReadOnly _ymaxvisual As New Dictionary(Of Double, Double)
@@ -26,6 +24,9 @@ Public Class Graph
     Public Property AcquisitionRate As Integer = 200
     Public Property IsPLUS2 As Boolean
     Public Property Average As Boolean
+    Public Property OffsetVal As Double
+    ' Full scale of the range at multiplier 1.
+    Public Property YMaxRealD As Double
     Public Property ProcessLimitMax As Double
     Public Property ProcessLimitMin As Double
 
@@ -35,7 +36,7 @@ Public Class Graph
             _t = If(IsPLUS2 Or Average, _clock.Elapsed.TotalSeconds, _t + AcquisitionRate / 1000)
             If Freeze_CHBX.Checked Then Exit Property
             If FIXED_CHBX.Checked AndAlso (_t < X_Min OrElse _t > XMaxSeconds) Then Exit Property
-            Chart1.Series(0).Points.AddXY(_t / Day, value - _offsetval)
+            Chart1.Series(0).Points.AddXY(_t / Day, value - OffsetVal)
             If Not Double.IsNaN(_temp) Then Chart1.Series(3).Points.AddXY(_t / Day, _temp)
             SetAxes()
         End Set
@@ -49,12 +50,6 @@ Public Class Graph
                 Chart1.ChartAreas.Add(area)
             End If
             _temp = value
-        End Set
-    End Property
-
-    Public WriteOnly Property OffsetVal As Double
-        Set(ByVal value As Double)
-            _offsetval = value
         End Set
     End Property
 
@@ -78,17 +73,11 @@ Public Class Graph
         End Set
     End Property
 
-    ' The range's full scale; autosizing keeps YMinRealD in view.
+    ' Bottom of the range's scale: autosizing keeps it in view.
     Public WriteOnly Property YMinRealD As Double
         Set(ByVal value As Double)
             _yminreal = value
             SetAxes()
-        End Set
-    End Property
-
-    Public WriteOnly Property YMaxRealD As Double
-        Set(ByVal value As Double)
-            _ymaxreal = value
         End Set
     End Property
 
@@ -105,7 +94,7 @@ Public Class Graph
     Default Public Property YMaxVisualD(ByVal RangesMulFact As Double) As Double
         Get
             If _ymaxvisual.ContainsKey(RangesMulFact) Then Return _ymaxvisual(RangesMulFact)
-            Return _ymaxreal * RangesMulFact
+            Return YMaxRealD * RangesMulFact
         End Get
         Set(ByVal value As Double)
             _range = RangesMulFact
