@@ -722,7 +722,7 @@ Public Class LoadDataLogForm
         returnImageWidth = returnImageWidth * scalingfactor
         returnImageHeight = returnImageHeight * scalingfactor
         'Drawing the new image
-        Drawing.DrawImage(ScreenShotbmp, 0, 0, returnImageWidth, returnImageHeight)
+        Drawing.DrawImage(XImage.FromStream(New MemoryStream(CType(New ImageConverter().ConvertTo(ScreenShotbmp, GetType(Byte())), Byte()))), 0, 0, returnImageWidth, returnImageHeight)
         Dim fdlg As New SaveFileDialog()
         fdlg.Filter = "PDF Files (*.pdf*)|*.pdf"
         fdlg.ValidateNames = True
