@@ -17,11 +17,6 @@ Partial Class CalorimetroForm
 
     'VARIABILI GLOBALI
 
-    Public Delegate Sub SetMiniatureDataEventHandler(ByVal measuremode As Integer)
-    Public Delegate Sub Device_DisconnectedEventHandler(ByVal device As String)
-    Public Delegate Sub FormClosedDeviceInsertedEventHandler(ByVal device As String)
-    Public Delegate Sub MeClosedEventHandler(ByVal device As String)
-    Public Delegate Sub HighligthInStartEventHandler(ByVal deviceserial As String)
 
     '------------------------------------------------------------
 

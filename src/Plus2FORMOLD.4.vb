@@ -40,47 +40,6 @@ Partial Public Class Plus2FORMOLD
 #End Region
 
 
-#Region "Public Structures"
-
-    Public Structure LASTENERGYFITSAMPLE
-        Public samplevalue As Double
-        Public gain As Integer
-    End Structure
-
-    ''' <summary>
-    ''' One flag per bit of the status word, in order from bit 0 upward.
-    ''' </summary>
-    Public Structure PLUS2STATUS
-        Public TestaPresente As Boolean
-        Public TermiPresente As Boolean
-        Public CalFatta As Boolean
-        Public AllarmeCool As Boolean
-        Public CaricaBattCollegato As Boolean
-        Public BatteriaInCarica As Boolean
-        Public Overload As Boolean
-        Public Overflow As Boolean
-        Public ReadyFit As Boolean
-        Public TriggeredFit As Boolean
-        Public WaitFit As Boolean
-        Public Notused11 As Boolean
-        Public OverflowG3 As Boolean
-        Public OverflowG30 As Boolean
-        Public OverflowG300 As Boolean
-        Public Notused15 As Boolean
-    End Structure
-
-
-#End Region
-
-#Region "Public events"
-
-    Public Delegate Sub MeClosedEventHandler(ByVal SensoreSerial As String)
-    Public Delegate Sub FormClosedDeviceInsertedEventHandler(ByVal CommunicationHDL As Integer)
-    Public Delegate Sub Head_DisconnectedEventHandler(ByVal SensorSerial As String)
-    Public Delegate Sub Device_DisconnectedEventHandler(ByVal SensorSerial As String)
-    Public Delegate Sub HighligthInStartEventHandler(ByVal SensorSerial As String)
-#End Region
-
 #Region "RS232-USBcommand"
 
     Public Sub ReadStatus()

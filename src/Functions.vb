@@ -1,0 +1,15 @@
+Module Functions
+    ' Key filters for number boxes: each returns True for a key to reject (the caller stores it in
+    ' e.Handled). Backspace (8) and Enter (13) always pass.
+
+    Public Function onlyNumbers(ByVal KeyChar As Char) As Boolean
+        Return "0123456789-.,".IndexOf(KeyChar) = -1 And Asc(KeyChar) <> 8 And Asc(KeyChar) <> 13
+    End Function
+
+    ''' <summary>
+    ''' Same filter without the minus sign.
+    ''' </summary>
+    Public Function onlyNumbers2(ByVal KeyChar As Char) As Boolean
+        Return "0123456789.,".IndexOf(KeyChar) = -1 And Asc(KeyChar) <> 8 And Asc(KeyChar) <> 13
+    End Function
+End Module
