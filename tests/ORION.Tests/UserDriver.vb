@@ -1,5 +1,8 @@
 Imports System.Reflection
 
+' One test at a time: Answer finds the modal windows by title across the whole program.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Plays the user at the program's modal windows (Mono's message boxes and file dialogs are forms).
 Public Module UserDriver
 
