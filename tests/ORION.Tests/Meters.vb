@@ -1,7 +1,5 @@
 Imports MeterSim
 
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ' The simulated FTDI bus of the tests: one folder of meter sockets for the whole run.
 Public Module Meters
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "orion-test-meters-" & Process.GetCurrentProcess().Id)
