@@ -1291,7 +1291,7 @@ Public Class StartForm
         '--->> Di default associo la ProductVersion al form, andrà associato alla nuova versione del PCController
         '--->> aggiornato!
         ActualVersion = Me.ProductVersion
-        Dim FileURL As String = "https://updates.example/orion/Version.txt"
+        Dim FileURL As String = My.Settings.SWVersionURL
         Try
             ' Any download failure returns False, so with no connection no update is offered.
             LatestVersion = SWClient.DownloadString(FileURL)

@@ -606,6 +606,18 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://updates.example/orion/Version.txt")>  _
+        Public Property SWVersionURL() As String
+            Get
+                Return CType(Me("SWVersionURL"),String)
+            End Get
+            Set
+                Me("SWVersionURL") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
         Public Property GraphFixedChecked() As Boolean
             Get
