@@ -28,6 +28,7 @@ Partial Class LambdaEditSTRUCT
         Me.L4_BTN = New System.Windows.Forms.CheckBox()
         Me.L5_BTN = New System.Windows.Forms.CheckBox()
         Me.L1_BTN = New System.Windows.Forms.CheckBox()
+        Me.L6_BTN = New System.Windows.Forms.CheckBox()
         Me.SuspendLayout()
         '
         'L2_BTN
@@ -90,16 +91,29 @@ Partial Class LambdaEditSTRUCT
         Me.L1_BTN.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         Me.L1_BTN.UseVisualStyleBackColor = True
         '
+        'L6_BTN
+        '
+        Me.L6_BTN.Appearance = System.Windows.Forms.Appearance.Button
+        Me.L6_BTN.Enabled = False
+        Me.L6_BTN.Location = New System.Drawing.Point(54, 211)
+        Me.L6_BTN.Name = "L6_BTN"
+        Me.L6_BTN.Size = New System.Drawing.Size(82, 33)
+        Me.L6_BTN.TabIndex = 82
+        Me.L6_BTN.Text = "---"
+        Me.L6_BTN.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.L6_BTN.UseVisualStyleBackColor = True
+        '
         'LambdaEditSTRUCT
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(190, 223)
+        Me.ClientSize = New System.Drawing.Size(190, 262)
         Me.Controls.Add(Me.L2_BTN)
         Me.Controls.Add(Me.L3_BTN)
         Me.Controls.Add(Me.L4_BTN)
         Me.Controls.Add(Me.L5_BTN)
         Me.Controls.Add(Me.L1_BTN)
+        Me.Controls.Add(Me.L6_BTN)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
@@ -115,4 +129,5 @@ Partial Class LambdaEditSTRUCT
     Friend WithEvents L4_BTN As System.Windows.Forms.CheckBox
     Friend WithEvents L5_BTN As System.Windows.Forms.CheckBox
     Friend WithEvents L1_BTN As System.Windows.Forms.CheckBox
+    Friend WithEvents L6_BTN As System.Windows.Forms.CheckBox
 End Class

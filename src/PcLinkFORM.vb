@@ -58,7 +58,7 @@ Partial Public Class PcLinkFORM
     Dim StatisticsCTRL1 As StatisticsCTRL
     Dim Thermo2 As Thermometer2
     Dim NeedleGraph1 As NeedleGraph
-    Dim EditLambdaForm As LambdaEditPcLinkFORM
+    Dim EditLambdaForm As LambdaEditSTRUCT
     Dim Number As DisplayNumber
     Dim Graphnumber As NumberForGraph
     Dim TrendGraph As Graph

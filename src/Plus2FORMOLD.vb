@@ -60,7 +60,7 @@ Partial Public Class Plus2FORMOLD
     ''' </summary>
     Dim Thermo2 As Thermometer2
     Private NeedleGraph1 As NeedleGraph
-    Private EditLambdaFormOLD As LambdaEditOLD
+    Private EditLambdaFormOLD As LambdaEdit
     Private Number As DisplayNumber
     Private Graphnumber As NumberForGraph
     Private TrendGraph As Graph
