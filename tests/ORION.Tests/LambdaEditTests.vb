@@ -1,3 +1,4 @@
+<Collection("Forms")>
 Public Class LambdaEditTests
 
     ' A check-box button has no PerformClick; OnClick is what a mouse click runs.

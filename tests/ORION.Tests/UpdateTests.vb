@@ -1,3 +1,4 @@
+<Collection("Forms")>
 Public Class UpdateTests
     Private Shared ReadOnly SetupFile As String = Path.Combine(Path.GetTempPath(), "Setup.exe")
 
