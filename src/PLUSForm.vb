@@ -58,7 +58,6 @@ Partial Public Class PLUSForm
     'Global VAR
 
     'LAMBDA INTERPOLATION VALUES
-    Private InterpolationLambdaMax As Integer
     'AREA BEAM
     ''' <summary>
     ''' Both x and y are Integer, because in VB.NET the As clause applies to every name in the list.
@@ -73,7 +72,6 @@ Partial Public Class PLUSForm
     ''' automatically.
     ''' </summary>
     Dim SaveScreenShotDialog As SaveFileDialog
-    Dim ProcessMin As Double
     Dim LoggedDataForm As LoadDataLogForm
     Private LastEnergyFITValue1 As LASTENERGYFITSAMPLE
 

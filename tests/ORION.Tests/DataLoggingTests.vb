@@ -36,9 +36,6 @@ Public Class DataLoggingTests
                        log.StopSave(False)
 
                        Dim samples = IO.File.ReadAllLines(file).Skip(3).Count(Function(l) Not l.StartsWith("Date"))
-                       ' The viewer reads two range boxes of MainForm, whose designer part is not built yet.
-                       ORION.My.MyProject.Forms.MainForm.Range100 = New CheckBox()
-                       ORION.My.MyProject.Forms.MainForm.RangeAuto = New CheckBox()
                        Dim viewer As New ORION.LoadDataLogForm With {.LoggedDataFileName = file}
                        viewer.Show()
                        Assert.Equal("PM10D20U 123456 1064nm MAX [W]", String.Join(" ", viewer.HeadLBL.Text, viewer.SerialLBL.Text, viewer.WavelengthLBL.Text, viewer.Label9.Text))
