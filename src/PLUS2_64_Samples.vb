@@ -86,6 +86,9 @@ Public Class PLUS2_64_Samples
     Private EnergyIntegral As Double = 0
     Private EnergySamplesList As New List(Of Double)
     Public Event SetLedColorEnergy(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
+    Public Event EnergyReady()
+    Public Event EnergyTriggered()
+    Public Event EnergyMeasureDone()
 
     ''' <summary>Gestione costanti per cattura FIT</summary>
     ''' <remarks></remarks>
@@ -109,6 +112,9 @@ Public Class PLUS2_64_Samples
 
 
     Public Event SetLedColorFIT(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
+    Public Event FitReady()
+    Public Event FitTriggered()
+    Public Event FitMeasDone_Wait()
 
     Public WriteOnly Property AvgNumOfPoints() As Integer
         Set(ByVal value As Integer)
@@ -696,6 +702,7 @@ finceckA:
                 EnergyOffsetCount += 1
             End If
             RaiseEvent SetLedColorEnergy(LEDCOLOR.GREEN, True)
+            RaiseEvent EnergyReady()
         Else
             If energysample >= _energythreshold Then         'if we are currently measuring within a valid pulse:
                 EnergyAcqInProgress = True
@@ -713,6 +720,7 @@ finceckA:
 
                 Sample = 0                      'Se durante la misurazione prevedo di far apparire 0 nel display e non il valore dell'integrale, anche perchè il campione andrebbe ricalcolato in un ciclo for e in real time, che non potrebbe essere eseguito in iterazione della frequenza di campionamento(10ms)
                 RaiseEvent SetLedColorEnergy(LEDCOLOR.RED, True)
+                RaiseEvent EnergyTriggered()
             Else
                 ' The result is produced once, on the first below-threshold sample after a pulse.
                 ' The next below-threshold sample starts a new baseline.
@@ -737,6 +745,7 @@ finceckA:
                     System.Array.Clear(EnergyOffsetArray, 0, EnergyOffsetArray.Count)
                     System.Array.Clear(EnergyOffsetSubArray, 0, EnergyOffsetSubArray.Count)
                     RaiseEvent SetLedColorEnergy(LEDCOLOR.RED, False)
+                    RaiseEvent EnergyMeasureDone()
                 End If
             End If
         End If
@@ -753,12 +762,14 @@ finceckA:
         If FITsample < _FITthreshold And FITTimerWaitFlag And FITTimerMeasuringFlag Then
             UpdateStats = True
             RaiseEvent SetLedColorFIT(LEDCOLOR.GREEN, True)
+            RaiseEvent FitReady()
         Else
             If FITsample >= _FITthreshold And FITTimerWaitFlag Then
                 If Not FITTimerWait.Enabled Then
                     FITTimerWait.Enabled = True
                 End If
                 RaiseEvent SetLedColorFIT(3, True)
+                RaiseEvent FitTriggered()
             Else
                 If Not FITTimerWaitFlag And FITTimerMeasuringFlag Then
                     If Not FITTImerMeasuring.Enabled Then
@@ -783,6 +794,7 @@ finceckA:
                             UpdateStats = False
                         End If
                         RaiseEvent SetLedColorFIT(LEDCOLOR.RED, True)
+                        RaiseEvent FitMeasDone_Wait()
                     End If
                 End If
             End If

@@ -7,7 +7,7 @@ Partial Class PcPlugV2Form
     Friend WithEvents Label1 As System.Windows.Forms.Label
 
     Dim PcPlugV2EEPROM1 As PcPlugV2EEPROM
-    Dim PcPlugV2Samples1 As PcPlugV2SAMPLES
+    Dim PcPlugV2Samples1 As PLUS2_64_Samples
     Dim StatisticsCTRL1 As StatisticsCTRL
 
     Dim EditLambdaForm As LambdaEdit

@@ -405,7 +405,7 @@ Partial Public Class PcPlugV3Form
 
         PcPlugV3EEPROM1 = New PcPlugV3EEPROM(COMHandle)
 
-        PcPlugV3Samples1 = New PcPlugV3SAMPLES(COMHandle)
+        PcPlugV3Samples1 = New PLUS2_64_Samples(COMHandle)
 
         EEPROMForm = New EEPROMForm
 

@@ -85,7 +85,7 @@ Partial Public Class PcPlugV3Form
 
     Dim PcPlugV3EEPROM1 As PcPlugV3EEPROM
 
-    Dim PcPlugV3Samples1 As PcPlugV3SAMPLES
+    Dim PcPlugV3Samples1 As PLUS2_64_Samples
 
     Dim StatisticsCTRL1 As StatisticsCTRL
 

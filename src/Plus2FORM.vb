@@ -54,7 +54,7 @@ Partial Public Class Plus2FORM
 
     Dim EEPROMForm As EEPROMForm
     Dim Plus2EEPROM1 As Plus2EEPROM
-    Dim Plus2Samples1 As Plus2SAMPLES
+    Dim Plus2Samples1 As PLUS2_64_Samples
     Dim StatisticsCTRL1 As StatisticsCTRL
     Dim EditLambdaForm As LambdaEdit
     Dim Thermo2 As Thermometer2
