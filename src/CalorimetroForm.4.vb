@@ -23,7 +23,7 @@ Partial Public Class CalorimetroForm
         OpenCommunicationCalorimetro(_deviceserial)
 
         CalorimetroEEPROM1 = New CalorimetroEEPROM(COMHandle)
-        CalorimetroSamples1 = New CalorimetroSAMPLES(COMHandle)
+        CalorimetroSamples1 = New PcPlugSAMPLES(COMHandle)
         Me.EEPROMForm = New EEPROMForm
         StatisticsCTRL1 = New StatisticsCTRL
         Number = New DisplayNumber

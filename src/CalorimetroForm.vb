@@ -37,7 +37,7 @@ Partial Public Class CalorimetroForm
 
     Private EEPROMForm As EEPROMForm
     Private CalorimetroEEPROM1 As CalorimetroEEPROM
-    Private CalorimetroSamples1 As CalorimetroSAMPLES
+    Private CalorimetroSamples1 As PcPlugSAMPLES
     Private StatisticsCTRL1 As StatisticsCTRL
     Private Thermo2 As Thermometer2
     Private FluxMeter As Flussimetro

@@ -54,7 +54,7 @@ Partial Public Class PcLinkFORM
     Dim EEPROMForm As EEPROMForm
     Dim PcLinkEEPROM1 As PcLinkEEPROM
 
-    Dim PcLinkSamples1 As PcLinkSAMPLES
+    Dim PcLinkSamples1 As PcPlugSAMPLES
     Dim StatisticsCTRL1 As StatisticsCTRL
     Dim Thermo2 As Thermometer2
     Dim NeedleGraph1 As NeedleGraph

@@ -34,6 +34,8 @@ Public Class PcPlugSAMPLES
     Private _measurerunning As Boolean = False
     Private _waitbeforenewmeasure As Boolean = False
     Private _status As String
+    Private _lsec As Double = 0.0
+    Private _coveropen As Boolean = False
 
     ''' <summary>
     ''' These values are compared against the integer MeasureMode property.
@@ -163,6 +165,20 @@ Public Class PcPlugSAMPLES
         End Get
     End Property
 
+    'Calorimeter cooling water flow, l/s
+    Public ReadOnly Property LSEC() As Double
+        Get
+            Return _lsec
+        End Get
+    End Property
+
+    'Calorimeter cover status
+    Public ReadOnly Property CoverOpen() As Boolean
+        Get
+            Return _coveropen
+        End Get
+    End Property
+
     'Writing file definitions
     Private FILE_NAME As String = "D:\Data.txt"
     Private objwriter As System.IO.StreamWriter
@@ -260,6 +276,9 @@ Public Class PcPlugSAMPLES
             'Status bit management
             ManageStatus(StatusbitValue)
 
+            ' A calorimeter sends its cooling water flow (l/s) after the three status digits.
+            If StatusStr.Length > 4 Then _lsec = Double.Parse(StatusStr.Substring(3, StatusStr.Length - 4), CultureInfo.InvariantCulture)
+
             'Ask for temperature
             If _termistor Then
 
@@ -331,6 +350,17 @@ Public Class PcPlugSAMPLES
         Else
 
             _waitbeforenewmeasure = False
+
+        End If
+
+        'Is the calorimeter's COVER open?
+        If String.Compare(StatusString(2), "1") = 0 Then
+
+            _coveropen = True
+
+        Else
+
+            _coveropen = False
 
         End If
 

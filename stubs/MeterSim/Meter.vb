@@ -17,6 +17,9 @@ Public Class Meter
     Public Property Mode As String = "POWER"
     ''' <summary>Wavelength slot chosen by *SETLAMn: (F96).</summary>
     Public Property Lambda As Integer = 1
+    ''' <summary>Calorimetro: cooling water flow, l/s (sent after the *STATUS: digits), and its cover (status bit 5).</summary>
+    Public Property Flow As Double = 0.5
+    Public Property CoverOpen As Boolean = True
     Private _power, _energy As Double
     Private _pulseFrames, _stream As Integer
     Private _zeroUntil As Date
@@ -137,7 +140,7 @@ Public Class Meter
         Select Case command
             Case "*COMMAND:" : Interlocked.Increment(_stream) : Return Frame("OK")
             Case "*DATA:" : Return Frame(";")
-            Case "*STATUS:" : Return Frame(Status(Counts()).ToString(If(F38, "00000", "000")))
+            Case "*STATUS:" : Return Frame(Status(Counts()).ToString(If(F38, "00000", "000")) & If(Description = "Calorimetro", " " & Flow.ToString("0.000", CultureInfo.InvariantCulture), ""))
             Case "*HEADN:" : Return Frame(HeadName)
             Case "*SERNU:" : Return Frame(HeadSerial)
             Case "*SN:" : Return Frame(Serial)
@@ -192,7 +195,7 @@ Public Class Meter
 
     Private Function Status(x100 As Double) As Integer
         Dim zeroDone As Boolean = Date.Now >= _zeroUntil
-        If Not F38 Then Return If(zeroDone, 1, 0) Or If(HeadIn, 4, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
+        If Not F38 Then Return If(zeroDone, 1, 0) Or If(HeadIn, 4, 0) Or If(CoverOpen AndAlso Description = "Calorimetro", 32, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
         Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0)
         For g = 0 To 2
             If Math.Abs(x100 / 10 ^ (2 - g)) > 65535 Then st = st Or (4096 << g)
