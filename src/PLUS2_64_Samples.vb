@@ -585,8 +585,9 @@ Public Class PLUS2_64_Samples
                             ' The new AutoGain takes effect from the next packet; this one was
                             ' computed with the old gain.
                             CambioScalaAutomatico(misura_watt, X1Saturated, X10Saturated, X100Saturated)
+                            Sample = misura_watt
                     End Select
-                    StatCTRL.StatLastSample = misura_watt ' Aggiorno le statistiche
+                    StatCTRL.StatLastSample = Sample ' Aggiorno le statistiche
                 End If
             End If
 

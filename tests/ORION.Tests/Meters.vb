@@ -7,6 +7,7 @@ Public Module Meters
     ' Plugs in a simulated meter (no noise) and returns it; unplug it with [Stop]().
     Public Function Plug(description As String, serial As String, headName As String, headSerial As String, firmware As String, Optional hardware As String = "66") As Meter
         Environment.SetEnvironmentVariable("ORION_METERS", Folder)
+        Directory.CreateDirectory("D:") ' the sample readers' file D:\Data.txt, as Mono maps it
         Dim m As New Meter(description, serial, headName, headSerial, firmware, hardware) With {.Noise = 0}
         m.Start()
         Return m

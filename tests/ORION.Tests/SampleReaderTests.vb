@@ -84,7 +84,7 @@ Public Class SampleReaderTests
             reader.SelectedGain = 2
             For Each pg In {(0.5, 100), (5.0, 10), (50.0, 1), (0.5, 100)}
                 meter.Power = pg.Item1
-                Assert.True(Until(Function() reader.AutoGain = pg.Item2), pg.Item1 & " W: x" & reader.AutoGain)
+                Assert.True(Until(Function() reader.AutoGain = pg.Item2 AndAlso Near(pg.Item1, reader.Sample)), pg.Item1 & " W: x" & reader.AutoGain & " " & reader.Sample)
             Next
             Dim box = Answer(Lost, "OK")
             meter.HeadIn = False
@@ -123,7 +123,6 @@ Public Class SampleReaderTests
     End Sub
 
     Private Shared Function Plus2Reader(eeprom As Object, handle As Integer) As ORION.PLUS2_64_Samples
-        Directory.CreateDirectory("D:") ' the reader's sample file D:\Data.txt, as Mono maps it
         Return New ORION.PLUS2_64_Samples(handle) With {
             .PowerSensibility = eeprom.WSENS, .EnergySensibility = eeprom.JSENS, .EnergyThreshold = eeprom.STHEJ,
             .FullScalePower = eeprom.FSSCH, .FSSCH = eeprom.FSSCH, .PNOMW = eeprom.PNOMW, .COTEB = eeprom.COTEB,
