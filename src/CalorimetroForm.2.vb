@@ -33,8 +33,8 @@ Partial Public Class CalorimetroForm
     Private _RangesMulFact100 As Double = 1.0 'moltiplicatore impostato dall utente dentro lo strumento
     Private _SlideMultFact As Double = 1.0
     Private _SlideMultFact100 As Double = 1.0
-    Private _gain As Integer = 0 'corrisponde al read only, non modificabile se selezionata la ripetizione automatica (impostato in read only normalmente)
-    Private _selectedgain As Integer = 0 'valore di gain selezionato dall utente (modificabile se selezionata la ripetizione automatica)
+    Private _gain As Integer = 1 'corrisponde al read only, non modificabile se selezionata la ripetizione automatica (impostato in read only normalmente)
+    Private _selectedgain As Integer = 1 'valore di gain selezionato dall utente (modificabile se selezionata la ripetizione automatica)
     Private _statmode As Integer = 0 'modalità di statistica: 0=partenza a tempo preimpostato; 1=partenza in continuo fino a comando di stop.
     Private _statduration As Integer = 0 'durata della ripetizione automatica (solo nel caso la modalità sia: statmode=0) NELLO STRUMENTO × 100 SECONDI
     Private _headserial As String = String.Empty 'numero seriale della testina

@@ -302,6 +302,25 @@ Partial Public Class CalorimetroForm
 
     End Sub
 
+    Private Sub CheckDecimals()
+        Dim Number As String = String.Empty
+
+        If String.Compare(Decimals, "#0.0000") = 0 Then
+            If Me.Number.NumericValueLBL.Text(0) = "-" Then
+                Number = Me.Number.NumericValueLBL.Text.Substring(1)
+            Else : Number = Me.Number.NumericValueLBL.Text
+            End If
+
+            Dim point As Integer = Number.LastIndexOf(".")
+
+            ' Four decimals with two integer digits would make six digits, so the format drops to
+            ' three: "12.3456" gives "#0.000".
+            If point = 2 Then
+                Decimals = "#0.000"
+            End If
+        End If
+    End Sub
+
     Public Sub SetDisplayCTRLS()
 
         SetCTRLSMaxRanges()
@@ -706,7 +725,7 @@ Partial Public Class CalorimetroForm
                     ElseIf DisplayMode = 3 And MeasureMode = 1 Then
                         ' CInt rounds halves to even, so a SampleMultiplyFactor of 2.5 selects
                         ' index 2.
-                        NeedleGraph1(CInt(SampleMultiplyFactor)) = SampleDEF
+                        NeedleGraph1.NeedleValue(CInt(SampleMultiplyFactor)) = SampleDEF
                         DataLogging1.Sample = SampleDEF
                     End If
 

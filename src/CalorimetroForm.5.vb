@@ -661,6 +661,43 @@ Partial Public Class CalorimetroForm
         StartReadingData()
     End Sub
 
+    ''' <summary>
+    ''' Sends one command through the sample reader's lock and returns what the meter answered
+    ''' within 50 ms.
+    ''' </summary>
+    Public Function SendSerialCommand(ByVal Command As String) As String
+        Return CalorimetroSamples1.AccessBlockCOM(Command, Command.Length)
+    End Function
+
+    Public Sub StartReadingData()
+        TimerAcquisition.Enabled = True
+        CalorimetroSamples1.StartReading()
+    End Sub
+
+    Public Sub StopReadingData()
+        CalorimetroSamples1.StopReading()
+        TimerAcquisition.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' Reads each EEPROM field once, moving the progress bar, then keeps the values: the wavelength
+    ''' names and coefficients fill the wavelength menu, and the EEPROM view lists them.
+    ''' </summary>
+    Public Sub ReadEEPROM()
+        Dim Fields = GetType(CalorimetroEEPROM).GetProperties().Where(Function(p) Not p.CanWrite AndAlso Not p.PropertyType.IsArray).ToList()
+        ReadingEEPROMProgBar.Maximum = Fields.Count
+        For Each Field In Fields
+            Field.GetValue(CalorimetroEEPROM1)
+            ReadingEEPROMProgBar.Value += 1
+            Application.DoEvents()
+        Next
+        CalorimetroEEPROM1.EEPROMRead = True
+        LambdaCoeffArray = CalorimetroEEPROM1.LambdaCoefficients
+        LambdaNamesArray = CalorimetroEEPROM1.Lambda_Names
+        SetLambdaSlideMenu()
+        EEPROMForm.EEPROM = CalorimetroEEPROM1
+    End Sub
+
     '
     Private Sub SetLambdaSlideMenu()
         'set menu contents in lambda slide menu
