@@ -46,9 +46,9 @@ Partial Public Class PcLinkFORM
     Private _termi As Boolean = True
 
     ''' <summary>
-    ''' A VB array bound is the last index, so this holds five coefficients, indices 0 to 4.
+    ''' A VB array bound is the last index, so this holds six coefficients, indices 0 to 5 (L1 to L6).
     ''' </summary>
-    Private LambdaCoeffArray(4) As Double ' Coefficients to calculate Responsivity Curve of the power meter.
+    Private LambdaCoeffArray(5) As Double ' Coefficients to calculate Responsivity Curve of the power meter.
     ''' <summary>
     ''' Starts above the maximum's start value, so while the minimum is greater than the maximum no
     ''' calibration wavelength has been stored in either.

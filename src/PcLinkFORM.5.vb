@@ -615,12 +615,12 @@ Partial Public Class PcLinkFORM
             Number.OffSetValLBL.Visible = True
             ' The offset is the present reading taken at the moment the box is checked, scaled the
             ' same way as the displayed value. For example, a sample of 2.0 with _area 1,
-            ' MultiplyFactor 1.5 and SampleMultiplyFactor 1 gives 3.0. The same value goes to all
-            ' four displays so they stay in step.
+            ' MultiplyFactor 1.5 and SampleMultiplyFactor 1 gives 3.0. The statistics apply
+            ' SampleMultiplyFactor themselves, so theirs is taken without it.
             Number.OffsetVal = (PcLinkSamples1.Sample / _area) * MultiplyFactor * SampleMultiplyFactor
             Graphnumber.OffsetVal = (PcLinkSamples1.Sample / _area) * MultiplyFactor * SampleMultiplyFactor
             TrendGraph.OffsetVal = (PcLinkSamples1.Sample / _area) * MultiplyFactor * SampleMultiplyFactor
-            StatisticsCTRL1.Offset = (PcLinkSamples1.Sample / _area) * MultiplyFactor * SampleMultiplyFactor
+            StatisticsCTRL1.Offset = (PcLinkSamples1.Sample / _area) * MultiplyFactor
 
         Else
             Graphnumber.OffsetLBL.Visible = False
@@ -853,6 +853,32 @@ Partial Public Class PcLinkFORM
             Call LambdaSelected(LambdaValue)
         Catch ex As Exception
         End Try
+    End Sub
+
+    Private Sub LambdaSelected(ByVal Lambda As String)
+
+        Dim Index As Integer = Array.IndexOf(New String() {EditLambdaForm.L1_BTN.Text, EditLambdaForm.L2_BTN.Text, EditLambdaForm.L3_BTN.Text,
+                                             EditLambdaForm.L4_BTN.Text, EditLambdaForm.L5_BTN.Text, EditLambdaForm.L6_BTN.Text}, Lambda)
+        If Index < 0 Then
+            CustomPanel4.BackColor = Color.Red
+            CustomPanel4.BackColor2 = Color.Red
+            LambdaTXT.BackColor = Color.Red
+        Else
+            CustomPanel4.BackColor = Color.LightSteelBlue
+            CustomPanel4.BackColor2 = Color.LightSteelBlue
+            LambdaTXT.BackColor = Color.LightSteelBlue
+        End If
+        CustomPanel4.Invalidate()
+        StopReadingData()
+        ' Slot n is selected with "*SETLAM n:".
+        If Index >= 0 Then SendSerialCommand("*SETLAM " & (Index + 1) & ":")
+
+        LambdaLBL.Text = Lambda
+        LambdaTXT.Text = "Wavelength: " & Lambda
+        plus2formSettings.SelectedLambda = Lambda
+
+        StartReadingData()
+
     End Sub
 
 
