@@ -407,6 +407,7 @@ Partial Public Class PcPlugForm
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
         ' The line is set to 9600 baud, 8 data bits, 1 stop bit, no parity and no flow control.
         FT_Status = FT_SetBaudRate(COMHandle, FT_BAUD_9600)
@@ -422,6 +423,7 @@ Partial Public Class PcPlugForm
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
         'Check the status of the plus sensor and find the head is connected to
         BytesReaded = 0 'variable for number of bytes readed
@@ -448,6 +450,7 @@ Partial Public Class PcPlugForm
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         ' The reply starts with the status as three decimal digits, and the result is shown as
@@ -472,6 +475,7 @@ Partial Public Class PcPlugForm
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
             End If
             Sleep(50)
             ' The first 8 characters of the reply are the head name.
@@ -489,6 +493,7 @@ Partial Public Class PcPlugForm
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
             End If
             Sleep(50)
             ' This 6-character serial becomes the key for the per-sensor settings, and it is also
@@ -501,10 +506,177 @@ Partial Public Class PcPlugForm
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
     End Sub
 
+
+    Private Sub PcPlugForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The EEPROM and sample readers below are built on the handle opened here.
+        OpenCommunicationPCPlug(_deviceserial)
+
+        PcPlugEEPROM1 = New PcPlugEEPROM(COMHandle)
+        PcPlugSamples1 = New PcPlugSAMPLES(COMHandle)
+        Me.EEPROMForm = New EEPROMForm
+        StatisticsCTRL1 = New StatisticsCTRL
+        Number = New DisplayNumber
+        DataLogging1 = New DataLogging
+        TrendGraph = New Graph
+        Graphnumber = New NumberForGraph
+        Thermo2 = New Thermometer2
+        EnergyFitChart = New EnergyFitGraph
+        EditLambdaFormStruct = New LambdaEditSTRUCT
+        NeedleGraph1 = New NeedleGraph
+
+        TrendGraph.AcquisitionRate = TimerAcquisition.Interval
+        TrendGraph.IsPLUS2 = False
+        PcPlugSamples1.StatCTRL = StatisticsCTRL1
+
+        ' The reader reports a lost meter on its timer thread; the window closes on its own thread.
+        AddHandler PcPlugSamples1.DeviceDisconnected, Sub() BeginInvoke(New Action(AddressOf DeviceDisconnected))
+        AddHandler EditLambdaFormStruct.LambdaTextchanged, AddressOf LambdaTextChanged
+        AddHandler DataLogging1.TimedLogStopped, AddressOf TimedLogStopped
+        AddHandler DataLogging1.SetGraphForTimedLog, AddressOf SetGraphForTimedLog
+    End Sub
+
+    Private Sub PcPlugForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' Each further device window is offset 40 pixels right and down.
+        Me.Location = New Point(Me.Location.X + 40 * (_devicenumber - 1), Me.Location.Y + 40 * (_devicenumber - 1))
+        Me.ShowInTaskbar = True
+        ' The form paints before Run blocks its thread with the EEPROM read.
+        Application.DoEvents()
+        Run()
+    End Sub
+
+    Private Sub PcPlugForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        ' After an error or a disconnect nothing here touches the meter.
+        If (GlobalErrorFlag = False And DeviceDisconnectedFlag = False) Then
+            DataLogging1.StopSave(False)
+            StopReadingData()
+            SaveSettingsPlus2Form()
+            D2XX_Unit_NET.FT_Close(COMHandle)
+        End If
+    End Sub
+
+    Private Sub PcPlugForm_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        ' On a disconnect Device_Disconnected was raised instead.
+        If DeviceDisconnectedFlag = False Then
+            RaiseEvent MeClosed(_deviceserial)
+        End If
+    End Sub
+
+    Public Sub DeviceDisconnected()
+        ' The flag is set before Close, so FormClosing skips the teardown and FormClosed MeClosed.
+        DeviceDisconnectedFlag = True
+        RaiseEvent Device_Disconnected(_deviceserial)
+        Sleep(500)
+        Me.Close()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Settings are applied before the EEPROM read; the ranges, which use its full scale, after it.
+    ''' </summary>
+    Public Sub Run()
+        ApplySettingsPlus2Form()
+        ReadEEPROM()
+        Sleep(500)
+        Application.DoEvents()
+
+        MeasureMode = 1
+
+        If plus2formSettings.AccNatSelected = True Then
+            SendSerialCommand("*SLOW:")
+            AccStatusLBL.Text = "Response Time: NATURAL"
+            AccStatusLBL.BackColor = Color.FromArgb(247, 156, 66)
+        Else
+            SendSerialCommand("*FAST:")
+            AccStatusLBL.Text = "Response Time: ACCELERATED"
+            AccStatusLBL.BackColor = Color.LightSteelBlue
+        End If
+
+        LambdaLBL.Text = plus2formSettings.SelectedLambda
+        LambdaSelected(plus2formSettings.SelectedLambda)
+        SetGainRanges()
+        SetCTRLSMaxRanges()
+
+        DefineDecimals()
+        DefineMeasurementUnit()
+
+        ReadingEEPROMLBL.Visible = False
+        ReadingEEPROMProgBar.Visible = False
+        MainTabCTRL.Enabled = True
+
+        StartReadingData()
+        SetDisplayCTRLS()
+
+        ChangeStatMode(StatMode)
+        ChangeStatDuration(StatDuration)
+
+        Number.NumericValue = 0
+        Graphnumber.NumericValue = 0
+
+        ' Reapplies the scale factor, which also recomputes the display maxima.
+        ChangeMulFactor(MultiplyFactor)
+    End Sub
+
+    ''' <summary>
+    ''' Reads every EEPROM value once, one step of the progress bar each, then keeps them; the
+    ''' wavelength table, the full scale and the gain go to the window and the sample reader.
+    ''' </summary>
+    Private Sub ReadEEPROM()
+        Dim Items = GetType(PcPlugEEPROM).GetProperties().Where(Function(p) Not p.CanWrite AndAlso Not p.PropertyType.IsArray).ToArray()
+        ReadingEEPROMProgBar.Maximum = Items.Length
+        For i As Integer = 0 To Items.Length - 1
+            Items(i).GetValue(PcPlugEEPROM1)
+            ReadingEEPROMProgBar.Value = i + 1
+            Application.DoEvents()
+        Next
+        PcPlugEEPROM1.EEPROMRead = True
+
+        LambdaCoeffArray = PcPlugEEPROM1.LambdaCoefficients
+        LambdaNamesArray = PcPlugEEPROM1.Lambda_Names
+        SetLambdaSlideMenu()
+        PcPlugSamples1.FSSCH = PcPlugEEPROM1.FSSCH
+        SelectedGain = PcPlugEEPROM1.PCPlug_Set_Gain
+        EEPROMForm.EEPROM = PcPlugEEPROM1
+    End Sub
+
+    ''' <summary>
+    ''' Dictionary.Add throws on a repeated key, so this runs once. Keys are the 8-character head names.
+    ''' </summary>
+    Private Sub TableInit()
+        HeadPNTable.Add("PM02D12U", "PM02-12D-BB-USB")
+        HeadPNTable.Add("_PM2D12U", "PM2-12D-HP-USB")
+        HeadPNTable.Add("_PM5D12U", "PM5-12D-BB-USB")
+        HeadPNTable.Add("PM10D20U", "PM10-20D-HP-USB")
+        HeadPNTable.Add("PM30D25U", "PM30-25D-HP-USB")
+        HeadPNTable.Add("PM40D25U", "PM40-25D-HP-USB")
+        HeadPNTable.Add("PM2HD25U", "PM200-25D-HP-USB")
+        HeadPNTable.Add("PL10D25U", "PL10-VA-25D-USB")
+        HeadPNTable.Add("PM10DIFU", "PM10-12D-DF-USB")
+        HeadPNTable.Add("_PM02D12", "PM02-12D-BB")
+        HeadPNTable.Add("__PM2D12", "PM2-12D-HP")
+        HeadPNTable.Add("__PM5D12", "PM5-12D-BB")
+        HeadPNTable.Add("_PM10D20", "PM10-20D-HP")
+        HeadPNTable.Add("_PM30D25", "PM30-25D-HP")
+        HeadPNTable.Add("_PM40D25", "PM40-25D-HP")
+        HeadPNTable.Add("_PM2HD25", "PM200-25D-HP")
+        HeadPNTable.Add("_PL10D25", "PL10-VA-25D")
+        HeadPNTable.Add("_PM10DIF", "PM10-12D-DF")
+    End Sub
+
+    ''' <summary>
+    ''' A head name not in the table is shown as it was received.
+    ''' </summary>
+    Private Sub GetHeadPartNumber()
+        If HeadPNTable.ContainsKey(HeadName) Then
+            HeadPN = HeadPNTable(HeadName)
+        Else
+            HeadPN = HeadName
+        End If
+    End Sub
 
     ''' <summary>
     ''' Raises the highlight event when the form is activated
