@@ -15,6 +15,12 @@ Partial Class PcPlugV2Form
     Dim Number As DisplayNumber
     Dim Graphnumber As NumberForGraph
     Dim TrendGraph As Graph
+    Dim EnergyFitChart As EnergyFitGraph
+    Dim NeedleGraph1 As NeedleGraph
+    Dim Thermo2 As Thermometer2
+    Dim EEPROMForm As EEPROMForm
+    Dim LastEnergyFITValue1 As LASTENERGYFITSAMPLE
+    Dim _settings As My.MySettings
 
     Dim DataLogging1 As DataLogging
 
@@ -754,6 +760,7 @@ jump:
         If PcPlugV2EEPROM1.KEFUN = 9 Then
 
             EditLambdaForm.EditLambdaLBL.Text = "Edit Lambda from " & PcPlugV2EEPROM1.PDLIN & " nm to " & PcPlugV2EEPROM1.PDLFI & " nm"
+            EditLambdaForm.EditLambdaLBL.Visible = True
 
             EditLambdaForm.Limit_Min = PcPlugV2EEPROM1.PDLIN
             EditLambdaForm.Limit_Max = PcPlugV2EEPROM1.PDLFI
