@@ -26,11 +26,11 @@ Partial Public Class Plus2FORMOLD
     Private _decimals As String = String.Empty 'Range of decimals
     Private _measureunitprefix As String = String.Empty 'Unit prefix
     Private _RangesMeasUnitPrefix As String = String.Empty 'Unit prefix
-    Private _RangesMeasUnitPrefix100 As String = String.Empty 'Unit prefix
+    Private _RangesMeasUnitPrefix100 As String = "m" 'Unit prefix
 
     Private _samplemultiplyfactor As Double = 1.0
     Private _RangesMulFact As Double = 1.0
-    Private _RangesMulFact100 As Double = 1.0
+    Private _RangesMulFact100 As Double = 1000.0
     Private _SlideMultFact As Double = 1.0
     Private _SlideMultFact100 As Double = 1.0
 

@@ -85,6 +85,7 @@ Partial Public Class Plus2FORMOLD
         Set(ByVal value As Double)
             _samplemultiplyfactor = value
             StatisticsCTRL1.SampleMultiplyFactor = _samplemultiplyfactor
+            DataLogging1.SampleMultiplyFactor = _samplemultiplyfactor
         End Set
     End Property
 
