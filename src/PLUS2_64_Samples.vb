@@ -397,12 +397,13 @@ Public Class PLUS2_64_Samples
         If InitAlgo3flag Then
             InitAlgo3()     'Inizializzazione algoritmo 3
         End If
+        If objwriter.BaseStream Is Nothing Then objwriter = New System.IO.StreamWriter(FILE_NAME, True)
         ' A Thread can be started only once, so a stopped or aborted one is replaced with a new
         ' instance.
         If ReadDataThread.ThreadState = System.Threading.ThreadState.Unstarted Then
             ReadDataThread.Start()
         End If
-        If ReadDataThread.ThreadState = System.Threading.ThreadState.Stopped Or ReadDataThread.ThreadState = System.Threading.ThreadState.Aborted Then
+        If (ReadDataThread.ThreadState And (System.Threading.ThreadState.Stopped Or System.Threading.ThreadState.Aborted)) <> 0 Then
             ReadDataThread = New Thread(AddressOf ReadData)
             ReadDataThread.Start()
         End If

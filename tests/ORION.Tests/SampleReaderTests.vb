@@ -97,6 +97,31 @@ Public Class SampleReaderTests
         End Try
     End Sub
 
+    ' PLUS2_64_Form's ZERO and response time: reading stopped and started again goes on.
+    <Fact>
+    Public Sub Plus2StreamReaderReadsAgainAfterAStop()
+        Dim meter = Plug("Plus2", "FTSR06", "PM10D20U", "123459", "09")
+        meter.Zeroed = True
+        Dim handle = Open("FTSR06", 38400)
+        Dim reader = Plus2Reader(New ORION.Plus2EEPROM(handle), handle)
+        reader.SelectedGain = 100
+        Try
+            meter.Power = 0.5
+            reader.StartReading(True)
+            Assert.True(Until(Function() Near(0.5, reader.Sample)))
+            reader.StopReading()
+            meter.Power = 0.25
+            reader.StartReading(True)
+            Assert.True(Until(Function() Near(0.25, reader.Sample)), "after restart " & reader.Sample)
+            meter.Power = 0.75
+            Assert.True(Until(Function() Near(0.75, reader.Sample)), "still reading " & reader.Sample)
+        Finally
+            reader.StopReading()
+            ORION.FT_Close(handle)
+            meter.Stop()
+        End Try
+    End Sub
+
     ' PcPlugV3Form: one pulse integrated to joules, announced by the V3 window's energy events.
     <Fact>
     Public Sub PcPlugV3StreamReaderIntegratesAPulse()
