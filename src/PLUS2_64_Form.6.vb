@@ -1,13 +1,6 @@
 Partial Public Class PLUS2_64_Form
     Inherits System.Windows.Forms.Form
 
-    Public Property HeadSerial As String
-    Public Property HeadName As String
-    Public Property Decimals As String
-    Public Property StatMode As Integer
-    Public Property StatDuration As Integer
-    Public Property SaveStatDir As String
-    Public Property MeasureMode As Integer
 
 
     Private Sub StatSaveBTN_Click(sender As Object, e As EventArgs) Handles StatSaveBTN.Click
