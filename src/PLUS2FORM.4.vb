@@ -102,7 +102,6 @@ Partial Public Class Plus2FORM
 
                             FixedLambdaBTN_Array(k).Text = LambdaCoeffArray(i, 0)
                             FixedLambdaBTN_Array(k).Enabled = True
-                            k += 1
                             Select Case k
                                 Case 0
                                     plus2formSettings.FixedLambda1 = LambdaCoeffArray(i, 0)
@@ -113,6 +112,7 @@ Partial Public Class Plus2FORM
                                 Case 3
                                     plus2formSettings.FixedLambda4 = LambdaCoeffArray(i, 0)
                             End Select
+                            k += 1
                         End If
                         i += 1
                     End While
@@ -146,6 +146,7 @@ Partial Public Class Plus2FORM
             ' In this mode the editable range comes from the EEPROM limits PDLIN..PDLFI, not from
             ' the table.
             EditLambdaForm.EditLambdaLBL.Text = "Edit Lambda from " & Plus2EEPROM1.PDLIN & " nm to " & Plus2EEPROM1.PDLFI & " nm"
+            EditLambdaForm.EditLambdaLBL.Visible = True
             EditLambdaForm.Limit_Min = Plus2EEPROM1.PDLIN
             EditLambdaForm.Limit_Max = Plus2EEPROM1.PDLFI
             EditLambdaForm.EditUserLambdaBTN1.Enabled = True

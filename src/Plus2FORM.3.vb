@@ -362,7 +362,7 @@ Partial Public Class Plus2FORM
     Public Sub StartLogging(ByVal LoggingSampleRate As Integer, ByVal TimedLogDuration As Integer)
         DataLogging1.SampleRate = LoggingSampleRate
         Dim MStandard = LambdaLBL.Text
-        Dim Stlog As Boolean = DataLogging1.Save(HeadPN, HeadSerial, MStandard, Me.Bounds)
+        Dim Stlog As Boolean = DataLogging1.Save(HeadName, HeadSerial, MStandard, Me.Bounds)
         ' Controls are locked and the timed settings passed on only when DataLogging1.Save returns
         ' True. Otherwise the form stays idle.
         If Stlog = True Then
@@ -718,7 +718,7 @@ Partial Public Class Plus2FORM
 
     Public Sub SaveStat()
         Dim MStandard = LambdaLBL.Text
-        Dim Ststat As Boolean = StatisticsCTRL1.Save(HeadPN, HeadSerial, MStandard)
+        Dim Ststat As Boolean = StatisticsCTRL1.Save(HeadName, HeadSerial, MStandard)
         If Ststat = True Then
             StatHoursTXT.Enabled = False
             StatMinTXT.Enabled = False
