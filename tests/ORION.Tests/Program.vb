@@ -1,0 +1,77 @@
+Imports ORION
+
+' The program as its users run it: StartForm, the main form, on a UI thread of its own, and the
+' device windows it opens on theirs.
+Public Module Program
+
+    ' Starts StartForm as My.Application does (its default instance run as the main form) and
+    ' returns it once shown.
+    Public Function StartProgram() As StartForm
+        Directory.CreateDirectory("D:") ' the sample readers' file D:\Data.txt, as Mono maps it
+        Global.ORION.My.MySettings.Default.SWVersionURL = "http://127.0.0.1:9/Version.txt" ' no update server unless a test starts one
+        Dim shown As New ManualResetEventSlim()
+        Dim form As StartForm = Nothing
+        Dim t As New Thread(Sub()
+                                form = Global.ORION.My.MyProject.Forms.StartForm
+                                AddHandler form.Shown, Sub() shown.Set()
+                                Application.Run(form)
+                            End Sub) With {.IsBackground = True}
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        Assert.True(shown.Wait(30000), "StartForm not shown")
+        Return form
+    End Function
+
+    ' Runs fn on the thread that owns the form and returns its result.
+    Public Function OnForm(Of T)(f As Control, fn As Func(Of T)) As T
+        Return CType(f.Invoke(fn), T)
+    End Function
+
+    Public Sub OnForm(f As Control, action As Action)
+        f.Invoke(action)
+    End Sub
+
+    ' True once cond holds, polled for up to the given seconds.
+    Public Function Until(cond As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
+        Dim deadline = Date.Now.AddSeconds(seconds)
+        Do
+            Try
+                If cond() Then Return True
+            Catch ex As Exception
+            End Try
+            Thread.Sleep(100)
+        Loop While Date.Now < deadline
+        Return False
+    End Function
+
+    ' The open, visible window of type T (a device window StartForm opened), waited for.
+    Public Function Window(Of T As Form)(Optional seconds As Integer = 60) As T
+        Dim found As T = Nothing
+        Assert.True(Until(Function()
+                              found = Application.OpenForms.Cast(Of Form)().OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                              Return found IsNot Nothing
+                          End Function, seconds), GetType(T).Name & " not open")
+        Return found
+    End Function
+
+    ' Ticks the panels' boxes and presses CONNECT, as a user does.
+    Public Sub Connect(start As StartForm, ParamArray panels As Integer())
+        OnForm(start, Sub()
+                          For Each n In panels
+                              CType(start.Controls.Find("Connect" & n & "CHBX", True)(0), CheckBox).Checked = True
+                          Next
+                          start.ConnectBTN.PerformClick()
+                      End Sub)
+    End Sub
+
+    ' Closes the program's start window (and so the program) and waits for its thread to end.
+    Public Sub Quit(start As StartForm)
+        If start.IsDisposed Then Return
+        Try
+            start.Invoke(Sub() start.Close())
+        Catch ex As ObjectDisposedException
+        Catch ex As InvalidOperationException
+        End Try
+        Until(Function() start.IsDisposed, 10)
+    End Sub
+End Module
