@@ -382,6 +382,7 @@ Public Class PLUS2_64_Samples
     Public Sub New(ByVal com_handle As Integer)
         COMHDL = com_handle
         ReadDataThread = New Thread(AddressOf ReadData)
+        FILE_NAME = "D:\Data" & com_handle & ".txt" ' one file per open meter: two windows can't share one writer
         objwriter = New System.IO.StreamWriter(FILE_NAME)
     End Sub
 

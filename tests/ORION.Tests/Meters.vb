@@ -13,6 +13,24 @@ Public Module Meters
         Return m
     End Function
 
+    ' Plugs in a meter run as its own MeterSim process, as a user starts one: the program's pauses
+    ' then don't hold the meter up. Lines written to its standard input change it; Unplug ends it.
+    Public Function PlugProcess(description As String, serial As String, headName As String, headSerial As String, firmware As String) As Process
+        Environment.SetEnvironmentVariable("ORION_METERS", Folder)
+        Dim p = Process.Start(New ProcessStartInfo("mono", String.Join(" ", {GetType(MeterSim.Meter).Assembly.Location, description, serial, headName, headSerial, firmware})) With {.UseShellExecute = False, .RedirectStandardInput = True})
+        Dim socket = Path.Combine(Folder, description & "@" & serial)
+        For i = 1 To 100
+            If File.Exists(socket) Then Exit For
+            Thread.Sleep(100)
+        Next
+        Return p
+    End Function
+
+    Public Sub Unplug(p As Process)
+        p.StandardInput.WriteLine("quit")
+        p.WaitForExit(10000)
+    End Sub
+
     ' Opens a meter as the program's windows do: by serial, 8N1, time-outs, purge, baud.
     Public Function Open(serial As String, baud As Integer) As Integer
         Dim handle As Integer

@@ -58,10 +58,16 @@ Public Module Program
     Public Sub Connect(start As StartForm, ParamArray panels As Integer())
         OnForm(start, Sub()
                           For Each n In panels
-                              CType(start.Controls.Find("Connect" & n & "CHBX", True)(0), CheckBox).Checked = True
+                              Dim box = CType(start.Controls.Find("Connect" & n & "CHBX", True)(0), CheckBox)
+                              If Not box.Checked Then Click(box)
                           Next
                           start.ConnectBTN.PerformClick()
                       End Sub)
+    End Sub
+
+    ' Clicks a control as the mouse does (a check box toggles, then raises Click).
+    Public Sub Click(c As Control)
+        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
     ' Closes the program's start window (and so the program) and waits for its thread to end.

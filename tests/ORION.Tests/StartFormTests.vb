@@ -42,4 +42,98 @@ Public Class StartFormTests
             first.Stop()
         End Try
     End Sub
+
+    ' Each window of its family and firmware opens on a thread of its own, without an error.
+    <Fact>
+    Public Sub ConnectOpensTheWindowOfEachMeter()
+        For Each group In {({("Plus2", "07"), ("PCPlug_V3", "07"), ("Calorimetro", "1"), ("PC-Link", "1")}, {GetType(Plus2FORM), GetType(PcPlugV3Form), GetType(CalorimetroForm), GetType(PcLinkFORM)}),
+                           ({("PCPlug_V3", "3"), ("PCPlug_V2", "07"), ("PC-Plug", "3"), ("Plus2", "03")}, {GetType(PcPlugForm), GetType(PcPlugV2Form), GetType(PcPlugForm), GetType(Plus2FORMOLD)})}
+            Dim meters = group.Item1.Select(Function(m, i) PlugProcess(m.Item1, "FTCO0" & i, "PM10D20U", "33333" & i, m.Item2)).ToArray()
+            Dim start = StartProgram()
+            Try
+                Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 4", 60))
+                Connect(start, 1, 2, 3, 4)
+                Dim startThread = OnForm(start, Function() Thread.CurrentThread.ManagedThreadId)
+                Dim threads As New HashSet(Of Integer)
+                For Each kind In group.Item2
+                    Assert.True(Until(Function() OpenWindows().Count(Function(w) kind.IsInstanceOfType(w)) = group.Item2.Count(Function(k) k Is kind), 60), kind.Name)
+                Next
+                For Each w In OpenWindows()
+                    threads.Add(OnForm(w, Function() Thread.CurrentThread.ManagedThreadId))
+                    Assert.True(Until(Function() OnForm(w, Function() Not CBool(CObj(w).ReadingEEPROMProgBar.Visible)), 60), w.GetType().Name & " not ready " & String.Join("|", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & ":" & f.Text)))
+                Next
+                Assert.Equal(4, threads.Count)
+                Assert.DoesNotContain(startThread, threads)
+                Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.GetType().Name = "MessageBoxForm")
+                For Each w In OpenWindows()
+                    OnForm(w, Sub() w.Close())
+                Next
+                Assert.True(Until(Function() OpenWindows().Length = 0, 30))
+            Finally
+                Quit(start)
+                For Each m In meters : Unplug(m) : Next
+            End Try
+        Next
+    End Sub
+
+    ' The device windows open, as opposed to StartForm and the program's dialogs.
+    Private Shared Function OpenWindows() As Form()
+        Dim kinds = {GetType(Plus2FORM), GetType(PLUS2_64_Form), GetType(Plus2FORMOLD), GetType(PcPlugForm), GetType(PcPlugV2Form), GetType(PcPlugV3Form), GetType(PcLinkFORM), GetType(CalorimetroForm)}
+        Return Application.OpenForms.Cast(Of Form)().Where(Function(f) kinds.Contains(f.GetType()) AndAlso f.Visible).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub CtrlSixOpensAPlus2InThe64Window()
+        Dim meter = Plug("Plus2", "FTCS01", "PM10D20U", "444444", "09")
+        Dim start = StartProgram()
+        Try
+            Assert.True(Until(Function() OnForm(start, Function() start.ConnectBTN.Enabled)))
+            OnForm(start, Sub() start.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(start, {New KeyEventArgs(Keys.Control Or Keys.D6)}))
+            Connect(start, 1)
+            Dim w = Window(Of PLUS2_64_Form)()
+            OnForm(w, Sub() w.Close())
+        Finally
+            Quit(start)
+            meter.Stop()
+        End Try
+    End Sub
+
+    ' Activating a window highlights its panel; closing one frees its panel; a removed head shows
+    ' NO HEAD until it is fitted again; closing the only meter's window closes ORION.
+    <Fact>
+    Public Sub WindowsReportBackToTheirPanels()
+        Dim meters = {Plug("PC-Plug", "FTWR01", "_PM10D20", "555551", "3"), Plug("Plus2", "FTWR02", "PM10D20U", "555552", "07")}
+        Dim start = StartProgram()
+        Try
+            Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 2"))
+            Connect(start, 1, 2)
+            Dim pcplug = Window(Of PcPlugForm)(), plus2 = Window(Of Plus2FORM)()
+            OnForm(plus2, Sub() plus2.Activate())
+            Assert.True(Until(Function() OnForm(start, Function() start.RectangleShape2.Visible AndAlso Not start.RectangleShape1.Visible)))
+            OnForm(pcplug, Sub() pcplug.Activate())
+            Assert.True(Until(Function() OnForm(start, Function() start.RectangleShape1.Visible AndAlso start.Device1Panel.BackColor = Drawing.Color.LightSteelBlue)))
+            OnForm(pcplug, Sub() pcplug.Close())
+            Assert.True(Until(Function() OnForm(start, Function() Not start.Connected1LBL.Visible AndAlso start.Connect1CHBX.Enabled)))
+            meters(1).HeadIn = False
+            Dim lost = Answer("", "OK", seconds:=30) ' the window's own notice of the head removed
+            Assert.True(Until(Function() OnForm(start, Function() start.Sensor2FamilyLBL.Text) = "NO HEAD", 30))
+            meters(1).HeadIn = True
+            Assert.True(Until(Function() OnForm(start, Function() start.Sensor2FamilyLBL.Text) = "PM10-20D-HP-USB", 30))
+        Finally
+            Quit(start)
+            For Each m In meters : m.Stop() : Next
+        End Try
+        Dim only = Plug("PC-Plug", "FTWR03", "_PM10D20", "555553", "3")
+        start = StartProgram()
+        Try
+            Assert.True(Until(Function() OnForm(start, Function() start.ConnectBTN.Enabled)))
+            Connect(start, 1)
+            Dim w = Window(Of PcPlugForm)()
+            OnForm(w, Sub() w.Close())
+            Assert.True(Until(Function() start.IsDisposed))
+        Finally
+            Quit(start)
+            only.Stop()
+        End Try
+    End Sub
 End Class
