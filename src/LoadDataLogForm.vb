@@ -74,15 +74,17 @@ Public Class LoadDataLogForm
                 measureunit = measureunit.Substring(0, 1)
             End If
             measureunitold = measureunit
-            Label9.Text = "MAX [" & measureunit & "]"
-            Label10.Text = "MIN [" & measureunit & "]"
-            Label12.Text = "Average [" & measureunit & "]"
-            Label7.Text = "σ [" & measureunit & "]"
-            Label36.Text = "MAX [" & measureunit & "]"
-            Label37.Text = "MIN [" & measureunit & "]"
-            Label35.Text = "Average [" & measureunit & "]"
-            Label34.Text = "σ [" & measureunit & "]"
-            Chart1.ChartAreas(0).AxisY.Title = "Power [" & measureunit & "]"
+            ' Readings in mW are converted to W below, so they are labelled W.
+            Dim shownunit As String = If(String.Compare(measureunit, "mW") = 0, "W", measureunit)
+            Label9.Text = "MAX [" & shownunit & "]"
+            Label10.Text = "MIN [" & shownunit & "]"
+            Label12.Text = "Average [" & shownunit & "]"
+            Label7.Text = "σ [" & shownunit & "]"
+            Label36.Text = "MAX [" & shownunit & "]"
+            Label37.Text = "MIN [" & shownunit & "]"
+            Label35.Text = "Average [" & shownunit & "]"
+            Label34.Text = "σ [" & shownunit & "]"
+            Chart1.ChartAreas(0).AxisY.Title = "Power [" & shownunit & "]"
 
             'First Sample
             line = sr.ReadLine()

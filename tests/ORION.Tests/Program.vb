@@ -74,7 +74,13 @@ Public Module Program
     Public Sub Quit(start As StartForm)
         If start.IsDisposed Then Return
         Try
-            start.Invoke(Sub() start.Close())
+            ' The start window's thread also runs the windows it opened itself (the log viewer).
+            start.Invoke(Sub()
+                             For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(w) Not w.InvokeRequired AndAlso w IsNot start).ToArray()
+                                 f.Close()
+                             Next
+                             start.Close()
+                         End Sub)
         Catch ex As ObjectDisposedException
         Catch ex As InvalidOperationException
         End Try

@@ -46,9 +46,10 @@ Public Class StartFormTests
     ' Each window of its family and firmware opens on a thread of its own, without an error.
     <Fact>
     Public Sub ConnectOpensTheWindowOfEachMeter()
-        For Each group In {({("Plus2", "07"), ("PCPlug_V3", "07"), ("Calorimetro", "1"), ("PC-Link", "1")}, {GetType(Plus2FORM), GetType(PcPlugV3Form), GetType(CalorimetroForm), GetType(PcLinkFORM)}),
-                           ({("PCPlug_V3", "3"), ("PCPlug_V2", "07"), ("PC-Plug", "3"), ("Plus2", "03")}, {GetType(PcPlugForm), GetType(PcPlugV2Form), GetType(PcPlugForm), GetType(Plus2FORMOLD)})}
-            Dim meters = group.Item1.Select(Function(m, i) PlugProcess(m.Item1, "FTCO0" & i, "PM10D20U", "33333" & i, m.Item2)).ToArray()
+        ' (description, firmware, head serial): each head keeps its own saved settings.
+        For Each group In {({("Plus2", "07", "100001"), ("PCPlug_V3", "07", "100002"), ("Calorimetro", "1", "100003"), ("PC-Link", "1", "100004")}, {GetType(Plus2FORM), GetType(PcPlugV3Form), GetType(CalorimetroForm), GetType(PcLinkFORM)}),
+                           ({("PCPlug_V3", "3", "100005"), ("PCPlug_V2", "07", "100006"), ("PC-Plug", "3", "100007"), ("Plus2", "03", "100008")}, {GetType(PcPlugForm), GetType(PcPlugV2Form), GetType(PcPlugForm), GetType(Plus2FORMOLD)})}
+            Dim meters = group.Item1.Select(Function(m, i) PlugProcess(m.Item1, "FT" & m.Item3, "PM10D20U", m.Item3, m.Item2)).ToArray()
             Dim start = StartProgram()
             Try
                 Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 4", 60))
