@@ -28,7 +28,8 @@ Partial Public Class PcLinkFORM
         TrendGraph.IsPLUS2 = False
         PcLinkSamples1.StatCTRL = StatisticsCTRL1
 
-        AddHandler PcLinkSamples1.DeviceDisconnected, AddressOf DeviceDisconnected
+        ' The reader raises it on its timer thread.
+        AddHandler PcLinkSamples1.DeviceDisconnected, Sub() BeginInvoke(New Action(AddressOf DeviceDisconnected))
         AddHandler EditLambdaForm.LambdaTextchanged, AddressOf LambdaTextChanged
         AddHandler DataLogging1.TimedLogStopped, AddressOf TimedLogStopped
         AddHandler DataLogging1.SetGraphForTimedLog, AddressOf SetGraphForTimedLog
