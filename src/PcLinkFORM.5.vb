@@ -150,6 +150,19 @@ Partial Public Class PcLinkFORM
 
     End Sub
 
+    ''' <summary>
+    ''' The area divides every reading; no area is 1. Full scales and range captions follow it.
+    ''' </summary>
+    Private Sub BeamAreaTXT_TextChanged(sender As System.Object, e As System.EventArgs) Handles BeamAreaTXT.TextChanged
+        If Not String.IsNullOrEmpty(BeamAreaTXT.Text) Then
+            _area = Double.Parse(BeamAreaTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+        Else
+            _area = 1
+        End If
+        SetCTRLSMaxRanges()
+        SetGainsOnMeasureMode()
+    End Sub
+
     Public Sub AreaDensity(Activate As Boolean)
 
         If Activate = True Then
@@ -157,7 +170,7 @@ Partial Public Class PcLinkFORM
             ' string in place, so the number of calls matters and not only the last state.
             MeasureUnit = MeasureUnit + "/cm2"
         Else
-            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 5)
+            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 4)
         End If
     End Sub
 
@@ -809,7 +822,11 @@ Partial Public Class PcLinkFORM
     End Sub
 
     Private Sub SavingStatBlinking_Tick(sender As System.Object, e As System.EventArgs) Handles SavingStatBlinkingTimer.Tick
-
+        If (StatSavingLBL.BackColor = Color.LightSteelBlue) Then
+            StatSavingLBL.BackColor = SystemColors.Control
+        Else
+            StatSavingLBL.BackColor = Color.LightSteelBlue
+        End If
     End Sub
 
     Public Sub SaveFileStatDir(ByVal FileStatisticDirectory As String)
@@ -881,5 +898,145 @@ Partial Public Class PcLinkFORM
 
     End Sub
 
+
+    Private Sub SelectLambdaBTN_Click(sender As System.Object, e As System.EventArgs) Handles SelectLambdaBTN.Click
+        EditLambdaForm.ShowDialog()
+    End Sub
+
+    Private Sub EEPROMBTN_Click(sender As System.Object, e As System.EventArgs) Handles EEPROMBTN.Click
+        ' The EEPROM view opens only after OK in the password dialog.
+        If EEPROM_PW.ShowDialog() = DialogResult.OK Then
+            EEPROMForm.ShowDialog()
+        End If
+    End Sub
+
+    Private Sub NumberCHKBX_Click(sender As System.Object, e As System.EventArgs) Handles TrendCHKBX.Click, BarsCHKBX.Click, NumberCHKBX.Click, NeedleCHKBX.Click
+        ' The four boxes act as a radio group; the clicked one's Name picks display mode 1 to 4.
+        NumberCHKBX.CheckState = CheckState.Unchecked
+        TrendCHKBX.CheckState = CheckState.Unchecked
+        NeedleCHKBX.CheckState = CheckState.Unchecked
+        BarsCHKBX.CheckState = CheckState.Unchecked
+        sender.checkstate = CheckState.Checked
+        Select Case sender.name
+            Case "NumberCHKBX"
+                ChangeDisplayMode(1)
+            Case "TrendCHKBX"
+                ChangeDisplayMode(2)
+            Case "NeedleCHKBX"
+                ChangeDisplayMode(3)
+            Case "BarsCHKBX"
+                ChangeDisplayMode(4)
+        End Select
+    End Sub
+
+    Private Sub PowerCHBX_Click(sender As System.Object, e As System.EventArgs) Handles PowerCHBX.Click, EnergyCHBX.Click, FitCHBX.Click
+        ' A radio group as the display boxes: the clicked one's Name picks the measure mode.
+        PowerCHBX.CheckState = CheckState.Unchecked
+        EnergyCHBX.CheckState = CheckState.Unchecked
+        FitCHBX.CheckState = CheckState.Unchecked
+        sender.checkstate = CheckState.Checked
+        Select Case sender.name
+            Case "PowerCHBX"
+                ChangeMeasureMode(1)
+            Case "EnergyCHBX"
+                ChangeMeasureMode(2)
+            Case "FitCHBX"
+                ChangeMeasureMode(3)
+        End Select
+    End Sub
+
+    Private Sub Range_Click(sender As System.Object, e As System.EventArgs) Handles Range1.Click, Range100.Click
+        ' The range is the meter's (*X1D:); a click leaves the meter's range checked.
+        SetGainsOnMeasureMode()
+    End Sub
+
+    Private Sub MoreDecimalsBTN_Click(sender As Object, e As EventArgs) Handles MoreDecimalsBTN.Click
+        Dim NumberOfDigitBeforeSeparator As Integer
+        Dim StartingDigit As String
+        Dim SeparatorIndex As Integer
+        Dim CurrentDecimals As String
+
+        ' The sign does not count as a digit.
+        If Number.NumericValueLBL.Text(0) = "-" Then
+            StartingDigit = Number.NumericValueLBL.Text.Substring(1)
+        Else
+            StartingDigit = Number.NumericValueLBL.Text
+        End If
+        SeparatorIndex = StartingDigit.IndexOfAny(New Char() {".", ","})
+        If SeparatorIndex = -1 Then CurrentDecimals = StartingDigit Else CurrentDecimals = StartingDigit.Remove(SeparatorIndex)
+
+        ' Integer digits plus decimals stay at five: "12.3" allows up to 3 decimals.
+        Select Case CurrentDecimals.Length
+            Case 1
+                NumberOfDigitBeforeSeparator = 4
+            Case 2
+                NumberOfDigitBeforeSeparator = 3
+            Case 3
+                NumberOfDigitBeforeSeparator = 2
+            Case 4
+                NumberOfDigitBeforeSeparator = 1
+        End Select
+
+        If SeparatorIndex <> -1 Then
+            ' Decimals is "#0." followed by zeros, so Substring(3) leaves the decimal zeros.
+            If Decimals.Substring(3).Length < NumberOfDigitBeforeSeparator Then Decimals += "0"
+        Else
+            Decimals = "#0.0"
+        End If
+    End Sub
+
+    Private Sub LessDecimalBTN_Click(sender As Object, e As EventArgs) Handles LessDecimalBTN.Click
+        ' A value shown without a separator keeps the format.
+        If Number.NumericValueLBL.Text.IndexOfAny(New Char() {".", ","}) = -1 Then Exit Sub
+        Decimals = Decimals.Remove(Decimals.Length - 1)
+    End Sub
+
+    Private Sub AverageTXT_KeyPress(sender As Object, e As KeyPressEventArgs) Handles AverageTXT.KeyPress
+        e.Handled = OnlyNumbers2(e.KeyChar)
+        ' The averaging time is applied on Enter.
+        If Asc(e.KeyChar) = 13 Then
+            If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
+                Try
+                    AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    AverageList.Clear()
+                    If AverageVal = 0 Then
+                        AverageLBL.Visible = False
+                        ToolStripSeparator2.Visible = False
+                        AverageLBL.BackColor = Color.LightSteelBlue
+                        AverageLBL.Text = "Average: -- s"
+                    ElseIf AverageVal >= 0.2 And AverageVal <= 99 Then
+                        AverageLBL.Visible = True
+                        ToolStripSeparator2.Visible = True
+                        AverageLBL.BackColor = Color.FromArgb(247, 156, 66)
+                        AverageLBL.Text = "Average: " & AverageVal & " s"
+                        ' One sample per TimerAcquisition tick: 1 s at 200 ms averages 5 samples.
+                        AverageListCount = Math.Ceiling(AverageVal * 1000 / TimerAcquisition.Interval)
+                        TrendGraph.Average = True
+                    Else
+                        AverageLBL.Text = "0"
+                        AverageVal = 0
+                        MessageBox.Show("Average time must be between 0.2s and 99s", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End If
+                Catch ex As Exception
+                    MessageBox.Show("Not a number")
+                    AverageLBL.Text = "0"
+                    AverageVal = 0
+                End Try
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The window as it is on screen, saved as a bitmap where the user chooses.
+    ''' </summary>
+    Private Sub ScreenShotBTN_Click(sender As System.Object, e As System.EventArgs) Handles ScreenShotBTN.Click
+        Dim bnd As Rectangle = Me.Bounds
+        Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
+        Graphics.FromImage(ScreenShotbmp).CopyFromScreen(bnd.Location, New Point(0, 0), bnd.Size)
+        SaveScreenShotDialog = New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True}
+        If SaveScreenShotDialog.ShowDialog() = DialogResult.OK And SaveScreenShotDialog.FileName <> "" Then
+            ScreenShotbmp.Save(SaveScreenShotDialog.FileName)
+        End If
+    End Sub
 
 End Class

@@ -42,7 +42,8 @@ Partial Public Class PcLinkFORM
         Me.ShowInTaskbar = True
 
         Application.DoEvents()
-        Run()
+        ' After a failed opening the window is closing: the meter is not read.
+        If GlobalErrorFlag = False Then Run()
 
     End Sub
 
@@ -191,6 +192,8 @@ Partial Public Class PcLinkFORM
         PcLinkEEPROM1.EEPROMRead = True
 
         SelectedGain = PcLinkEEPROM1.PCPlug_Set_Gain
+        Gain = SelectedGain
+        EEPROMBTN.Enabled = True
         LambdaCoeffArray = PcLinkEEPROM1.LambdaCoefficients
         SetLambdaSlideMenu()
 
@@ -251,20 +254,32 @@ Partial Public Class PcLinkFORM
     End Function
 
     Public Sub StartReadingData()
+        TimerAcquisition.Enabled = True
         PcLinkSamples1.StartReading()
     End Sub
 
     Public Sub StopReadingData()
         PcLinkSamples1.StopReading()
+        TimerAcquisition.Enabled = False
     End Sub
 
 #End Region
 
 #Region " Form setup "
 
+    ''' <summary>
+    ''' The range is the meter's own (*X1D:, F96 has no range command): the reader converts at that
+    ''' gain, its box is checked, and the captions give each range's full scale in the unit of the
+    ''' measure mode.
+    ''' </summary>
     Public Sub SetGainsOnMeasureMode()
 
         PcLinkSamples1.SelectedGain = SelectedGain
+        Range1.Checked = SelectedGain = 1
+        Range100.Checked = SelectedGain = 10
+        Dim FullScale As Double = Math.Round(If(MeasureMode = 2, PcLinkEEPROM1.FSSCJ, PcLinkEEPROM1.FSSCH) * MultiplyFactor / _area, 3)
+        Range1.Text = "0 - " & FullScale & " " & MeasureUnitPrefix & MeasureUnit
+        Range100.Text = "0 - " & FullScale / 10 & " " & MeasureUnitPrefix & MeasureUnit
 
     End Sub
 
@@ -373,6 +388,37 @@ Partial Public Class PcLinkFORM
 
     End Sub
 
+    Public Sub ChangeDisplayMode(ByVal DisplayMode As Integer)
+
+        Me.DisplayMode = DisplayMode
+
+        SetDisplayVisible()
+
+    End Sub
+
+    ''' <summary>
+    ''' Power reads continuously in W; energy gives one reading in J per pulse, taken by
+    ''' FitAcquisitionTimer. The needle shows power only.
+    ''' </summary>
+    Public Sub ChangeMeasureMode(ByVal Mode As Integer)
+
+        MeasureMode = Mode
+        MeasureUnit = If(Mode = 2, "J", "W") & If(BeamCircularCHBX.Checked Or BeamRectCHBX.Checked, "/cm2", "")
+        TrendGraph.Y_Title = If(Mode = 2, "Energy", "Power")
+        EnergyFitChart.Y_Title = If(Mode = 2, "Energy", "Power")
+        FitAcquisitionTimer.Enabled = Mode <> 1
+        FitMeasureDoneFlag = False
+        LastEnergyFITValue1.samplevalue = 0
+        Number.NumericValue = 0
+        Graphnumber.NumericValue = 0
+        NeedleCHKBX.Enabled = Mode = 1
+        If Mode <> 1 And DisplayMode = 3 Then NumberCHKBX_Click(NumberCHKBX, EventArgs.Empty)
+        StatisticsCTRL1.ResetDisplay()
+        StatisticsCTRL1.ResetValues()
+        SetDisplayVisible()
+
+    End Sub
+
     Public Sub SetDisplayVisible()
 
         If Not Termi Then
@@ -476,9 +522,7 @@ Partial Public Class PcLinkFORM
 
     Private Sub TimerAcquisition_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerAcquisition.Tick
 
-        Control.CheckForIllegalCrossThreadCalls = False
-
-        Me.Invoke(Sub() UpdateDisplay())
+        UpdateDisplay()
 
     End Sub
 
@@ -500,7 +544,6 @@ Partial Public Class PcLinkFORM
             StatisticsCTRL1.OverflowLBL.BringToFront()
 
             DataLogging1.OverFlowAlarm = True
-            Application.DoEvents()
             Exit Sub
 
         End If
@@ -520,7 +563,6 @@ Partial Public Class PcLinkFORM
             PanelCOOL.BringToFront()
 
             DataLogging1.CoolAlarm = True
-            Application.DoEvents()
             Exit Sub
 
         End If
@@ -586,8 +628,28 @@ Partial Public Class PcLinkFORM
             StatisticsCTRL1.Temperature = If(Termi, PcLinkSamples1.Temperature, -999)
             StatisticsCTRL1.Gain = Gain
 
-            Application.DoEvents()
+        End If
 
+    End Sub
+
+    ''' <summary>
+    ''' The meter sets its measure bit while it takes a pulse; when the bit clears, its reading is
+    ''' that pulse's energy, shown, charted, counted and logged once.
+    ''' </summary>
+    Private Sub FitAcquisitionTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FitAcquisitionTimer.Tick
+
+        If PcLinkSamples1.MeasureRunning Then
+            FitMeasureDoneFlag = True
+        ElseIf FitMeasureDoneFlag Then
+            FitMeasureDoneFlag = False
+            LastEnergyFITValue1.samplevalue = PcLinkSamples1.Sample * MultiplyFactor / _area
+            LastEnergyFITValue1.gain = Gain
+            Number.NumericValue = LastEnergyFITValue1.samplevalue
+            Number.NumericSlideVal = LastEnergyFITValue1.samplevalue
+            Graphnumber.NumericValue = LastEnergyFITValue1.samplevalue
+            EnergyFitChart.Sample = LastEnergyFITValue1.samplevalue
+            StatisticsCTRL1.StatLastSample = PcLinkSamples1.Sample
+            DataLogging1.Sample = PcLinkSamples1.Sample / _area
         End If
 
     End Sub
