@@ -189,6 +189,12 @@ Public Class StartForm
                     SymedorDevices += 1
                     LPDevicesFound += 1
                     Generic_FTDI_serialnumber = GetFTDISerial(i)
+                    ' The limit is checked before the fifth meter would need a fifth slot.
+                    If SymedorDevices > 4 Then
+                        MessageBox.Show("Too many devices connected. Maximum number of connected devices is 4", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Application.Exit()
+                        Exit Sub
+                    End If
                     ' Slots are filled in discovery order: the nth meter found goes to
                     ' LpSensorList(n - 1) and to panel n.
                     LpSensorList(SymedorDevices - 1) = New LP_Sensor_Class
@@ -196,11 +202,6 @@ Public Class StartForm
                     LpSensorList(SymedorDevices - 1).PositionAvailable = False
                     SerialsPresent.Add(Generic_FTDI_serialnumber)
                     SerialsAvailable.Add(Generic_FTDI_serialnumber)
-                    If SymedorDevices > 4 Then
-                        MessageBox.Show("Too many devices connected. Maximum number of connected devices is 4", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        Application.Exit()
-                        Exit Sub
-                    End If
                     SensorFoundLBL.Text = "Sensors found: " & SymedorDevices
                     '--->> Correzione della visualizzazione
                     SetElectronicPicture(Generic_FTDI_Description, Generic_FTDI_serialnumber, SymedorDevices)

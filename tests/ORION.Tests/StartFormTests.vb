@@ -137,4 +137,108 @@ Public Class StartFormTests
             only.Stop()
         End Try
     End Sub
+
+    ' A local stand-in for the update server: Version.txt holds the given version, Setup.exe beside it.
+    Private Shared Function UpdateServer(version As String, requests As List(Of String)) As Net.HttpListener
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Dim server As New Net.HttpListener()
+        server.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        server.Start()
+        Global.ORION.My.MySettings.Default.SWVersionURL = "http://127.0.0.1:" & port & "/orion/Version.txt"
+        Tasks.Task.Run(Sub()
+                           Do While server.IsListening
+                               Try
+                                   Dim ctx = server.GetContext()
+                                   SyncLock requests : requests.Add(ctx.Request.Url.AbsolutePath) : End SyncLock
+                                   Dim body = Text.Encoding.ASCII.GetBytes(If(ctx.Request.Url.AbsolutePath.EndsWith("Version.txt"), version, "setup"))
+                                   ctx.Response.OutputStream.Write(body, 0, body.Length)
+                                   ctx.Response.Close()
+                               Catch ex As Exception
+                                   Exit Do
+                               End Try
+                           Loop
+                       End Sub)
+        Return server
+    End Function
+
+    <Fact>
+    Public Sub AboutChecksForUpdatesOnRequest()
+        Dim start = StartProgram()
+        Try
+            start.BeginInvoke(Sub() start.Button1.PerformClick())
+            Dim info = Window(Of INFOForm)()
+            Dim none = Answer("UPDATES INFORMATION", "OK")
+            info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
+            Assert.Equal("The current version is the most recent version. No updates available", none.Result)
+            Dim requests As New List(Of String)
+            Using server = UpdateServer("9.9.9", requests)
+                Dim downloaded = Answer("SOFTWARE UPDATE", "OK")
+                info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
+                Assert.NotNull(Window(Of SWUpdaterForm)())
+                Assert.NotNull(downloaded.Result)
+                Assert.Equal({"/orion/Version.txt", "/orion/Setup.exe"}, requests)
+            End Using
+            OnForm(info, Sub() info.Close())
+        Finally
+            Quit(start)
+        End Try
+    End Sub
+
+    ' The check 10 s after the start runs only while the "don't check" box is unticked.
+    <Fact>
+    Public Sub TheAutomaticCheckObeysTheDontCheckBox()
+        For Each dontCheck In {True, False}
+            Global.ORION.My.MySettings.Default.SWUpdatesCheck = dontCheck
+            Dim requests As New List(Of String)
+            Dim start As StartForm = Nothing
+            Using server = UpdateServer("9.9.9", requests)
+                Dim url = Global.ORION.My.MySettings.Default.SWVersionURL
+                start = StartProgram()
+                Global.ORION.My.MySettings.Default.SWVersionURL = url
+                Try
+                    Dim downloaded = Answer("SOFTWARE UPDATE", "OK", seconds:=20)
+                    Assert.Equal(Not dontCheck, downloaded.Result IsNot Nothing)
+                    Assert.Equal(If(dontCheck, 0, 2), requests.Count)
+                Finally
+                    Quit(start)
+                End Try
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AFifthMeterIsTooMany()
+        Dim meters = Enumerable.Range(1, 5).Select(Function(i) Plug("PC-Plug", "FTFM0" & i, "_PM10D20", "66666" & i, "3")).ToArray()
+        Try
+            Dim tooMany = Answer("ERROR", "OK", seconds:=60)
+            Dim start = StartProgram()
+            Assert.Equal("Too many devices connected. Maximum number of connected devices is 4", tooMany.Result)
+            Assert.True(Until(Function() start.IsDisposed))
+        Finally
+            For Each m In meters : m.Stop() : Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AMeterThatDoesNotAnswerIsReported()
+        Environment.SetEnvironmentVariable("ORION_METERS", Folder)
+        Directory.CreateDirectory(Folder)
+        Dim socketFile = Path.Combine(Folder, "Plus2@FTMUTE")
+        File.Delete(socketFile)
+        Using silent As New Net.Sockets.Socket(Net.Sockets.AddressFamily.Unix, Net.Sockets.SocketType.Stream, Net.Sockets.ProtocolType.Unspecified)
+            silent.Bind(New Mono.Unix.UnixEndPoint(socketFile))
+            silent.Listen(1)
+            Dim notReplying = Answer("ERROR", "OK", seconds:=60)
+            Dim start = StartProgram()
+            Try
+                Assert.Equal("Device not replying" & vbCrLf & "Is it turned ON?", notReplying.Result)
+            Finally
+                Quit(start)
+                File.Delete(socketFile)
+            End Try
+        End Using
+    End Sub
 End Class
