@@ -103,26 +103,27 @@ Public Class StartFormTests
     ' NO HEAD until it is fitted again; closing the only meter's window closes ORION.
     <Fact>
     Public Sub WindowsReportBackToTheirPanels()
-        Dim meters = {Plug("PC-Plug", "FTWR01", "_PM10D20", "555551", "3"), Plug("Plus2", "FTWR02", "PM10D20U", "555552", "07")}
+        Dim meters = {PlugProcess("PC-Plug", "FTWR01", "_PM10D20", "555551", "3"), PlugProcess("Plus2", "FTWR02", "PM10D20U", "555552", "07")}
         Dim start = StartProgram()
         Try
             Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 2"))
             Connect(start, 1, 2)
             Dim pcplug = Window(Of PcPlugForm)(), plus2 = Window(Of Plus2FORM)()
             OnForm(plus2, Sub() plus2.Activate())
-            Assert.True(Until(Function() OnForm(start, Function() start.RectangleShape2.Visible AndAlso Not start.RectangleShape1.Visible)))
+            Assert.True(Until(Function() OnForm(start, Function() start.RectangleShape2.Visible AndAlso Not start.RectangleShape1.Visible)), "Plus2 panel highlighted")
             OnForm(pcplug, Sub() pcplug.Activate())
-            Assert.True(Until(Function() OnForm(start, Function() start.RectangleShape1.Visible AndAlso start.Device1Panel.BackColor = Drawing.Color.LightSteelBlue)))
+            Assert.True(Until(Function() OnForm(start, Function() start.RectangleShape1.Visible AndAlso start.Device1Panel.BackColor = Drawing.Color.LightSteelBlue)), "PC-Plug panel highlighted")
             OnForm(pcplug, Sub() pcplug.Close())
-            Assert.True(Until(Function() OnForm(start, Function() Not start.Connected1LBL.Visible AndAlso start.Connect1CHBX.Enabled)))
-            meters(1).HeadIn = False
+            Assert.True(Until(Function() OnForm(start, Function() Not start.Connected1LBL.Visible AndAlso start.Connect1CHBX.Enabled)), "PC-Plug panel freed")
             Dim lost = Answer("", "OK", seconds:=30) ' the window's own notice of the head removed
-            Assert.True(Until(Function() OnForm(start, Function() start.Sensor2FamilyLBL.Text) = "NO HEAD", 30))
-            meters(1).HeadIn = True
-            Assert.True(Until(Function() OnForm(start, Function() start.Sensor2FamilyLBL.Text) = "PM10-20D-HP-USB", 30))
+            meters(1).StandardInput.WriteLine("head out")
+            Assert.True(Until(Function() OnForm(start, Function() start.Sensor2FamilyLBL.Text) = "NO HEAD", 30), "NO HEAD")
+            Assert.NotNull(lost.Result)
+            meters(1).StandardInput.WriteLine("head in")
+            Assert.True(Until(Function() OnForm(start, Function() start.Sensor2FamilyLBL.Text) = "PM10-20D-HP-USB", 30), "head back")
         Finally
             Quit(start)
-            For Each m In meters : m.Stop() : Next
+            For Each m In meters : Unplug(m) : Next
         End Try
         Dim only = Plug("PC-Plug", "FTWR03", "_PM10D20", "555553", "3")
         start = StartProgram()
