@@ -105,6 +105,34 @@ Partial Public Class PcPlugForm
         SetDisplayVisible()
     End Sub
 
+    Public Sub ChangeDisplayMode(ByVal DisplayMode As Integer)
+        Me.DisplayMode = DisplayMode
+        SetDisplayVisible()
+    End Sub
+
+    ''' <summary>
+    ''' Power reads continuously in W; energy (J) and FIT give one reading per pulse, taken by
+    ''' FitAcquisitionTimer. The needle shows power only.
+    ''' </summary>
+    Public Sub ChangeMeasureMode(ByVal Mode As Integer)
+        MeasureMode = Mode
+        MeasureUnit = If(Mode = 2, "J", "W")
+        TrendGraph.Y_Title = If(Mode = 2, "Energy", "Power")
+        EnergyFitChart.Y_Title = If(Mode = 2, "Energy", "Power")
+        FitAcquisitionTimer.Enabled = Mode <> 1
+        FitMeasureDoneFlag = False
+        LastEnergyFITValue1.samplevalue = 0
+        Number.NumericValue = 0
+        Number.NumericSlideVal = 0
+        Graphnumber.NumericValue = 0
+        NeedleCHKBX.Enabled = Mode = 1
+        If Mode <> 1 And DisplayMode = 3 Then NumberCHKBX_Click(NumberCHKBX, EventArgs.Empty)
+        SetCTRLSMaxRanges()
+        StatisticsCTRL1.ResetDisplay()
+        StatisticsCTRL1.ResetValues()
+        SetDisplayVisible()
+    End Sub
+
     ''' <summary>
     ''' Shows the display of DisplayMode (1 number, 2 trend, 3 needle). The thermometer column is
     ''' closed without a thermistor.
@@ -279,6 +307,26 @@ Partial Public Class PcPlugForm
             StatisticsCTRL1.Temperature = -999
         End If
         StatisticsCTRL1.Gain = SelectedGain
+    End Sub
+
+    ''' <summary>
+    ''' The meter sets its measure bit while it takes a pulse; when the bit clears, its reading is
+    ''' that pulse's energy, shown, charted, counted and logged once.
+    ''' </summary>
+    Private Sub FitAcquisitionTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FitAcquisitionTimer.Tick
+        If PcPlugSamples1.MeasureRunning Then
+            FitMeasureDoneFlag = True
+        ElseIf FitMeasureDoneFlag Then
+            FitMeasureDoneFlag = False
+            LastEnergyFITValue1.samplevalue = PcPlugSamples1.Sample * MultiplyFactor / _area
+            LastEnergyFITValue1.gain = SelectedGain
+            Number.NumericValue = LastEnergyFITValue1.samplevalue
+            Number.NumericSlideVal = LastEnergyFITValue1.samplevalue
+            Graphnumber.NumericValue = LastEnergyFITValue1.samplevalue
+            EnergyFitChart.Sample = LastEnergyFITValue1.samplevalue
+            StatisticsCTRL1.StatLastSample = PcPlugSamples1.Sample
+            DataLogging1.Sample = PcPlugSamples1.Sample / _area
+        End If
     End Sub
 
 #End Region

@@ -515,6 +515,7 @@ Partial Public Class PcPlugForm
     Private Sub PcPlugForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The EEPROM and sample readers below are built on the handle opened here.
         OpenCommunicationPCPlug(_deviceserial)
+        If GlobalErrorFlag Then Exit Sub
 
         PcPlugEEPROM1 = New PcPlugEEPROM(COMHandle)
         PcPlugSamples1 = New PcPlugSAMPLES(COMHandle)
@@ -541,6 +542,8 @@ Partial Public Class PcPlugForm
     End Sub
 
     Private Sub PcPlugForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' A window closing on a communication error does not read the meter.
+        If GlobalErrorFlag Then Exit Sub
         ' Each further device window is offset 40 pixels right and down.
         Me.Location = New Point(Me.Location.X + 40 * (_devicenumber - 1), Me.Location.Y + 40 * (_devicenumber - 1))
         Me.ShowInTaskbar = True
@@ -641,6 +644,7 @@ Partial Public Class PcPlugForm
         PcPlugSamples1.FSSCH = PcPlugEEPROM1.FSSCH
         SelectedGain = PcPlugEEPROM1.PCPlug_Set_Gain
         EEPROMForm.EEPROM = PcPlugEEPROM1
+        EEPROMBTN.Enabled = True
     End Sub
 
     ''' <summary>

@@ -683,4 +683,271 @@ Partial Public Class PcPlugForm
         End Select
     End Sub
 
+    Private Sub NumberCHKBX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrendCHKBX.Click, BarsCHKBX.Click, NumberCHKBX.Click, NeedleCHKBX.Click
+        ' The four boxes act as a radio group; the clicked one's Name picks display mode 1 to 4.
+        NumberCHKBX.CheckState = CheckState.Unchecked
+        TrendCHKBX.CheckState = CheckState.Unchecked
+        NeedleCHKBX.CheckState = CheckState.Unchecked
+        BarsCHKBX.CheckState = CheckState.Unchecked
+        sender.checkstate = CheckState.Checked
+        Select Case sender.name
+            Case "NumberCHKBX"
+                ChangeDisplayMode(1)
+            Case "TrendCHKBX"
+                ChangeDisplayMode(2)
+            Case "NeedleCHKBX"
+                ChangeDisplayMode(3)
+            Case "BarsCHKBX"
+                ChangeDisplayMode(4)
+        End Select
+    End Sub
+
+    Private Sub PowerCHBX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PowerCHBX.Click, EnergyCHBX.Click, FitCHBX.Click
+        ' A radio group as the display boxes: the clicked one's Name picks the measure mode.
+        PowerCHBX.CheckState = CheckState.Unchecked
+        EnergyCHBX.CheckState = CheckState.Unchecked
+        FitCHBX.CheckState = CheckState.Unchecked
+        sender.checkstate = CheckState.Checked
+        Select Case sender.name
+            Case "PowerCHBX"
+                ChangeMeasureMode(1)
+            Case "EnergyCHBX"
+                ChangeMeasureMode(2)
+            Case "FitCHBX"
+                ChangeMeasureMode(3)
+        End Select
+    End Sub
+
+    Private Sub Range_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Range1.Click, Range100.Click
+        ' The range is the meter's (*X1D:); a click leaves the meter's range checked.
+        SetGainRanges()
+    End Sub
+
+    Private Sub MulFactorTXT_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles MulFactorTXT.KeyPress
+        e.Handled = onlyNumbers2(e.KeyChar)
+        ' Enter applies the factor; zero and negative values are refused.
+        If Asc(e.KeyChar) = 13 Then
+            Dim tempone As Double
+            Try
+                tempone = Double.Parse(MulFactorTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+            Catch ex As Exception
+                MessageBox.Show("Not a valid number", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End Try
+            If tempone > 0 Then
+                ChangeMulFactor(tempone)
+            Else
+                MessageBox.Show("Multiply factor must be greater than 0", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+        End If
+    End Sub
+
+    Private Sub BeamCircularCHBX_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamCircularCHBX.CheckedChanged
+        If BeamCircularCHBX.CheckState = CheckState.Checked Then
+            ' Unchecking the other shape first removes its "/cm2", so it is added once below.
+            BeamRectCHBX.CheckState = CheckState.Unchecked
+            DiamLBL.Enabled = True
+            WidthLBL.Enabled = False
+            LengthLBL.Enabled = False
+            BeamCircDiamTXT.Enabled = True
+            BeamRectWidthTXT.Enabled = False
+            BeamRectLengthTXT.Enabled = False
+            BeamAreaTXT.Enabled = True
+            AreaLBL.Enabled = True
+            cm2LBL.Enabled = True
+            If Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
+                ' The diameter is in mm and the area in cm2: 20 mm gives 3.1416 cm2.
+                Dim r As Double = Double.Parse(BeamCircDiamTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture) / 2
+                BeamAreaTXT.Text = (Math.PI * (r / 10) * (r / 10)).ToString("#0.0000")
+            End If
+            AreaDensity(True)
+        Else
+            DiamLBL.Enabled = False
+            BeamCircDiamTXT.Enabled = False
+            BeamAreaTXT.Enabled = False
+            BeamAreaTXT.Clear()
+            AreaLBL.Enabled = False
+            cm2LBL.Enabled = False
+            AreaDensity(False)
+        End If
+    End Sub
+
+    Private Sub BeamRectCHBX_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamRectCHBX.CheckedChanged
+        If BeamRectCHBX.CheckState = CheckState.Checked Then
+            BeamCircularCHBX.CheckState = CheckState.Unchecked
+            DiamLBL.Enabled = False
+            WidthLBL.Enabled = True
+            LengthLBL.Enabled = True
+            BeamCircDiamTXT.Enabled = False
+            BeamRectWidthTXT.Enabled = True
+            BeamRectLengthTXT.Enabled = True
+            BeamAreaTXT.Enabled = True
+            AreaLBL.Enabled = True
+            cm2LBL.Enabled = True
+            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+                Dim x As Double = Double.Parse(BeamRectWidthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+                Dim y As Double = Double.Parse(BeamRectLengthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+                BeamAreaTXT.Text = ((x / 10) * (y / 10)).ToString("#0.0000")
+            End If
+            AreaDensity(True)
+        Else
+            WidthLBL.Enabled = False
+            LengthLBL.Enabled = False
+            BeamRectWidthTXT.Enabled = False
+            BeamRectLengthTXT.Enabled = False
+            BeamAreaTXT.Enabled = False
+            BeamAreaTXT.Clear()
+            AreaLBL.Enabled = False
+            cm2LBL.Enabled = False
+            AreaDensity(False)
+        End If
+    End Sub
+
+    Private Sub BeamTXTs_keypress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles BeamCircDiamTXT.KeyPress, BeamRectLengthTXT.KeyPress, BeamRectWidthTXT.KeyPress
+        e.Handled = onlyNumbers(e.KeyChar)
+        If e.Handled Then MessageBox.Show("Character typed is not a number", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
+
+    Private Sub BeamCircDiamTXT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
+        If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
+            Dim r As Double = Double.Parse(BeamCircDiamTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture) / 2
+            ' A radius outside 0.01-99 mm is refused; the reset re-enters this handler.
+            If r < 0.01 Or r > 99 Then
+                MessageBox.Show("Diameter value must be between 0.02mm and 198mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                BeamCircDiamTXT.Text = "2"
+                Exit Sub
+            End If
+            BeamAreaTXT.Text = (Math.PI * (r / 10) * (r / 10)).ToString("#0.0000")
+        End If
+        If BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then BeamAreaTXT.Clear()
+    End Sub
+
+    Private Sub BeamRectLengthTXT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
+        If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+            Dim x As Double = Double.Parse(BeamRectWidthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+            Dim y As Double = Double.Parse(BeamRectLengthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+            If x < 0.01 Or x > 99 Or y < 0.01 Or y > 99 Then
+                MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                BeamRectWidthTXT.Text = "2"
+                BeamRectLengthTXT.Text = "2"
+                Exit Sub
+            End If
+            BeamAreaTXT.Text = ((x / 10) * (y / 10)).ToString("#0.0000")
+        End If
+        If BeamRectCHBX.CheckState = CheckState.Checked And (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then BeamAreaTXT.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' The area divides every reading; no area is 1. Full scales and range captions follow it.
+    ''' </summary>
+    Private Sub BeamAreaTXT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamAreaTXT.TextChanged
+        If Not String.IsNullOrEmpty(BeamAreaTXT.Text) Then
+            _area = Double.Parse(BeamAreaTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+        Else
+            _area = 1
+        End If
+        SetCTRLSMaxRanges()
+        SetGainsOnMeasureMode()
+    End Sub
+
+    ''' <summary>
+    ''' True appends "/cm2" to the unit and False strips those 4 characters again.
+    ''' </summary>
+    Public Sub AreaDensity(ByVal Activate As Boolean)
+        If Activate Then
+            MeasureUnit += "/cm2"
+        Else
+            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 4)
+        End If
+    End Sub
+
+    Private Sub MoreDecimalsBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MoreDecimalsBTN.Click
+        Dim NumberOfDigitBeforeSeparator As Integer
+        Dim StartingDigit As String
+        Dim SeparatorIndex As Integer
+        Dim CurrentDecimals As String
+
+        ' The sign does not count as a digit.
+        If Number.NumericValueLBL.Text(0) = "-" Then
+            StartingDigit = Number.NumericValueLBL.Text.Substring(1)
+        Else
+            StartingDigit = Number.NumericValueLBL.Text
+        End If
+        SeparatorIndex = StartingDigit.IndexOfAny(New Char() {".", ","})
+        If SeparatorIndex = -1 Then CurrentDecimals = StartingDigit Else CurrentDecimals = StartingDigit.Remove(SeparatorIndex)
+
+        ' Integer digits plus decimals stay at five: "12.3" allows up to 3 decimals.
+        Select Case CurrentDecimals.Length
+            Case 1
+                NumberOfDigitBeforeSeparator = 4
+            Case 2
+                NumberOfDigitBeforeSeparator = 3
+            Case 3
+                NumberOfDigitBeforeSeparator = 2
+            Case 4
+                NumberOfDigitBeforeSeparator = 1
+        End Select
+
+        If SeparatorIndex <> -1 Then
+            ' Decimals is "#0." followed by zeros, so Substring(3) leaves the decimal zeros.
+            If Decimals.Substring(3).Length < NumberOfDigitBeforeSeparator Then Decimals += "0"
+        Else
+            Decimals = "#0.0"
+        End If
+    End Sub
+
+    Private Sub LessDecimalBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LessDecimalBTN.Click
+        ' A value shown without a separator keeps the format.
+        If Number.NumericValueLBL.Text.IndexOfAny(New Char() {".", ","}) = -1 Then Exit Sub
+        Decimals = Decimals.Remove(Decimals.Length - 1)
+    End Sub
+
+    Private Sub AverageTXT_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles AverageTXT.KeyPress
+        e.Handled = onlyNumbers2(e.KeyChar)
+        ' The averaging time is applied on Enter.
+        If Asc(e.KeyChar) = 13 Then
+            If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
+                Try
+                    AverageVal = Double.Parse(AverageTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+                    AverageList.Clear()
+                    If AverageVal = 0 Then
+                        AverageLBL.Visible = False
+                        ToolStripSeparator2.Visible = False
+                        AverageLBL.BackColor = Color.LightSteelBlue
+                        AverageLBL.Text = "Average: -- s"
+                    ElseIf AverageVal >= 0.2 And AverageVal <= 99 Then
+                        AverageLBL.Visible = True
+                        ToolStripSeparator2.Visible = True
+                        AverageLBL.BackColor = Color.FromArgb(247, 156, 66)
+                        AverageLBL.Text = "Average: " & AverageVal & " s"
+                        ' One display refresh per TimerAcquisition tick: 1 s at 200 ms averages 5 samples.
+                        AverageListCount = Math.Ceiling(AverageVal * 1000 / TimerAcquisition.Interval)
+                        TrendGraph.Average = True
+                    Else
+                        AverageLBL.Text = "0"
+                        AverageVal = 0
+                        MessageBox.Show("Average time must be between 0.2s and 99s", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End If
+                Catch ex As Exception
+                    MessageBox.Show("Not a number")
+                    AverageLBL.Text = "0"
+                    AverageVal = 0
+                End Try
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The window as it is on screen, saved as a bitmap where the user chooses.
+    ''' </summary>
+    Private Sub ScreenShotBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScreenShotBTN.Click
+        Dim bnd As Rectangle = Me.Bounds
+        Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
+        Graphics.FromImage(ScreenShotbmp).CopyFromScreen(bnd.Location, New Point(0, 0), bnd.Size)
+        SaveScreenShotDialog = New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True}
+        If SaveScreenShotDialog.ShowDialog() = Windows.Forms.DialogResult.OK And SaveScreenShotDialog.FileName <> "" Then
+            ScreenShotbmp.Save(SaveScreenShotDialog.FileName)
+        End If
+    End Sub
+
 End Class

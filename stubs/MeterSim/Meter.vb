@@ -22,7 +22,7 @@ Public Class Meter
     Public Property CoverOpen As Boolean = True
     Private _power, _energy As Double
     Private _pulseFrames, _stream As Integer
-    Private _zeroUntil As Date
+    Private _zeroUntil, _measureUntil As Date
     Private _listener As Socket
     Private _path As String
     Private ReadOnly _links As New List(Of Socket)
@@ -55,9 +55,10 @@ Public Class Meter
         End Set
     End Property
 
-    ''' <summary>One laser pulse: 16 frames (1/4 s) of 4·J watts in the stream; F96 *OUTPM: then gives J.</summary>
+    ''' <summary>One laser pulse: 16 frames (1/4 s) of 4·J watts in the stream; F96 *OUTPM: then gives J,
+    ''' measured for 1 s (status bit 1).</summary>
     Public Sub Pulse(joules As Double)
-        _energy = joules : _pulseFrames = If(F38, 16, 0) : Mode = "ENERGY"
+        _energy = joules : _pulseFrames = If(F38, 16, 0) : Mode = "ENERGY" : _measureUntil = Date.Now.AddSeconds(1)
     End Sub
 
     ''' <summary>Plugs the meter in: its socket appears.</summary>
@@ -195,7 +196,7 @@ Public Class Meter
 
     Private Function Status(x100 As Double) As Integer
         Dim zeroDone As Boolean = Date.Now >= _zeroUntil
-        If Not F38 Then Return If(zeroDone, 1, 0) Or If(HeadIn, 4, 0) Or If(CoverOpen AndAlso Description = "Calorimetro", 32, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
+        If Not F38 Then Return If(zeroDone, 1, 0) Or If(Date.Now < _measureUntil, 2, 0) Or If(HeadIn, 4, 0) Or If(Temperature > 60, 8, 0) Or If(CoverOpen AndAlso Description = "Calorimetro", 32, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
         Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0)
         For g = 0 To 2
             If Math.Abs(x100 / 10 ^ (2 - g)) > 65535 Then st = st Or (4096 << g)
