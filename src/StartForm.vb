@@ -1118,6 +1118,8 @@ Public Class StartForm
 
     '--->> Quando uno strumento viene chiuso il suo parallelo viene resettato su connesso e riportato nella lista di quelli disponibili
     Private Sub ChildFormClosed(ByVal SensorSerial As String)
+        ' Raised from a device window's thread: handled on this form's own.
+        If InvokeRequired Then Invoke(Sub() ChildFormClosed(SensorSerial)) : Exit Sub
         ' Resets the panel of the closed window to unticked and connectable, and returns its
         ' serial to SerialsAvailable. With only one meter, the whole program then closes.
         If String.Compare(SensorSerial, Serial1Board.Text) = 0 Then
@@ -1164,6 +1166,8 @@ Public Class StartForm
 
     '--->> Coi Plug non si dovrebbe mai entrare visto che l'utente non ha possibilità  di spegnerli, ma solo di disconnetterli
     Private Sub Child_Device_Disconnected(ByVal SensorSerial As String)
+        ' Raised from a device window's thread: handled on this form's own.
+        If InvokeRequired Then Invoke(Sub() Child_Device_Disconnected(SensorSerial)) : Exit Sub
         ' Precondition: the serial must be in SerialsPresent. Otherwise IndexOf gives -1 and
         ' RemoveAt throws.
         Dim serialremove As Integer = SerialsPresent.IndexOf(SensorSerial)
