@@ -921,6 +921,8 @@ Public Class StartForm
 
     '--->> Questo porta la scritta no head ed abbassa il flag di connected
     Private Sub HeadDisconnected(LPSerialBoard As String)
+        ' Raised from a device window's thread: handled on this form's own.
+        If InvokeRequired Then Invoke(Sub() HeadDisconnected(LPSerialBoard)) : Exit Sub
         ' Marks the head as missing on the matching panel, makes the meter connectable again and
         ' starts a thread that waits for a head to be fitted. CheckForHeadInsertionThread keeps
         ' only the latest thread started.
