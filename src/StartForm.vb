@@ -167,7 +167,8 @@ Public Class StartForm
             If CheckForUpdateThread.IsAlive Then CheckForUpdateThread.Abort()
         End If
         If Not DeviceInsertRemovalthread Is Nothing Then
-            If DeviceInsertRemovalthread.IsAlive Then DeviceInsertRemovalthread.Join()
+            ' The thread may be waiting in Invoke for this one: serve it while waiting for its end.
+            Do While DeviceInsertRemovalthread.IsAlive : Application.DoEvents() : Thread.Sleep(10) : Loop
         End If
     End Sub
 

@@ -19,14 +19,23 @@ Namespace My
         End Property
     End Class
 
+    ' Every window saves from its own thread into the one user.config: one at a time.
     Friend Class HeadSettingsProvider
         Inherits LocalFileSettingsProvider
+
+        Private Shared ReadOnly FileLock As New Object()
 
         Private Shared Function KeyedCopy(p As SettingsProperty, key As String) As SettingsProperty
             Return New SettingsProperty(p) With {.Name = key & "." & p.Name}
         End Function
 
         Public Overrides Function GetPropertyValues(context As SettingsContext, collection As SettingsPropertyCollection) As SettingsPropertyValueCollection
+            SyncLock FileLock
+                Return KeyedValues(context, collection)
+            End SyncLock
+        End Function
+
+        Private Function KeyedValues(context As SettingsContext, collection As SettingsPropertyCollection) As SettingsPropertyValueCollection
             Dim key As String = CStr(context("SettingsKey"))
             If String.IsNullOrEmpty(key) Then Return MyBase.GetPropertyValues(context, collection)
             Dim renamed As New SettingsPropertyCollection()
@@ -43,15 +52,13 @@ Namespace My
 
         Public Overrides Sub SetPropertyValues(context As SettingsContext, collection As SettingsPropertyValueCollection)
             Dim key As String = CStr(context("SettingsKey"))
-            If String.IsNullOrEmpty(key) Then
-                MyBase.SetPropertyValues(context, collection)
-                Return
-            End If
             Dim renamed As New SettingsPropertyValueCollection()
             For Each v As SettingsPropertyValue In collection
-                renamed.Add(New SettingsPropertyValue(KeyedCopy(v.Property, key)) With {.PropertyValue = v.PropertyValue})
+                renamed.Add(If(String.IsNullOrEmpty(key), v, New SettingsPropertyValue(KeyedCopy(v.Property, key)) With {.PropertyValue = v.PropertyValue}))
             Next
-            MyBase.SetPropertyValues(context, renamed)
+            SyncLock FileLock
+                MyBase.SetPropertyValues(context, renamed)
+            End SyncLock
         End Sub
     End Class
 End Namespace

@@ -134,10 +134,12 @@ Public Class LoadDataLogFormTests
             Dim save = Answer("Save", "Save", image)
             log.Viewer.BeginInvoke(Sub() log.Viewer.ScreenShot.PerformClick())
             Assert.NotNull(save.Result)
-            Assert.True(Until(Function() File.Exists(image)))
-            Using bmp As New Drawing.Bitmap(image)
-                Assert.Equal(OnForm(log.Viewer, Function() log.Viewer.Bounds.Size), bmp.Size)
-            End Using
+            Dim size = OnForm(log.Viewer, Function() log.Viewer.Bounds.Size)
+            Assert.True(Until(Function() ' once the file is written whole
+                                  Using bmp As New Drawing.Bitmap(image)
+                                      Return bmp.Size = size
+                                  End Using
+                              End Function))
             save = Answer("Save", "Save", pdf)
             Dim saved = Answer("Information", "OK")
             log.Viewer.BeginInvoke(Sub() log.Viewer.PrintPDF.PerformClick())

@@ -44,11 +44,11 @@ Public Module Program
         Return False
     End Function
 
-    ' The open, visible window of type T (a device window StartForm opened), waited for.
+    ' The newest open, visible window of type T (a device window StartForm opened), waited for.
     Public Function Window(Of T As Form)(Optional seconds As Integer = 60) As T
         Dim found As T = Nothing
         Assert.True(Until(Function()
-                              found = Application.OpenForms.Cast(Of Form)().OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                              found = Application.OpenForms.Cast(Of Form)().OfType(Of T)().LastOrDefault(Function(f) f.Visible)
                               Return found IsNot Nothing
                           End Function, seconds), GetType(T).Name & " not open")
         Return found
@@ -70,20 +70,29 @@ Public Module Program
         c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
-    ' Closes the program's start window (and so the program) and waits for its thread to end.
+    ' Closes the program's start window (and so the program), and whatever a failed test left open
+    ' on other threads, and waits for them to go.
     Public Sub Quit(start As StartForm)
-        If start.IsDisposed Then Return
-        Try
-            ' The start window's thread also runs the windows it opened itself (the log viewer).
-            start.Invoke(Sub()
-                             For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(w) Not w.InvokeRequired AndAlso w IsNot start).ToArray()
-                                 f.Close()
-                             Next
-                             start.Close()
-                         End Sub)
-        Catch ex As ObjectDisposedException
-        Catch ex As InvalidOperationException
-        End Try
-        Until(Function() start.IsDisposed, 10)
+        If Not start.IsDisposed Then
+            Try
+                ' The start window's thread also runs the windows it opened itself (the log viewer).
+                start.Invoke(Sub()
+                                 For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(w) Not w.InvokeRequired AndAlso w IsNot start).ToArray()
+                                     f.Close()
+                                 Next
+                                 start.Close()
+                             End Sub)
+            Catch ex As ObjectDisposedException
+            Catch ex As InvalidOperationException
+            End Try
+            Until(Function() start.IsDisposed, 10)
+        End If
+        For Each f In Application.OpenForms.Cast(Of Form)().ToArray()
+            Try
+                f.BeginInvoke(New Action(AddressOf f.Close))
+            Catch ex As Exception
+            End Try
+        Next
+        Until(Function() Application.OpenForms.Count = 0, 10)
     End Sub
 End Module

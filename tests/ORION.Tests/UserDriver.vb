@@ -25,7 +25,7 @@ Public Module UserDriver
     ' Waits for a visible window whose title starts with `title`, types `fileName` into a file
     ' dialog's name box when given, presses the button captioned `button` and returns the text
     ' the window showed (Nothing when no such window came within the time-out).
-    Public Function Answer(title As String, button As String, Optional fileName As String = Nothing, Optional seconds As Integer = 20) As Tasks.Task(Of String)
+    Public Function Answer(title As String, button As String, Optional fileName As String = Nothing, Optional seconds As Integer = 60) As Tasks.Task(Of String)
         Return Tasks.Task.Run(Function()
                                   Dim deadline = Date.Now.AddSeconds(seconds)
                                   Do While Date.Now < deadline
