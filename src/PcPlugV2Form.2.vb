@@ -278,6 +278,7 @@ Partial Public Class PcPlugV2Form
             plus2formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
             plus2formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
         End If
+        plus2formSettings.SelectedGain = SelectedGain
         plus2formSettings.MultiplyFactor = MultiplyFactor
         plus2formSettings.CalDueCHBX = CalDueCHBX.Checked
         plus2formSettings.ProcessLimMax = LimitsMaxTXT.Text

@@ -374,7 +374,7 @@ Partial Class PcPlugV2Form
 
         lambdawrite = LambdaLBL.Text
 
-        Save = StatisticsCTRL1.Save(HeadPN, HeadSerial, lambdawrite)
+        Save = StatisticsCTRL1.Save(HeadName, HeadSerial, lambdawrite)
 
         ' Duration and mode stay locked while saving, since changing them resets the statistics.
         If Save = True Then
@@ -435,7 +435,7 @@ Partial Class PcPlugV2Form
 
 #Region " Change Acceleration Control "
 
-    Private Sub AccAccCHBX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AccAccCHBX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AccAccCHBX.Click, AccNaturalCHBX.Click
 
         ' Both boxes are cleared first so exactly one stays checked.
         AccAccCHBX.CheckState = CheckState.Unchecked
@@ -499,7 +499,7 @@ Partial Class PcPlugV2Form
 
 #Region " DECIMALS CONTROL "
 
-    Private Sub MoreDecimalsBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MoreDecimalsBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoreDecimalsBTN.Click
 
         Dim value As String = String.Empty
 
@@ -559,7 +559,7 @@ Partial Class PcPlugV2Form
 
     End Sub
 
-    Private Sub LessDecimalBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LessDecimalBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LessDecimalBTN.Click
 
         Dim value As String = Number.NumericValueLBL.Text
 
@@ -665,6 +665,8 @@ Partial Class PcPlugV2Form
     Public Sub StopReadingData()
 
         PcPlugV2Samples1.StopReading()
+        ' The stream's last frames are dropped: the commands that follow read text replies.
+        FT_Purge(COMHandle, FT_PURGE_RX)
 
         TimerAcquisition.Enabled = False
 

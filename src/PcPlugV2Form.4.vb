@@ -80,8 +80,12 @@ Partial Public Class PcPlugV2Form
         AddHandler EditLambdaForm.UserLambda5Added, AddressOf UserLambda5Added
         AddHandler EditLambdaForm.UserLambda6Added, AddressOf UserLambda6Added
 
+        AddHandler PcPlugV2Samples1.SetLedColorEnergy, AddressOf SetLedColorEnergy
+        AddHandler PcPlugV2Samples1.SetLedColorFIT, AddressOf SetLedColorFIT
         AddHandler PcPlugV2Samples1.DeviceDisconnected, AddressOf DeviceDisconnected
         AddHandler PcPlugV2Samples1.HeadDisconnected, AddressOf HeadDisconnected
+        AddHandler DataLogging1.TimedLogStopped, AddressOf TimedLogStopped
+        AddHandler DataLogging1.SetGraphForTimedLog, AddressOf SetGraphForTimedLog
 
     End Sub
 
@@ -103,6 +107,8 @@ Partial Public Class PcPlugV2Form
     Public Sub Run()
 
         ApplySettingsPlus2Form()
+        ' The logging rate the fields show.
+        CalcSampling()
         ReadEEPROM()
         System.Threading.Thread.Sleep(500)
         Application.DoEvents()
@@ -133,9 +139,7 @@ Partial Public Class PcPlugV2Form
             If String.Compare(plus2formSettings.SelectedLambda, LambdaBTN.Text) = 0 Then LambdaBTN.Checked = True
         Next
 
-        LambdaLBL.Text = plus2formSettings.SelectedLambda & "nm"
-        LambdaTXT.Text = "Wavelength: " & plus2formSettings.SelectedLambda & "nm"
-        LambdaSelected(Convert.ToInt16(plus2formSettings.SelectedLambda))
+        LambdaTextChanged(plus2formSettings.SelectedLambda)
 
         SetGainRanges()
         DefineDecimals()
@@ -150,6 +154,7 @@ Partial Public Class PcPlugV2Form
         ChangeStatDuration(StatDuration)
         Number.NumericValue = 0
         Graphnumber.NumericValue = 0
+        ChangeMulFactor(MultiplyFactor)
 
     End Sub
 
@@ -186,9 +191,21 @@ Partial Public Class PcPlugV2Form
         PcPlugV2Samples1.FSSCH = PcPlugV2EEPROM1.FSSCH
         PcPlugV2Samples1.PNOMW = PcPlugV2EEPROM1.PNOMW
         PcPlugV2Samples1.COTEB = PcPlugV2EEPROM1.COTEB
+        PcPlugV2Samples1.FITThreshold = PcPlugV2EEPROM1.STHFW
+        PcPlugV2Samples1.FITWaitForMeas = PcPlugV2EEPROM1.WTFIT
+        PcPlugV2Samples1.FITMeasureTime = PcPlugV2EEPROM1.MTFIT
+        PcPlugV2Samples1.FITInibitTime = PcPlugV2EEPROM1.HOFTF
+        Termi = PcPlugV2EEPROM1.TERMI <> "0"
+
+        ' The calibration due date (dd/mm/yyyy): once past it, the tool strip says so unless the
+        ' user asked not to be reminded.
+        CalDueLBL.Text = PcPlugV2EEPROM1.CALDU
+        caldudateexpired = Date.ParseExact(PcPlugV2EEPROM1.CALDU, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture) < Date.Today
+        CalDueExpiredLBL.Visible = caldudateexpired And Not CalDueCHBX.Checked
 
         SetLambdaSlideMenu()
         EEPROMForm.EEPROM = PcPlugV2EEPROM1
+        EEPROMBTN.Enabled = True
 
     End Sub
 
@@ -253,18 +270,47 @@ Partial Public Class PcPlugV2Form
 
 #Region " Display "
 
+    ''' <summary>
+    ''' The range buttons show their full scale, x1 ten times FSSCH and x10 FSSCH (as the siblings);
+    ''' the saved range goes to the reader.
+    ''' </summary>
     Public Sub SetGainRanges()
 
-        PcPlugV2Samples1.SelectedGain = SelectedGain
+        Range1.Text = "0 - " & PcPlugV2EEPROM1.FSSCH * 10 & " W"
+        Range10.Text = "0 - " & PcPlugV2EEPROM1.FSSCH & " W"
+        ChangeRange(SelectedGain)
+
+    End Sub
+
+    Private Sub Range_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Range1.Click, Range10.Click
+
+        ' The two buttons act as radio buttons.
+        Range1.CheckState = CheckState.Unchecked
+        Range10.CheckState = CheckState.Unchecked
+        sender.CheckState = CheckState.Checked
+        ChangeRange(If(sender.name = "Range1", 1, 10))
+        ' The offset of the new range is reapplied.
+        If OffSetCHKBX.CheckState = CheckState.Checked Then Offset(True, True) Else Offset(False, True)
+
+    End Sub
+
+    Public Sub ChangeRange(ByVal Range As Integer)
+
+        Gain = Range
+        SelectedGain = Range
+        PcPlugV2Samples1.SelectedGain = Range
+        StatisticsCTRL1.Gain = Range
+        SetCTRLSMaxRanges()
 
     End Sub
 
     ''' <summary>
-    ''' The maxima follow the head's full scale, the scale factor and the beam area.
+    ''' The maxima are the full scale of the range (energy: FSSCJ), with the scale factor and over
+    ''' the beam area.
     ''' </summary>
     Public Sub SetCTRLSMaxRanges()
 
-        Dim FullScale As Double = Math.Round(PcPlugV2EEPROM1.FSSCH * MultiplyFactor / _area, 1)
+        Dim FullScale As Double = Math.Round(If(MeasureMode = 2, PcPlugV2EEPROM1.FSSCJ, PcPlugV2EEPROM1.FSSCH * 10 / Gain) * MultiplyFactor / _area, 1)
 
         TrendGraph.YMinRealD = 0
         TrendGraph.YMinVisualD = 0

@@ -1,0 +1,631 @@
+Imports System.Globalization
+
+Partial Public Class PcPlugV2Form
+    Inherits System.Windows.Forms.Form
+
+    Private LoggedDataForm As LoadDataLogForm
+
+    'AREA DENSITY
+
+    Private Sub BeamCircularCHBX_CheckedChanged(sender As Object, e As EventArgs) Handles BeamCircularCHBX.CheckedChanged
+        If (BeamCircularCHBX.CheckState = CheckState.Checked) Then
+            ' Unchecking the rectangular box fires its handler, which strips the "/cm2" suffix and
+            ' clears the area. This must happen before the area is computed below and before
+            ' AreaDensity(True) adds the suffix back.
+            BeamRectCHBX.CheckState = CheckState.Unchecked
+            DiamLBL.Enabled = True
+            WidthLBL.Enabled = False
+            LengthLBL.Enabled = False
+            BeamCircDiamTXT.Enabled = True
+            BeamRectWidthTXT.Enabled = False
+            BeamRectLengthTXT.Enabled = False
+            BeamAreaTXT.Enabled = True
+            AreaLBL.Enabled = True
+            cm2LBL.Enabled = True
+            If Not (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then ' converting mm to cm and radius
+                Dim rad As Double
+                rad = Double.Parse((CDbl(BeamCircDiamTXT.Text) / 2), NumberStyles.Any, CultureInfo.CurrentCulture)
+                ' Dividing by 10 converts mm to cm. A 4 mm diameter gives radius 2 mm = 0.2 cm, so
+                ' the area is π * 0.04 = 0.1257 cm².
+                Dim aera As Double = Math.PI * (rad / 10) * (rad / 10)
+                BeamAreaTXT.Text = aera.ToString("#0.0000")
+            End If
+            AreaDensity(True)
+        Else
+            DiamLBL.Enabled = False
+            BeamCircDiamTXT.Enabled = False
+            BeamAreaTXT.Enabled = False
+            ' Clearing the area fires BeamAreaTXT_TextChanged, which sets _area back to 1.
+            BeamAreaTXT.Clear()
+            AreaLBL.Enabled = False
+            cm2LBL.Enabled = False
+            AreaDensity(False)
+        End If
+    End Sub
+
+    Private Sub BeamRectCHBX_CheckedChanged(sender As Object, e As EventArgs) Handles BeamRectCHBX.CheckedChanged
+        If (BeamRectCHBX.CheckState = CheckState.Checked) Then
+            BeamCircularCHBX.CheckState = CheckState.Unchecked
+            DiamLBL.Enabled = False
+            WidthLBL.Enabled = True
+            LengthLBL.Enabled = True
+            BeamCircDiamTXT.Enabled = False
+            BeamRectWidthTXT.Enabled = True
+            BeamRectLengthTXT.Enabled = True
+            BeamAreaTXT.Enabled = True
+            AreaLBL.Enabled = True
+            cm2LBL.Enabled = True
+            If Not (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text)) And Not (String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then ' converting mm to cm
+                Dim width, length, Area As Double
+                width = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                length = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                ' For example, width 5 mm by length 2 mm gives 0.5 cm * 0.2 cm = 0.1000 cm².
+                Area = (width / 10) * (length / 10)
+                BeamAreaTXT.Text = Area.ToString("#0.0000")
+            End If
+            AreaDensity(True)
+        Else
+            WidthLBL.Enabled = False
+            LengthLBL.Enabled = False
+            BeamRectWidthTXT.Enabled = False
+            BeamRectLengthTXT.Enabled = False
+            BeamAreaTXT.Enabled = False
+            BeamAreaTXT.Clear()
+            AreaLBL.Enabled = False
+            cm2LBL.Enabled = False
+            AreaDensity(False)
+        End If
+    End Sub
+
+    Private Sub BeamTXTs_keypress(sender As Object, e As KeyPressEventArgs) Handles BeamRectWidthTXT.KeyPress, BeamRectLengthTXT.KeyPress, BeamCircDiamTXT.KeyPress
+        e.Handled = onlyNumbers(e.KeyChar)
+        If (e.Handled = True) Then
+            MessageBox.Show("Character typed is not a number", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+    End Sub
+
+    Private Sub BeamCircDiamTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamCircDiamTXT.TextChanged
+        If (BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then
+            Dim rad As Double
+            rad = Double.Parse((CDbl(BeamCircDiamTXT.Text) / 2), NumberStyles.Any, CultureInfo.CurrentCulture)
+            ' A radius range of 0.01 to 99 mm matches the 0.02 to 198 mm diameter range in the
+            ' message. Writing "2" re-enters this handler with a valid value, which recomputes the
+            ' area.
+            If (rad < 0.01) Or (rad > 99) Then
+                MessageBox.Show("Diameter value must be between 0.02mm and 198mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                BeamCircDiamTXT.Text = "2"
+                Exit Sub
+            Else
+                Dim Area As Double = Math.PI * (rad / 10) * (rad / 10)
+                BeamAreaTXT.Text = Area.ToString("#0.0000")
+            End If
+        End If
+        ' A blank diameter clears the area, which makes _area 1 again.
+        If (BeamCircularCHBX.CheckState = CheckState.Checked And (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text))) Then BeamAreaTXT.Clear()
+    End Sub
+
+    Private Sub BeamRectLengthTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
+        If (BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then
+            Dim width, length, Area As Double
+            width = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            length = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            If (width < 0.01) Or (width > 99) Or (length < 0.01) Or (length > 99) Then
+                MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                ' Each assignment re-enters this handler.
+                BeamRectWidthTXT.Text = "2"
+                BeamRectLengthTXT.Text = "2"
+                Exit Sub
+            Else
+                Area = (width / 10) * (length / 10)
+                BeamAreaTXT.Text = Area.ToString("#0.0000")
+            End If
+        End If
+        If (BeamRectCHBX.CheckState = CheckState.Checked And (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text))) Then BeamAreaTXT.Clear()
+    End Sub
+    ''' <summary>
+    ''' The suffix "/cm2" is 4 characters and Remove strips exactly 4. Calls must alternate True and
+    ''' False so the suffix is added once and removed once.
+    ''' </summary>
+    Public Sub AreaDensity(Activate As Boolean)
+        If (Activate) Then
+            MeasureUnit = MeasureUnit + "/cm2"
+        Else
+            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 4)
+        End If
+    End Sub
+    Private Sub BeamAreaTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamAreaTXT.TextChanged
+        If Not String.IsNullOrEmpty(BeamAreaTXT.Text) Then
+            _area = Double.Parse(BeamAreaTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            ' Ranges and gains are recomputed because both depend on _area.
+            Call SetCTRLSMaxRanges()
+        Else
+            ' With no area, _area is 1, so dividing readings by it leaves them unchanged.
+            _area = 1
+            Call SetCTRLSMaxRanges()
+        End If
+    End Sub
+    'SCALE FACTOR
+
+
+    Private Sub MulFactorTXT_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MulFactorTXT.KeyPress
+        e.Handled = onlyNumbers2(e.KeyChar)
+        ' Enter (13) commits the typed factor. The trial parse shows a message instead of throwing
+        ' on bad text.
+        If (Asc(e.KeyChar) = 13) Then
+            Try
+                Double.Parse(MulFactorTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            Catch ex As Exception
+                MessageBox.Show("Not a valid number", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End Try
+            Dim x As Double = Double.Parse(MulFactorTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            ' Only factors greater than 0 are accepted.
+            If x > 0 Then
+                Call ChangeMulFactor(Double.Parse(MulFactorTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture))
+            Else
+                MessageBox.Show("Multiply factor must be greater than 0", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+        End If
+    End Sub
+    Public Sub ChangeMulFactor(ByVal MulFactor As Double)
+        MultiplyFactor = MulFactor
+        ' A factor other than 1 turns the label orange so scaled readings stand out.
+        If Not (MulFactor = 1) Then
+            MulFactorLBL.BackColor = System.Drawing.Color.FromArgb(247, 156, 66)
+            MulFactorLBL.Text = "Scale Factor = " & MultiplyFactor
+        Else
+            MulFactorLBL.BackColor = System.Drawing.Color.LightSteelBlue
+            MulFactorLBL.Text = "Scale Factor = 1"
+        End If
+        ' The logger gets the same factor so logged values match the display.
+        DataLogging1.MultiplyFactor = MultiplyFactor
+        SetCTRLSMaxRanges()
+    End Sub
+
+
+    'LIMITS
+    Private Sub SetLimitsCHBX_CheckedChanged(sender As Object, e As EventArgs) Handles SetLimitsCHBX.CheckedChanged
+
+        If (SetLimitsCHBX.Checked = True) Then
+            Call GetProcessLimits()
+            ' Limits are pushed only when max is strictly greater than min. Blank fields read as
+            ' 0, so two blank fields push nothing.
+            If (ProcessMax > ProcessMin) And (ProcessMin < ProcessMax) Then
+                Call SetProcessLimits(ProcessMax, ProcessMin, False)
+            End If
+        Else
+            ' With the box now unchecked, SetProcessLimits takes its off branch on every target.
+            Call SetProcessLimits(ProcessMax, ProcessMin, False)
+        End If
+    End Sub
+
+    Private Sub LimitsMaxTXT_KeyPress(sender As Object, e As KeyPressEventArgs) Handles LimitsMINTXT.KeyPress, LimitsMaxTXT.KeyPress
+        e.Handled = onlyNumbers(e.KeyChar)
+        If (Asc(e.KeyChar) = 13) Then
+            Call GetProcessLimits()
+            If (ProcessMax > ProcessMin) And (ProcessMin < ProcessMax) Then
+                Call SetProcessLimits(ProcessMax, ProcessMin, True)
+            End If
+        End If
+    End Sub
+
+    Private Sub GetProcessLimits()
+        If Not (String.IsNullOrWhiteSpace(LimitsMaxTXT.Text)) Then
+            ProcessMax = Double.Parse(LimitsMaxTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+        Else
+            ProcessMax = 0
+        End If
+        If Not (String.IsNullOrWhiteSpace(LimitsMINTXT.Text)) Then
+            ProcessMin = Double.Parse(LimitsMINTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+        Else
+            ProcessMin = 0
+        End If
+    End Sub
+
+    Public Sub SetProcessLimits(LimitMax As Double, LimitMin As Double, LimitsChanged As Boolean)
+
+        If (SetLimitsCHBX.Checked = True) Then
+            TrendGraph.ProcessLimitsActive = True
+            TrendGraph.ProcessLimitMax = LimitMax
+            TrendGraph.ProcessLimitMin = LimitMin
+            ' LimitsChanged is True only when limits are committed with Enter in a limit field.
+            TrendGraph.LimitsChanged = LimitsChanged
+            EnergyFitChart.ProcessLimitsActive = True
+            EnergyFitChart.ProcessLimitMax = LimitMax
+            EnergyFitChart.ProcessLimitMin = LimitMin
+            EnergyFitChart.LimitsChanged = LimitsChanged
+            DataLogging1.ProcessActive = True
+            DataLogging1.ProcessLimitMax = LimitMax
+            DataLogging1.ProcessLimitMin = LimitMin
+            Number.ProcessMax = LimitMax
+            Number.ProcessMin = LimitMin
+            Number.ProcessActive = True
+            Number.ProcessMinLine.Visible = True
+            Number.ProcessMaxLine.Visible = True
+        Else
+            TrendGraph.ProcessLimitsActive = False
+            EnergyFitChart.ProcessLimitsActive = False
+            DataLogging1.ProcessActive = False
+            Number.ProcessActive = False
+            Number.ProcessMinLine.Visible = False
+            Number.ProcessMaxLine.Visible = False
+        End If
+        ' SetLimits runs in both branches, so the chart is redrawn after limits are turned on or
+        ' off.
+        EnergyFitChart.SetLimits()
+    End Sub
+
+    'LOGGING
+
+    Private Sub Log_CTRLS_KeyPress(sender As Object, e As KeyPressEventArgs) Handles LogHoursTXT.KeyPress, LogMinutesTXT.KeyPress
+        If Not (IsNumeric(e.KeyChar)) Then
+            If Char.IsControl(e.KeyChar) Then
+                ' Enter recomputes the sampling rate and is not passed to the text box. Other
+                ' control keys such as Backspace still reach the field.
+                If e.KeyChar = Chr(Keys.Enter) Then
+                    Call CalcSampling()
+                    e.Handled = True
+                End If
+            Else
+                e.Handled = True
+                sender.focus
+            End If
+        End If
+    End Sub
+    Private Sub LogSecondsTXT_KeyPress(sender As Object, e As KeyPressEventArgs) Handles LogSecondsTXT.KeyPress
+        e.Handled = onlyNumbers(e.KeyChar)
+        If (e.Handled = True) Then
+        ElseIf (Asc(e.KeyChar) = 13) Then
+            If Not (String.IsNullOrWhiteSpace(LogSecondsTXT.Text)) Then
+                Dim sampleRate As Double
+                sampleRate = Double.Parse(LogSecondsTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                ' Logging periods below 0.25 s are rejected and the field is cleared.
+                If sampleRate < 0.25 Then
+                    MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    LogSecondsTXT.Clear()
+                Else
+                    Call CalcSampling()
+                End If
+            End If
+        End If
+    End Sub
+    Private Sub CalcSampling()
+        ' All three fields are checked non-blank before the Int16 conversions.
+        If Not (String.IsNullOrWhiteSpace(LogSecondsTXT.Text)) And Not (String.IsNullOrWhiteSpace(LogMinutesTXT.Text)) And Not (String.IsNullOrWhiteSpace(LogHoursTXT.Text)) Then
+            Dim tempSample As Double = Double.Parse(LogSecondsTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            ' A fractional period is split into whole seconds and milliseconds: 1.5 gives 1 s and
+            ' 500 ms.
+            Dim sampleSecs As Int32 = Math.Truncate(tempSample)
+            Dim sampleMs As Int32 = (tempSample - sampleSecs) * 1000
+            Dim sampleMins As Int32 = Convert.ToInt16(LogMinutesTXT.Text)
+            Dim sampleHours As Int32 = Convert.ToInt16(LogHoursTXT.Text)
+            ' Only values over 60 carry, so exactly 60 stays as seconds. The millisecond total is
+            ' still correct. For example, 90 s becomes 1 min 30 s.
+            If sampleSecs > 60 Then
+                sampleMins = sampleMins + Int(sampleSecs / 60)
+                sampleSecs = sampleSecs Mod 60
+                LogMinutesTXT.Text = CStr(sampleMins.ToString("#00"))
+                LogSecondsTXT.Text = CStr(sampleSecs.ToString("#00"))
+            End If
+            If sampleMins > 60 Then
+                sampleHours = sampleHours + Int(sampleMins / 60)
+                sampleMins = sampleMins Mod 60
+                LogHoursTXT.Text = CStr(sampleHours.ToString("#00"))
+                LogMinutesTXT.Text = CStr(sampleMins.ToString("#00"))
+                LogSecondsTXT.Text = CStr(sampleSecs.ToString("#00"))
+            End If
+            ' Over 2 hours, the fields reset to a 10 s default and the previous rate is kept.
+            If sampleHours > 2 Then
+                MessageBox.Show("Sampling rate exceeds maximum allowed of 2 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                LogHoursTXT.Text = "00"
+                LogMinutesTXT.Text = "00"
+                LogSecondsTXT.Text = "10"
+                Exit Sub
+            Else
+                ' The rate is in milliseconds: 0 h, 1 min, 2.5 s gives (60 + 2) * 1000 + 500 =
+                ' 62500.
+                LogSamplingRate = ((((sampleHours * 3600) + (sampleMins * 60) + sampleSecs)) * 1000) + sampleMs
+            End If
+        Else
+            MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+    End Sub
+    Private Sub SaveLogBTN_Click(sender As Object, e As EventArgs) Handles SaveLogBTN.Click
+        ' The button text is the logging state: "SAVE..." when idle and "STOP" while logging.
+        ' StartLogging and StopLogging set it, so the text here must match exactly.
+        If (String.Compare(sender.text, "SAVE...") = 0) Then
+            ' The rate is re-read first, so fields edited without pressing Enter apply, also to the
+            ' check of the timed duration.
+            Call CalcSampling()
+            If (LogTimedCHBX.CheckState = CheckState.Checked) Then
+                Call CalcLogTimedDuration()
+                ' The sampling rate is in ms and the timed duration is in seconds, hence the
+                ' divide by 1000.
+                If LogSamplingRate / 1000 > LogTimedDuration Then
+                    MessageBox.Show("ERROR! Time window for logging is smaller then sampling rate!", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
+                End If
+            Else
+                LogTimedDuration = 0
+            End If
+            Call StartLogging(LogSamplingRate, LogTimedDuration)
+        Else
+            Call StopLogging()
+        End If
+    End Sub
+    Private Sub LogTimedCHBX_CheckedChanged(sender As Object, e As EventArgs) Handles LogTimedCHBX.CheckedChanged
+        If (LogTimedCHBX.CheckState = CheckState.Checked) Then
+            TDLogHoursTXT.Enabled = True
+            TDLogMinutesTXT.Enabled = True
+            TDLogSecondsTXT.Enabled = True
+        Else
+            TDLogHoursTXT.Enabled = False
+            TDLogMinutesTXT.Enabled = False
+            TDLogSecondsTXT.Enabled = False
+        End If
+    End Sub
+
+    Private Sub LogTimed_CTRLS_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TDLogSecondsTXT.KeyPress, TDLogHoursTXT.KeyPress, TDLogMinutesTXT.KeyPress
+        If Not (IsNumeric(e.KeyChar)) Then
+            If Char.IsControl(e.KeyChar) Then
+                If e.KeyChar = Chr(Keys.Enter) Then
+                    Call CalcLogTimedDuration()
+                    e.Handled = True
+                End If
+            Else
+                e.Handled = True
+                sender.focus
+            End If
+        End If
+    End Sub
+
+    Private Sub CalcLogTimedDuration()
+        Dim tmpSec, tmpMin, tmpHur As Int32
+        tmpSec = Convert.ToInt16(TDLogSecondsTXT.Text)
+        tmpMin = Convert.ToInt16(TDLogMinutesTXT.Text)
+        tmpHur = Convert.ToInt16(TDLogHoursTXT.Text)
+        If tmpSec > 60 Then
+            tmpMin = tmpMin + Int(tmpSec / 60)
+            tmpSec = tmpSec Mod 60
+            TDLogMinutesTXT.Text = CStr(tmpMin.ToString("#00"))
+            TDLogSecondsTXT.Text = CStr(tmpSec.ToString("#00"))
+        End If
+        If tmpMin > 60 Then
+            tmpHur = tmpHur + Int(tmpMin / 60)
+            tmpMin = tmpMin Mod 60
+            TDLogHoursTXT.Text = CStr(tmpHur.ToString("#00"))
+            TDLogMinutesTXT.Text = CStr(tmpMin.ToString("#00"))
+            TDLogSecondsTXT.Text = CStr(tmpSec.ToString("#00"))
+        End If
+        ' Over 600 hours, the fields reset to a 10 s default and the previous duration is kept.
+        If tmpHur > 600 Then
+            MessageBox.Show("Sampling rate exceeds maximum allowed of 600 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            TDLogHoursTXT.Text = "00"
+            TDLogMinutesTXT.Text = "00"
+            TDLogSecondsTXT.Text = "10"
+            Exit Sub
+        Else
+            ' The duration is in seconds: 1 h, 2 min, 3 s gives 3723.
+            LogTimedDuration = ((tmpHur * 3600) + (tmpMin * 60) + tmpSec)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' LoggingSampleRate is in milliseconds and TimedLogDuration is in seconds.
+    ''' </summary>
+    Public Sub StartLogging(LoggingSampleRate As Int32, TimedLogDuration As Int32)
+        DataLogging1.SampleRate = LoggingSampleRate
+        Dim tempLambda As String = LambdaLBL.Text
+        Dim StartSave As Boolean = DataLogging1.Save(HeadName, HeadSerial, tempLambda, Me.Bounds)
+        ' Controls are locked and the blinking starts only if the logger accepted the save.
+        ' Otherwise the form stays unchanged.
+        If StartSave Then
+            If (LogTimedCHBX.CheckState = CheckState.Checked) Then
+                DataLogging1.TimedDuration = TimedLogDuration
+                DataLogging1.TimedLogFlag = True
+            Else
+                DataLogging1.TimedLogFlag = False
+            End If
+            LogHoursTXT.Enabled = False
+            LogMinutesTXT.Enabled = False
+            LogSecondsTXT.Enabled = False
+            TDLogHoursTXT.Enabled = False
+            TDLogMinutesTXT.Enabled = False
+            TDLogSecondsTXT.Enabled = False
+            SaveLogBTN.Text = "STOP"
+            SavingLogBlinkingTimer.Enabled = True
+            LogTimedCHBX.Enabled = False
+            LogSavingLBL.Visible = True
+        End If
+    End Sub
+    Public Sub StopLogging()
+        DataLogging1.StopSave(False)
+        LogHoursTXT.Enabled = True
+        LogMinutesTXT.Enabled = True
+        LogSecondsTXT.Enabled = True
+        ' The duration fields are for timed logs only.
+        TDLogHoursTXT.Enabled = LogTimedCHBX.Checked
+        TDLogMinutesTXT.Enabled = LogTimedCHBX.Checked
+        TDLogSecondsTXT.Enabled = LogTimedCHBX.Checked
+        SaveLogBTN.Text = "SAVE..."
+        SavingLogBlinkingTimer.Enabled = False
+        LogTimedCHBX.Enabled = True
+        ' The label is reset to the control colour so the next blinking run starts from the same
+        ' state.
+        LogSavingLBL.BackColor = System.Drawing.SystemColors.Control
+        LogSavingLBL.Visible = False
+    End Sub
+    Private Sub SavingLogBlinkingTimer_Tick(sender As Object, e As EventArgs) Handles SavingLogBlinkingTimer.Tick
+        If (LogSavingLBL.BackColor = System.Drawing.Color.LightSteelBlue) Then
+            LogSavingLBL.BackColor = System.Drawing.SystemColors.Control
+        Else
+            LogSavingLBL.BackColor = System.Drawing.Color.LightSteelBlue
+        End If
+    End Sub
+    Private Sub TimedLogStopped()
+        ' The button reads "STOP" while logging, so this click routes to StopLogging. The trend
+        ' graph is then frozen on the logged data.
+        Call SaveLogBTN.PerformClick()
+        TrendGraph.Freeze_CHBX.CheckState = CheckState.Checked
+    End Sub
+    Private Sub SetGraphForTimedLog(Timedduration As Int32)
+        Call TrendGraph.SetGraphForTimedLog(Timedduration)
+    End Sub
+    Private Sub LoadLoggedDataBTN_Click(sender As Object, e As EventArgs) Handles LoadLoggedDataBTN.Click
+        If (OpenLoggedDataDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
+            ' If the file name is empty, no viewer form opens.
+            If (OpenLoggedDataDialog.FileName <> "") Then
+                LoggedDataForm = New LoadDataLogForm
+                LoggedDataForm.LoggedDataFileName = OpenLoggedDataDialog.FileName
+                LoggedDataForm.Show()
+            Else
+                Exit Sub
+            End If
+        End If
+    End Sub
+
+    Private Sub OffSetCHKBX_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles OffSetCHKBX.CheckedChanged
+        Offset(OffSetCHKBX.Checked, False)
+    End Sub
+
+#Region " Measurement mode "
+
+    ''' <summary>
+    ''' The three boxes act as radio buttons: power (1), energy (2) and FIT (3), worked out from the
+    ''' same stream by the reader. Energy and FIT show their LED and one value per pulse or
+    ''' measurement; the needle is for power only.
+    ''' </summary>
+    Private Sub MeasureModeCHBX_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PowerCHBX.Click, EnergyCHBX.Click, FitCHBX.Click
+        PowerCHBX.Checked = False
+        EnergyCHBX.Checked = False
+        FitCHBX.Checked = False
+        sender.Checked = True
+        MeasureMode = Array.IndexOf({PowerCHBX, EnergyCHBX, FitCHBX}, sender) + 1
+        FitAcquisitionTimer.Enabled = MeasureMode = 3
+        MeasureUnit = If(MeasureMode = 2, "J", "W") & If(BeamCircularCHBX.Checked Or BeamRectCHBX.Checked, "/cm2", "")
+        EnergyFitChart.Y_Title = If(MeasureMode = 2, "Energy", "Power")
+        Number.EnergyLed1.Visible = MeasureMode <> 1
+        Graphnumber.EnergyLed1.Visible = MeasureMode <> 1
+        NeedleCHKBX.Enabled = MeasureMode = 1
+        If MeasureMode <> 1 And DisplayMode = 3 Then NumberCHKBX.Checked = True : NeedleCHKBX.Checked = False : DisplayMode = 1
+        If MeasureMode <> 1 Then
+            Number.NumericValue = 0
+            Graphnumber.NumericValue = 0
+        End If
+        SetCTRLSMaxRanges()
+        SetDisplayVisible()
+        ChangeStatDuration(StatDuration)
+    End Sub
+
+    ''' <summary>
+    ''' The reader raises the LED events on its own thread, up to 64 times a second: the LEDs change
+    ''' on the window's thread. 1 green (ready), 2 red (pulse, FIT result), 3 yellow (FIT
+    ''' triggered); off is grey. The energy LED going off after red ends a pulse: its energy is shown.
+    ''' </summary>
+    Private Sub SetLedColorEnergy(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
+        Dim Value As Double = PcPlugV2Samples1.Sample
+        BeginInvoke(Sub()
+                        If Ledcolor = 2 And Not LedState Then ShowEnergyFitValue(Value)
+                        SetLed(Ledcolor, LedState)
+                    End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Red comes on every sample while a FIT result is held: FitAcquisitionTimer shows it once.
+    ''' </summary>
+    Private Sub SetLedColorFIT(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
+        BeginInvoke(Sub()
+                        If Ledcolor = 2 And Number.EnergyLed1.BackColor <> Color.Red Then FitMeasureDoneFlag = True
+                        SetLed(Ledcolor, LedState)
+                    End Sub)
+    End Sub
+
+    Private Sub FitAcquisitionTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles FitAcquisitionTimer.Tick
+        If FitMeasureDoneFlag Then
+            FitMeasureDoneFlag = False
+            ShowEnergyFitValue(PcPlugV2Samples1.Sample)
+        End If
+    End Sub
+
+    Private Sub SetLed(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
+        Dim LedColors() As Color = {Color.Gray, Color.LimeGreen, Color.Red, Color.Yellow}
+        Number.EnergyLed1.BackColor = If(LedState, LedColors(Ledcolor), Color.Gray)
+        Graphnumber.EnergyLed1.BackColor = Number.EnergyLed1.BackColor
+    End Sub
+
+    ''' <summary>
+    ''' One energy (J) or FIT (W) value: shown, added to the energy chart and given to the logger.
+    ''' </summary>
+    Private Sub ShowEnergyFitValue(ByVal Value As Double)
+        LastEnergyFITValue1.samplevalue = Value * MultiplyFactor / _area
+        LastEnergyFITValue1.gain = Gain
+        Number.NumericValue = LastEnergyFITValue1.samplevalue
+        Graphnumber.NumericValue = LastEnergyFITValue1.samplevalue
+        EnergyFitChart.Sample = LastEnergyFITValue1.samplevalue
+        DataLogging1.Sample = Value
+    End Sub
+
+#End Region
+
+#Region " Average, EEPROM, screen shot, calibration due "
+
+    ''' <summary>
+    ''' Enter sets the average time, 0.2 s to 99 s, or 0 for none: the display then shows the mean of
+    ''' the acquisition ticks in that time.
+    ''' </summary>
+    Private Sub AverageTXT_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles AverageTXT.KeyPress
+        e.Handled = onlyNumbers2(e.KeyChar)
+        If Asc(e.KeyChar) = 13 And Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
+            Try
+                AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                AverageList.Clear()
+                If AverageVal = 0 Then
+                    AverageLBL.Visible = False
+                    ToolStripSeparator2.Visible = False
+                    AverageLBL.Text = "Average: -- s"
+                    TrendGraph.Average = False
+                ElseIf AverageVal >= 0.2 And AverageVal <= 99 Then
+                    AverageLBL.Visible = True
+                    ToolStripSeparator2.Visible = True
+                    AverageLBL.BackColor = Color.FromArgb(247, 156, 66)
+                    AverageLBL.Text = "Average: " & AverageVal & " s"
+                    AverageListCount = Math.Ceiling(AverageVal * 1000 / TimerAcquisition.Interval)
+                    TrendGraph.Average = True
+                Else
+                    AverageTXT.Text = "0"
+                    AverageVal = 0
+                    MessageBox.Show("Average time must be between 0.2s and 99s", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
+            Catch ex As Exception
+                MessageBox.Show("Not a number")
+                AverageTXT.Text = "0"
+                AverageVal = 0
+            End Try
+        End If
+    End Sub
+
+    Private Sub EEPROMBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EEPROMBTN.Click
+        ' The EEPROM view opens only when the password dialog returns OK.
+        If EEPROM_PW.ShowDialog() = DialogResult.OK Then EEPROMForm.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' The window as it is on screen, saved as a picture where the user says.
+    ''' </summary>
+    Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ScreenShotBTN.Click
+        Dim bnd As Rectangle = Me.Bounds
+        Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
+        Graphics.FromImage(ScreenShotbmp).CopyFromScreen(bnd.Location, Point.Empty, bnd.Size)
+        Dim fdlg As New SaveFileDialog() With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True, .InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments}
+        If fdlg.ShowDialog() = DialogResult.OK AndAlso fdlg.FileName <> "" Then ScreenShotbmp.Save(fdlg.FileName)
+    End Sub
+
+    Private Sub CalDueCHBX_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CalDueCHBX.CheckedChanged
+        CalDueExpiredLBL.Visible = caldudateexpired And Not CalDueCHBX.Checked
+    End Sub
+
+#End Region
+
+End Class
