@@ -16,7 +16,7 @@ Friend Module V2User
 
     ' What a mouse click runs (check-box buttons have no PerformClick).
     Public Sub ClickOn(c As Control)
-        OnForm(c, Sub()
+        OnForm(c.FindForm(), Sub()
                       Reach(c)
                       GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
                   End Sub)
@@ -24,7 +24,7 @@ Friend Module V2User
 
     ' Types text into a box, then presses the key (Enter by default).
     Public Sub TypeIn(box As TextBox, text As String, Optional key As Char = ChrW(13))
-        OnForm(box, Sub()
+        OnForm(box.FindForm(), Sub()
                         Reach(box)
                         box.Text = text
                         GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyPressEventArgs(key)})
@@ -33,7 +33,7 @@ Friend Module V2User
 
     ' Presses a button whose click opens a modal window: the click returns at once.
     Public Sub PressOpening(b As Button)
-        b.BeginInvoke(Sub()
+        b.FindForm().BeginInvoke(Sub()
                           Reach(b)
                           b.PerformClick()
                       End Sub)
@@ -59,13 +59,13 @@ Friend Module V2User
     ' The big number as shown.
     Public Function Shown(w As PcPlugV2Form) As String
         Dim n = Big(w)
-        Return OnForm(n, Function() n.NumericValueLBL.Text)
+        Return OnForm(w, Function() n.NumericValueLBL.Text)
     End Function
 
     ' Waits until the big number shows value (within tolerance).
     Public Sub Expect(w As PcPlugV2Form, value As Double, Optional tolerance As Double = 0.003)
         Dim v As Double
-        Assert.True(Until(Function() Double.TryParse(Shown(w), NumberStyles.Float, CultureInfo.InvariantCulture, v) AndAlso Math.Abs(v - value) <= tolerance, 30), "shows " & Shown(w) & ", not " & value & " TIMER " & String.Join(",", {"Busy", "enabled", "expires", "thread"}.Select(Function(n) n & "=" & Convert.ToString(GetType(System.Windows.Forms.Timer).GetField(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(w.TimerAcquisition)))) & " now=" & Date.UtcNow.ToString("HH:mm:ss.fff") & " DIAG " & String.Join(" / ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & ":" & f.Text & ":" & f.Visible)))
+        Assert.True(Until(Function() Double.TryParse(Shown(w), NumberStyles.Float, CultureInfo.InvariantCulture, v) AndAlso Math.Abs(v - value) <= tolerance, 30), "shows " & Shown(w) & ", not " & value)
     End Sub
 
     ' The StartForm panel (1-4) showing the meter with this serial, 0 when none does.
@@ -150,21 +150,21 @@ Public Class PcPlugV2FormJobTests
         ClickOn(W.TrendCHKBX)
         Dim trend = OnForm(W, Function() W.SplitContainer1.Panel2.Controls.OfType(Of Graph)().Single())
         Dim small = OnForm(W, Function() W.TableLayoutPanel1.Controls.OfType(Of NumberForGraph)().Single())
-        Dim points = Function() OnForm(trend, Function() trend.Chart1.Series(0).Points.Count)
+        Dim points = Function() OnForm(W, Function() trend.Chart1.Series(0).Points.Count)
         Dim before = points()
         Assert.True(Until(Function() points() > before + 3))
         Assert.True(OnForm(W, Function() trend.Visible And small.Visible And Not Big(W).Visible))
-        Assert.Equal("0.800", OnForm(small, Function() small.NumValueLBL.Text))
+        Assert.Equal("0.800", OnForm(W, Function() small.NumValueLBL.Text))
 
         ClickOn(W.NeedleCHKBX)
         Dim needle = OnForm(W, Function() W.SplitContainer1.Panel2.Controls.OfType(Of NeedleGraph)().Single())
         Assert.True(OnForm(W, Function() needle.Visible And Not trend.Visible And W.NeedleCHKBX.Checked And Not W.TrendCHKBX.Checked))
-        Assert.True(Until(Function() OnForm(needle, Function() needle.NumberLBL.Text) = "0.800"))
-        OnForm(needle, Sub() needle.StartBTN.PerformClick())
-        Assert.True(OnForm(needle, Function() needle.TuninginprogressLBL.Visible And needle.StartBTN.Text = "STOP TUNING"))
-        OnForm(needle, Sub() needle.ResetBTN.PerformClick())
-        OnForm(needle, Sub() needle.StartBTN.PerformClick())
-        Assert.True(OnForm(needle, Function() Not needle.TuninginprogressLBL.Visible And needle.StartBTN.Text = "START TUNING"))
+        Assert.True(Until(Function() OnForm(W, Function() needle.NumberLBL.Text) = "0.800"))
+        OnForm(W, Sub() needle.StartBTN.PerformClick())
+        Assert.True(OnForm(W, Function() needle.TuninginprogressLBL.Visible And needle.StartBTN.Text = "STOP TUNING"))
+        OnForm(W, Sub() needle.ResetBTN.PerformClick())
+        OnForm(W, Sub() needle.StartBTN.PerformClick())
+        Assert.True(OnForm(W, Function() Not needle.TuninginprogressLBL.Visible And needle.StartBTN.Text = "START TUNING"))
 
         ClickOn(W.NumberCHKBX)
         Assert.True(OnForm(W, Function() Big(W).Visible And Not needle.Visible))
@@ -173,7 +173,7 @@ Public Class PcPlugV2FormJobTests
     <Fact>
     Public Sub TheTemperatureAndAnOverHeatedHeadAreShown()
         Dim stat = OnForm(W, Function() W.TableLayoutPanel1.Controls.OfType(Of StatisticsCTRL)().Single())
-        Assert.True(Until(Function() OnForm(stat, Function() stat.TemperatureLBL.Text) = "T 25.3 °C"))
+        Assert.True(Until(Function() OnForm(W, Function() stat.TemperatureLBL.Text) = "T 25.3 °C"))
         Try
             S.Meter.Temperature = 70
             Assert.True(Until(Function() OnForm(W, Function() W.PanelCOOL.Visible And W.COOL_LBL.Visible) And Shown(W) = "-----"))
@@ -190,17 +190,17 @@ Public Class PcPlugV2FormJobTests
         Dim stat = OnForm(W, Function() W.TableLayoutPanel1.Controls.OfType(Of StatisticsCTRL)().Single())
         Try
             S.Meter.Power = 15
-            Assert.True(Until(Function() Shown(W) = "-----" And OnForm(stat, Function() stat.OverflowLBL.Visible)))
+            Assert.True(Until(Function() Shown(W) = "-----" And OnForm(W, Function() stat.OverflowLBL.Visible)))
             ClickOn(W.Range1)
             Assert.True(OnForm(W, Function() W.Range1.Checked And Not W.Range10.Checked))
             Expect(W, 15, 0.02)
-            Assert.Equal("Gain x1", OnForm(stat, Function() stat.GainLBL.Text))
+            Assert.Equal("Gain x1", OnForm(W, Function() stat.GainLBL.Text))
         Finally
             ClickOn(W.Range10)
         End Try
         S.Meter.Power = 0.5
         Expect(W, 0.5)
-        Assert.Equal("Gain x10", OnForm(stat, Function() stat.GainLBL.Text))
+        Assert.Equal("Gain x10", OnForm(W, Function() stat.GainLBL.Text))
     End Sub
 
     <Fact>
