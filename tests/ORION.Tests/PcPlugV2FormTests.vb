@@ -226,6 +226,25 @@ Public Class PcPlugV2FormJobTests
     End Sub
 
     <Fact>
+    Public Sub FitModeShowsTheMeanPowerOnceTheWaitAndMeasureTimesPass()
+        Dim led = Function() OnForm(W, Function() Big(W).EnergyLed1.BackColor)
+        S.Meter.Power = 0
+        Try
+            ClickOn(W.FitCHBX)
+            Assert.True(OnForm(W, Function() W.FitCHBX.Checked And Not W.PowerCHBX.Checked And Big(W).MeasureLBL.Text = "W"))
+            Assert.True(Until(Function() led() = Color.LimeGreen))
+            S.Meter.Power = 0.8 ' above the 0.05 W threshold: 1 s wait, 2 s measure
+            Assert.True(Until(Function() led() = Color.Yellow))
+            Assert.True(Until(Function() led() = Color.Red))
+            Expect(W, 0.8, 0.01)
+        Finally
+            ClickOn(W.PowerCHBX)
+            S.Meter.Power = 0.5
+        End Try
+        Expect(W, 0.5)
+    End Sub
+
+    <Fact>
     Public Sub ResponseTimeNaturalAndAccelerated()
         ClickOn(W.AccNaturalCHBX)
         Assert.Equal("Response Time: NATURAL", OnForm(W, Function() W.AccStatusLBL.Text))
