@@ -197,7 +197,7 @@ Public Class Meter
     Private Function Status(x100 As Double) As Integer
         Dim zeroDone As Boolean = Date.Now >= _zeroUntil
         If Not F38 Then Return If(zeroDone, 1, 0) Or If(Date.Now < _measureUntil, 2, 0) Or If(HeadIn, 4, 0) Or If(Temperature > 60, 8, 0) Or If(CoverOpen AndAlso Description = "Calorimetro", 32, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
-        Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0)
+        Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0) Or If(Temperature > 60, 8, 0)
         For g = 0 To 2
             If Math.Abs(x100 / 10 ^ (2 - g)) > 65535 Then st = st Or (4096 << g)
         Next
