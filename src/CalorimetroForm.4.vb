@@ -302,6 +302,55 @@ Partial Public Class CalorimetroForm
 
     End Sub
 
+    Private Sub MoreDecimalsBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MoreDecimalsBTN.Click
+
+        Dim NumberText As String = String.Empty
+        Dim Intpart As String
+        Dim IntSize As Integer
+
+        ' A leading minus is stripped so it is not counted as an integer digit.
+        If Number.NumericValueLBL.Text(0) = "-" Then
+            NumberText = Number.NumericValueLBL.Text.Substring(1)
+        Else : NumberText = Number.NumericValueLBL.Text
+        End If
+
+        Dim ind As Integer = NumberText.IndexOfAny(New [Char]() {"."c, ","c})
+        If ind <> -1 Then
+            Intpart = NumberText.Remove(ind)
+        Else : Intpart = NumberText
+        End If
+
+        ' IntSize is the number of decimals allowed so that integer and decimal digits total five:
+        ' "12.34" allows 3. Five or more integer digits leave it at 0, so no decimal is added.
+        Select Case Intpart.Length
+            Case 1
+                IntSize = 4
+            Case 2
+                IntSize = 3
+            Case 3
+                IntSize = 2
+            Case 4
+                IntSize = 1
+        End Select
+
+        ' With no separator shown, the format restarts at one decimal.
+        If ind <> -1 Then
+            If Decimals.Substring(3).Length < IntSize Then
+                Decimals = Decimals & "0"
+            End If
+        Else : Decimals = "#0.0"
+        End If
+
+    End Sub
+
+    Private Sub LessDecimalBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LessDecimalBTN.Click
+        ' Each click removes one trailing format character. A displayed value without a separator
+        ' is left alone.
+        If Number.NumericValueLBL.Text.IndexOfAny(New [Char]() {"."c, ","c}) <> -1 Then
+            Decimals = Decimals.Remove(Decimals.Length - 1)
+        End If
+    End Sub
+
     Private Sub CheckDecimals()
         Dim Number As String = String.Empty
 
@@ -548,6 +597,7 @@ Partial Public Class CalorimetroForm
 
             Number.NumericSlideVal = 9999999
 
+            StatisticsCTRL1.OverflowLBL.Text = "OVERFLOW!!"
             StatisticsCTRL1.OverflowLBL.Visible = True
 
             StatisticsCTRL1.OverflowLBL.BringToFront()
@@ -569,13 +619,16 @@ Partial Public Class CalorimetroForm
 
             Number.NumericSlideVal = 9999999
 
+            ' Shown before its text changes: Mono's text layout crashes wrapping this text in the
+            ' hidden label's small size.
+            StatisticsCTRL1.OverflowLBL.Visible = True
             StatisticsCTRL1.OverflowLBL.Text = "COOL HEAD!!"
             StatisticsCTRL1.OverflowLBL.ForeColor = Color.Red
-            StatisticsCTRL1.OverflowLBL.Visible = True
             StatisticsCTRL1.OverflowLBL.BringToFront()
 
             PanelCOOL.Visible = True
             COOL_LBL.Visible = True
+            FluxLOW_LBL.Visible = False
             PanelCOOL.BringToFront()
 
             DataLogging1.CoolAlarm = True
@@ -607,6 +660,7 @@ Partial Public Class CalorimetroForm
 
             PanelCOOL.Visible = True
             FluxLOW_LBL.Visible = True
+            COOL_LBL.Visible = False
             PanelCOOL.BringToFront()
             Application.DoEvents()
             Exit Sub
@@ -927,6 +981,17 @@ Partial Public Class CalorimetroForm
 
     End Sub
 
+    Private Sub BeamAreaTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamAreaTXT.TextChanged
+        ' Readings and display maxima are divided by _area: the power density while an area is
+        ' given, the power (area 1) without one.
+        If Not String.IsNullOrEmpty(BeamAreaTXT.Text) Then
+            _area = Double.Parse(BeamAreaTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+        Else
+            _area = 1
+        End If
+        SetCTRLSMaxRanges()
+    End Sub
+
     Private Sub MulFactorTXT_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MulFactorTXT.KeyPress
 
         e.Handled = onlyNumbers2(e.KeyChar)
@@ -971,8 +1036,6 @@ Partial Public Class CalorimetroForm
             MulFactorLBL.Text = "Scale Factor = 1"
         End If
 
-        DataLogging1.MultiplyFactor = MultiplyFactor
-
         ' The display maxima include MultiplyFactor, so they are recomputed.
         SetCTRLSMaxRanges()
 
@@ -995,9 +1058,7 @@ Partial Public Class CalorimetroForm
                 SetProcessLimits(ProcessMax, ProcessMin, False)
             End If
         Else
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False)
         End If
 
     End Sub

@@ -252,9 +252,9 @@ Partial Public Class CalorimetroForm
         ' On rejection LogTimedDuration keeps its previous value.
         If LogTimedHours > 600 Then
             MessageBox.Show("Sampling rate exceeds maximum allowed of 600 hrs total", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            LogHoursTXT.Text = "00"
-            LogMinutesTXT.Text = "00"
-            LogSecondsTXT.Text = "10"
+            TDLogHoursTXT.Text = "00"
+            TDLogMinutesTXT.Text = "00"
+            TDLogSecondsTXT.Text = "10"
         Else
             ' LogTimedDuration is in seconds. For example, 1 h 30 min 15 s gives 3600 + 1800 + 15
             ' = 5415.
@@ -364,6 +364,48 @@ Partial Public Class CalorimetroForm
             End If
         End If
 
+    End Sub
+
+
+    Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ScreenShotBTN.Click
+        ' CopyFromScreen captures whatever is on screen within the window's bounds.
+        Dim bnd As Rectangle = Me.Bounds
+        Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
+        Graphics.FromImage(ScreenShotbmp).CopyFromScreen(bnd.Location, New Point(0, 0), bnd.Size)
+        SaveScreenShotDialog = New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True}
+        If SaveScreenShotDialog.ShowDialog() = DialogResult.OK AndAlso SaveScreenShotDialog.FileName <> "" Then
+            ScreenShotbmp.Save(SaveScreenShotDialog.FileName)
+        End If
+    End Sub
+
+    Private Sub AverageTXT_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles AverageTXT.KeyPress
+        e.Handled = onlyNumbers2(e.KeyChar)
+        ' The value is applied only when Enter is pressed, not on every keystroke.
+        If Asc(e.KeyChar) = 13 AndAlso Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
+            Try
+                AverageVal = Double.Parse(AverageTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+                AverageList.Clear()
+                If AverageVal = 0 Then
+                    AverageLBL.Visible = False
+                    ToolStripSeparator5.Visible = False
+                    AverageLBL.Text = "Average: -- s"
+                ElseIf AverageVal >= 0.2 And AverageVal <= 99 Then
+                    AverageLBL.Visible = True
+                    ToolStripSeparator5.Visible = True
+                    AverageLBL.BackColor = Color.FromArgb(247, 156, 66)
+                    AverageLBL.Text = "Average: " & AverageVal & " s"
+                    ' One display tick per TimerAcquisition interval: 1 s at 200 ms gives 5 ticks.
+                    AverageListCount = Math.Ceiling(AverageVal * 1000 / TimerAcquisition.Interval)
+                    TrendGraph.Average = True
+                Else
+                    AverageVal = 0
+                    MessageBox.Show("Average time must be between 0.2s and 99s", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
+            Catch ex As Exception
+                AverageVal = 0
+                MessageBox.Show("Not a number")
+            End Try
+        End If
     End Sub
 
 
@@ -696,6 +738,7 @@ Partial Public Class CalorimetroForm
         LambdaNamesArray = CalorimetroEEPROM1.Lambda_Names
         SetLambdaSlideMenu()
         EEPROMForm.EEPROM = CalorimetroEEPROM1
+        EEPROMBTN.Enabled = True
     End Sub
 
     '

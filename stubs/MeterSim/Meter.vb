@@ -20,6 +20,8 @@ Public Class Meter
     ''' <summary>Calorimetro: cooling water flow, l/s (sent after the *STATUS: digits), and its cover (status bit 5).</summary>
     Public Property Flow As Double = 0.5
     Public Property CoverOpen As Boolean = True
+    ''' <summary>F96: the head's cooling alarm (status bit 3).</summary>
+    Public Property Cool As Boolean
     Private _power, _energy As Double
     Private _pulseFrames, _stream As Integer
     Private _zeroUntil As Date
@@ -195,7 +197,7 @@ Public Class Meter
 
     Private Function Status(x100 As Double) As Integer
         Dim zeroDone As Boolean = Date.Now >= _zeroUntil
-        If Not F38 Then Return If(zeroDone, 1, 0) Or If(HeadIn, 4, 0) Or If(CoverOpen AndAlso Description = "Calorimetro", 32, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
+        If Not F38 Then Return If(zeroDone, 1, 0) Or If(HeadIn, 4, 0) Or If(Cool, 8, 0) Or If(CoverOpen AndAlso Description = "Calorimetro", 32, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
         Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0)
         For g = 0 To 2
             If Math.Abs(x100 / 10 ^ (2 - g)) > 65535 Then st = st Or (4096 << g)

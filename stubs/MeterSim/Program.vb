@@ -1,6 +1,6 @@
 ' Stand-in for one meter, run by hand: MeterSim description serial headName headSerial firmware [hardware]
 ' Lines on standard input: "<W>" or "<W>W" power, "<J>J" one pulse, "head out", "head in", "temp <°C>",
-' "flow <l/s>", "cover open", "cover closed", "quit". Ctrl+C, SIGTERM or "quit" unplugs it; the end of the input does not.
+' "flow <l/s>", "cover open", "cover closed", "cool on", "cool off", "quit". Ctrl+C, SIGTERM or "quit" unplugs it; the end of the input does not.
 
 Module Program
     Sub Main(args As String())
@@ -19,6 +19,8 @@ Module Program
                                             m.Flow = Double.Parse(w.Substring(5), CultureInfo.InvariantCulture)
                                         ElseIf w = "cover open" OrElse w = "cover closed" Then
                                             m.CoverOpen = w = "cover open"
+                                        ElseIf w = "cool on" OrElse w = "cool off" Then
+                                            m.Cool = w = "cool on"
                                         ElseIf w.EndsWith("j") Then
                                             m.Pulse(Double.Parse(w.TrimEnd("j"c), CultureInfo.InvariantCulture))
                                         ElseIf Double.TryParse(w.TrimEnd("w"c), NumberStyles.Float, CultureInfo.InvariantCulture, d) Then
