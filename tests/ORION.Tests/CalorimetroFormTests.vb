@@ -17,7 +17,7 @@ Public Class CalorimetroWindow
         Assert.True(Until(Function() OnForm(Form, Function() Form.MainTabCTRL.Enabled)), "tabs never enabled")
         ' What the tests take for granted, whatever an earlier run saved: scale factor 1, the number.
         OnForm(Form, Sub() Form.MainTabCTRL.SelectedTab = Form.AdvancedTab)
-        Keys(Form.MulFactorTXT, "1" & vbCr)
+        TypeKeys(Form.MulFactorTXT, "1" & vbCr)
         ClickOn(Form.NumberCHKBX)
     End Sub
 
@@ -47,7 +47,7 @@ Public Module CalorimetroUser
     End Sub
 
     ' Clears the box, then types each key: it goes through KeyPress and, unless handled, into the text.
-    Public Sub Keys(box As TextBox, typed As String)
+    Public Sub TypeKeys(box As TextBox, typed As String)
         OnForm(box, Sub()
                         box.Clear()
                         For Each c In typed
@@ -146,9 +146,9 @@ Public Class CalorimetroFormTests
         W.Meter.Temperature = 25.3
         Dim alarm = Function() Shown(Function() String.Join("|", Number.NumericValueLBL.Text, If(stats.OverflowLBL.Visible, stats.OverflowLBL.Text, ""), F.PanelCOOL.Visible, F.COOL_LBL.Visible, F.FluxLOW_LBL.Visible, F.MainTabCTRL.Enabled, Part(Of OpenCoverSLide)("OpenCoverForm").Visible))
         Try
-            W.Meter.Cool = True
+            W.Meter.Temperature = 65
             Assert.True(Until(Function() alarm() = "-----|COOL HEAD!!|True|True|False|True|False"), alarm())
-            W.Meter.Cool = False
+            W.Meter.Temperature = 25.3
             Assert.True(Until(Function() alarm().StartsWith("2.5")), alarm())
             W.Meter.Power = 13000
             Assert.True(Until(Function() alarm() = "-----|OVERFLOW!!|False|False|False|True|False"), alarm())
@@ -164,7 +164,7 @@ Public Class CalorimetroFormTests
             W.Meter.HeadIn = False ' no head path while measuring: the reading drops to zero
             Assert.True(Until(Function() Reading() = 0 AndAlso Not F.IsDisposed))
         Finally
-            W.Meter.Cool = False : W.Meter.CoverOpen = True : W.Meter.Flow = 0.5 : W.Meter.HeadIn = True : W.Meter.Power = 2500
+            W.Meter.Temperature = 25.3 : W.Meter.CoverOpen = True : W.Meter.Flow = 0.5 : W.Meter.HeadIn = True : W.Meter.Power = 2500
         End Try
     End Sub
 
@@ -230,15 +230,15 @@ Public Class CalorimetroFormTests
     Public Sub ProcessLimitsOnTheNumberAndTheGraph()
         OpenTab(F.MeasureTab)
         Dim trend = Part(Of Graph)("TrendGraph")
-        Keys(F.LimitsMINTXT, "2" & vbCr)
-        Keys(F.LimitsMaxTXT, "3x" & vbCr)
+        TypeKeys(F.LimitsMINTXT, "2" & vbCr)
+        TypeKeys(F.LimitsMaxTXT, "3x" & vbCr)
         Assert.Equal("3", Shown(Function() F.LimitsMaxTXT.Text))
         ClickOn(F.SetLimitsCHBX)
         Try
             Assert.Equal("True|True|3|2|3", Shown(Function() String.Join("|", Number.ProcessMaxLine.Visible, Number.ProcessMinLine.Visible, Number.ProcessMax, Number.ProcessMin, trend.ProcessLimitMax)))
-            Keys(F.LimitsMaxTXT, "2.4" & vbCr)
+            TypeKeys(F.LimitsMaxTXT, "2.4" & vbCr)
             Assert.True(Until(Function() Shown(Function() Number.NumericValueLBL.ForeColor = Drawing.Color.Red) = "True"))
-            Keys(F.LimitsMINTXT, "5" & vbCr) ' max not above min: ignored
+            TypeKeys(F.LimitsMINTXT, "5" & vbCr) ' max not above min: ignored
             Assert.Equal("2.4|2", Shown(Function() Number.ProcessMax & "|" & Number.ProcessMin))
         Finally
             ClickOn(F.SetLimitsCHBX)
@@ -250,9 +250,9 @@ Public Class CalorimetroFormTests
     Public Sub StatisticsForADurationSavedToAFile()
         OpenTab(F.StatLogTab)
         Dim stats = Part(Of StatisticsCTRL)("StatisticsCTRL1")
-        Keys(F.StatHoursTXT, "00")
-        Keys(F.StatMinTXT, "0a0")
-        Keys(F.StatSecTXT, "2" & vbCr)
+        TypeKeys(F.StatHoursTXT, "00")
+        TypeKeys(F.StatMinTXT, "0a0")
+        TypeKeys(F.StatSecTXT, "2" & vbCr)
         Assert.Equal("00|2", Shown(Function() F.StatMinTXT.Text & "|" & stats.StatisticDuration))
         OnForm(F, Sub() F.StatModeCMB.SelectedItem = "Repeated")
         Press(F.ResetStatBTN)
@@ -275,9 +275,9 @@ Public Class CalorimetroFormTests
     <Fact>
     Public Sub DataLoggingTimedAndUntimedToFilesTheViewerOpens()
         OpenTab(F.StatLogTab)
-        Keys(F.LogHoursTXT, "00")
-        Keys(F.LogMinutesTXT, "00")
-        Keys(F.LogSecondsTXT, "0.5" & vbCr)
+        TypeKeys(F.LogHoursTXT, "00")
+        TypeKeys(F.LogMinutesTXT, "00")
+        TypeKeys(F.LogSecondsTXT, "0.5" & vbCr)
         If Shown(Function() F.LogTimedCHBX.Checked) Then ClickOn(F.LogTimedCHBX)
         Dim file = Path.GetTempFileName()
         Dim dialog = Answer("Save", "Save", file)
@@ -296,9 +296,9 @@ Public Class CalorimetroFormTests
         Assert.Equal("25.3" & vbTab & "0.5" & vbTab & "1", String.Join(vbTab, text(4).Split(vbTab).Skip(3)))
 
         ClickOn(F.LogTimedCHBX)
-        Keys(F.TDLogHoursTXT, "00")
-        Keys(F.TDLogMinutesTXT, "00")
-        Keys(F.TDLogSecondsTXT, "2" & vbCr)
+        TypeKeys(F.TDLogHoursTXT, "00")
+        TypeKeys(F.TDLogMinutesTXT, "00")
+        TypeKeys(F.TDLogSecondsTXT, "2" & vbCr)
         Dim timed = Path.GetTempFileName()
         dialog = Answer("Save", "Save", timed)
         Press(F.SaveLogBTN)
@@ -326,26 +326,26 @@ Public Class CalorimetroFormTests
         OpenTab(F.StatLogTab)
         Dim refused = Function(box As TextBox, typed As String) As String
                           Dim message = Answer("ERROR", "OK")
-                          Keys(box, typed)
+                          TypeKeys(box, typed)
                           Return message.Result
                       End Function
-        Keys(F.LogHoursTXT, "00")
-        Keys(F.LogMinutesTXT, "")
+        TypeKeys(F.LogHoursTXT, "00")
+        TypeKeys(F.LogMinutesTXT, "")
         Assert.Contains("complete all sampling rate fields", refused(F.LogSecondsTXT, "5" & vbCr))
-        Keys(F.LogMinutesTXT, "00")
+        TypeKeys(F.LogMinutesTXT, "00")
         Assert.Contains("Minimum logging time is 0.25 s", refused(F.LogSecondsTXT, "0.1" & vbCr))
-        Keys(F.LogHoursTXT, "3")
+        TypeKeys(F.LogHoursTXT, "3")
         Assert.Contains("maximum allowed of 2 hrs", refused(F.LogSecondsTXT, "5" & vbCr))
         Assert.Equal("00|00|10", Shown(Function() F.LogHoursTXT.Text & "|" & F.LogMinutesTXT.Text & "|" & F.LogSecondsTXT.Text))
-        Keys(F.LogSecondsTXT, "5" & vbCr)
+        TypeKeys(F.LogSecondsTXT, "5" & vbCr)
 
         ClickOn(F.LogTimedCHBX)
         Try
-            Keys(F.TDLogMinutesTXT, "00")
-            Keys(F.TDLogSecondsTXT, "00")
+            TypeKeys(F.TDLogMinutesTXT, "00")
+            TypeKeys(F.TDLogSecondsTXT, "00")
             Assert.Contains("600 hrs", refused(F.TDLogHoursTXT, "601" & vbCr))
             Assert.Equal("00|00|10|5", Shown(Function() F.TDLogHoursTXT.Text & "|" & F.TDLogMinutesTXT.Text & "|" & F.TDLogSecondsTXT.Text & "|" & F.LogSecondsTXT.Text))
-            Keys(F.TDLogSecondsTXT, "2" & vbCr)
+            TypeKeys(F.TDLogSecondsTXT, "2" & vbCr)
             Dim message = Answer("ERROR!", "OK")
             Press(F.SaveLogBTN)
             Assert.Contains("smaller then sampling rate", message.Result)
@@ -358,18 +358,18 @@ Public Class CalorimetroFormTests
     <Fact>
     Public Sub ScaleFactorDecimalsAndAverage()
         OpenTab(F.AdvancedTab)
-        Keys(F.MulFactorTXT, "2" & vbCr)
+        TypeKeys(F.MulFactorTXT, "2" & vbCr)
         Try
             Assert.True(Until(Function() Near(5.0, Reading(), 0.01)), "x2 " & Reading())
             Assert.Equal("Scale Factor = 2", Shown(Function() F.MulFactorLBL.Text))
             Dim message = Answer("ERROR", "OK")
-            Keys(F.MulFactorTXT, "0" & vbCr)
+            TypeKeys(F.MulFactorTXT, "0" & vbCr)
             Assert.Contains("greater than 0", message.Result)
             message = Answer("ERROR", "OK")
-            Keys(F.MulFactorTXT, "x." & vbCr)
+            TypeKeys(F.MulFactorTXT, "x." & vbCr)
             Assert.Contains("Not a valid number", message.Result)
         Finally
-            Keys(F.MulFactorTXT, "1" & vbCr)
+            TypeKeys(F.MulFactorTXT, "1" & vbCr)
         End Try
         Assert.True(Until(Function() Near(2.5, Reading(), 0.01)), "x1 " & Reading())
         Assert.Equal("Scale Factor = 1", Shown(Function() F.MulFactorLBL.Text))
@@ -383,13 +383,13 @@ Public Class CalorimetroFormTests
         Assert.Equal("#0.000", Shown(Function() F.Decimals))
 
         Dim refusal = Answer("ERROR!", "OK")
-        Keys(F.AverageTXT, "0.1" & vbCr)
+        TypeKeys(F.AverageTXT, "0.1" & vbCr)
         Assert.Contains("between 0.2s and 99s", refusal.Result)
-        Keys(F.AverageTXT, "1" & vbCr)
+        TypeKeys(F.AverageTXT, "1" & vbCr)
         Assert.Equal("True|Average: 1 s", Shown(Function() F.AverageLBL.Visible & "|" & F.AverageLBL.Text))
         W.Meter.Power = 3500
         Assert.True(Until(Function() Near(3.5, Reading(), 0.01)), "averaged " & Reading())
-        Keys(F.AverageTXT, "0" & vbCr)
+        TypeKeys(F.AverageTXT, "0" & vbCr)
         Assert.Equal("False", Shown(Function() F.AverageLBL.Visible))
     End Sub
 
@@ -398,20 +398,20 @@ Public Class CalorimetroFormTests
         OpenTab(F.AdvancedTab)
         ClickOn(F.BeamCircularCHBX)
         Try
-            Keys(F.BeamCircDiamTXT, "20")
+            TypeKeys(F.BeamCircDiamTXT, "20")
             Assert.Equal("3.1416|kW/cm2", Shown(Function() F.BeamAreaTXT.Text & "|" & Number.MeasureLBL.Text))
             Assert.True(Until(Function() Near(2.5 / 3.1416, Reading(), 0.01)), "kW/cm2 " & Reading())
             Dim refusal = Answer("ERROR", "OK")
-            Keys(F.BeamCircDiamTXT, "250")
+            TypeKeys(F.BeamCircDiamTXT, "250")
             Assert.Contains("between 0.02mm and 198mm", refusal.Result)
             Assert.Equal("2|0.0314", Shown(Function() F.BeamCircDiamTXT.Text & "|" & F.BeamAreaTXT.Text))
             refusal = Answer("ERROR", "OK")
-            Keys(F.BeamCircDiamTXT, "a")
+            TypeKeys(F.BeamCircDiamTXT, "a")
             Assert.Contains("not a number", refusal.Result)
 
             ClickOn(F.BeamRectCHBX)
-            Keys(F.BeamRectWidthTXT, "10")
-            Keys(F.BeamRectLengthTXT, "20")
+            TypeKeys(F.BeamRectWidthTXT, "10")
+            TypeKeys(F.BeamRectLengthTXT, "20")
             Assert.Equal("False|2.0000|kW/cm2", Shown(Function() F.BeamCircularCHBX.Checked & "|" & F.BeamAreaTXT.Text & "|" & Number.MeasureLBL.Text))
             Assert.True(Until(Function() Near(1.25, Reading(), 0.01)), "kW/cm2 " & Reading())
         Finally

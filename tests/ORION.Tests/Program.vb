@@ -58,17 +58,29 @@ Public Module Program
     Public Sub Connect(start As StartForm, ParamArray panels As Integer())
         OnForm(start, Sub()
                           For Each n In panels
-                              CType(start.Controls.Find("Connect" & n & "CHBX", True)(0), CheckBox).Checked = True
+                              Dim box = CType(start.Controls.Find("Connect" & n & "CHBX", True)(0), CheckBox)
+                              If Not box.Checked Then Click(box)
                           Next
                           start.ConnectBTN.PerformClick()
                       End Sub)
+    End Sub
+
+    ' Clicks a control as the mouse does (a check box toggles, then raises Click).
+    Public Sub Click(c As Control)
+        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
     ' Closes the program's start window (and so the program) and waits for its thread to end.
     Public Sub Quit(start As StartForm)
         If start.IsDisposed Then Return
         Try
-            start.Invoke(Sub() start.Close())
+            ' The start window's thread also runs the windows it opened itself (the log viewer).
+            start.Invoke(Sub()
+                             For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(w) Not w.InvokeRequired AndAlso w IsNot start).ToArray()
+                                 f.Close()
+                             Next
+                             start.Close()
+                         End Sub)
         Catch ex As ObjectDisposedException
         Catch ex As InvalidOperationException
         End Try

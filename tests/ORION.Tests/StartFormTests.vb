@@ -42,4 +42,204 @@ Public Class StartFormTests
             first.Stop()
         End Try
     End Sub
+
+    ' Each window of its family and firmware opens on a thread of its own, without an error.
+    <Fact>
+    Public Sub ConnectOpensTheWindowOfEachMeter()
+        ' (description, firmware, head serial): each head keeps its own saved settings.
+        For Each group In {({("Plus2", "07", "100001"), ("PCPlug_V3", "07", "100002"), ("Calorimetro", "1", "100003"), ("PC-Link", "1", "100004")}, {GetType(Plus2FORM), GetType(PcPlugV3Form), GetType(CalorimetroForm), GetType(PcLinkFORM)}),
+                           ({("PCPlug_V3", "3", "100005"), ("PCPlug_V2", "07", "100006"), ("PC-Plug", "3", "100007"), ("Plus2", "03", "100008")}, {GetType(PcPlugForm), GetType(PcPlugV2Form), GetType(PcPlugForm), GetType(Plus2FORMOLD)})}
+            Dim meters = group.Item1.Select(Function(m, i) PlugProcess(m.Item1, "FT" & m.Item3, "PM10D20U", m.Item3, m.Item2)).ToArray()
+            Dim start = StartProgram()
+            Try
+                Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 4", 60))
+                Connect(start, 1, 2, 3, 4)
+                Dim startThread = OnForm(start, Function() Thread.CurrentThread.ManagedThreadId)
+                Dim threads As New HashSet(Of Integer)
+                For Each kind In group.Item2
+                    Assert.True(Until(Function() OpenWindows().Count(Function(w) kind.IsInstanceOfType(w)) = group.Item2.Count(Function(k) k Is kind), 60), kind.Name)
+                Next
+                For Each w In OpenWindows()
+                    threads.Add(OnForm(w, Function() Thread.CurrentThread.ManagedThreadId))
+                    Assert.True(Until(Function() OnForm(w, Function() Not CBool(CObj(w).ReadingEEPROMProgBar.Visible)), 60), w.GetType().Name & " not ready " & String.Join("|", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & ":" & f.Text)))
+                Next
+                Assert.Equal(4, threads.Count)
+                Assert.DoesNotContain(startThread, threads)
+                Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.GetType().Name = "MessageBoxForm")
+                For Each w In OpenWindows()
+                    OnForm(w, Sub() w.Close())
+                Next
+                Assert.True(Until(Function() OpenWindows().Length = 0, 30))
+            Finally
+                Quit(start)
+                For Each m In meters : Unplug(m) : Next
+            End Try
+        Next
+    End Sub
+
+    ' The device windows open, as opposed to StartForm and the program's dialogs.
+    Private Shared Function OpenWindows() As Form()
+        Dim kinds = {GetType(Plus2FORM), GetType(PLUS2_64_Form), GetType(Plus2FORMOLD), GetType(PcPlugForm), GetType(PcPlugV2Form), GetType(PcPlugV3Form), GetType(PcLinkFORM), GetType(CalorimetroForm)}
+        Return Application.OpenForms.Cast(Of Form)().Where(Function(f) kinds.Contains(f.GetType()) AndAlso f.Visible).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub CtrlSixOpensAPlus2InThe64Window()
+        Dim meter = Plug("Plus2", "FTCS01", "PM10D20U", "444444", "09")
+        Dim start = StartProgram()
+        Try
+            Assert.True(Until(Function() OnForm(start, Function() start.ConnectBTN.Enabled)))
+            OnForm(start, Sub() start.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(start, {New KeyEventArgs(Keys.Control Or Keys.D6)}))
+            Connect(start, 1)
+            Dim w = Window(Of PLUS2_64_Form)()
+            OnForm(w, Sub() w.Close())
+        Finally
+            Quit(start)
+            meter.Stop()
+        End Try
+    End Sub
+
+    ' Activating a window highlights its panel; closing one frees its panel; a removed head shows
+    ' NO HEAD until it is fitted again; closing the only meter's window closes ORION.
+    <Fact>
+    Public Sub WindowsReportBackToTheirPanels()
+        Dim meters = {PlugProcess("PC-Plug", "FTWR01", "_PM10D20", "555551", "3"), PlugProcess("Plus2", "FTWR02", "PM10D20U", "555552", "07")}
+        Dim start = StartProgram()
+        Try
+            Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 2"))
+            Connect(start, 1, 2)
+            Dim pcplug = Window(Of PcPlugForm)(), plus2 = Window(Of Plus2FORM)()
+            OnForm(plus2, Sub() plus2.Activate())
+            Assert.True(Until(Function() OnForm(start, Function() start.RectangleShape2.Visible AndAlso Not start.RectangleShape1.Visible)), "Plus2 panel highlighted")
+            OnForm(pcplug, Sub() pcplug.Activate())
+            Assert.True(Until(Function() OnForm(start, Function() start.RectangleShape1.Visible AndAlso start.Device1Panel.BackColor = Drawing.Color.LightSteelBlue)), "PC-Plug panel highlighted")
+            OnForm(pcplug, Sub() pcplug.Close())
+            Assert.True(Until(Function() OnForm(start, Function() Not start.Connected1LBL.Visible AndAlso start.Connect1CHBX.Enabled)), "PC-Plug panel freed")
+            Dim lost = Answer("", "OK", seconds:=30) ' the window's own notice of the head removed
+            meters(1).StandardInput.WriteLine("head out")
+            Assert.True(Until(Function() OnForm(start, Function() start.Sensor2FamilyLBL.Text) = "NO HEAD", 30), "NO HEAD")
+            Assert.NotNull(lost.Result)
+            meters(1).StandardInput.WriteLine("head in")
+            Assert.True(Until(Function() OnForm(start, Function() start.Sensor2FamilyLBL.Text) = "PM10-20D-HP-USB", 30), "head back")
+        Finally
+            Quit(start)
+            For Each m In meters : Unplug(m) : Next
+        End Try
+        Dim only = Plug("PC-Plug", "FTWR03", "_PM10D20", "555553", "3")
+        start = StartProgram()
+        Try
+            Assert.True(Until(Function() OnForm(start, Function() start.ConnectBTN.Enabled)))
+            Connect(start, 1)
+            Dim w = Window(Of PcPlugForm)()
+            OnForm(w, Sub() w.Close())
+            Assert.True(Until(Function() start.IsDisposed))
+        Finally
+            Quit(start)
+            only.Stop()
+        End Try
+    End Sub
+
+    ' A local stand-in for the update server: Version.txt holds the given version, Setup.exe beside it.
+    Private Shared Function UpdateServer(version As String, requests As List(Of String)) As Net.HttpListener
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Dim server As New Net.HttpListener()
+        server.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        server.Start()
+        Global.ORION.My.MySettings.Default.SWVersionURL = "http://127.0.0.1:" & port & "/orion/Version.txt"
+        Tasks.Task.Run(Sub()
+                           Do While server.IsListening
+                               Try
+                                   Dim ctx = server.GetContext()
+                                   SyncLock requests : requests.Add(ctx.Request.Url.AbsolutePath) : End SyncLock
+                                   Dim body = Text.Encoding.ASCII.GetBytes(If(ctx.Request.Url.AbsolutePath.EndsWith("Version.txt"), version, "setup"))
+                                   ctx.Response.OutputStream.Write(body, 0, body.Length)
+                                   ctx.Response.Close()
+                               Catch ex As Exception
+                                   Exit Do
+                               End Try
+                           Loop
+                       End Sub)
+        Return server
+    End Function
+
+    <Fact>
+    Public Sub AboutChecksForUpdatesOnRequest()
+        Dim start = StartProgram()
+        Try
+            start.BeginInvoke(Sub() start.Button1.PerformClick())
+            Dim info = Window(Of INFOForm)()
+            Dim none = Answer("UPDATES INFORMATION", "OK")
+            info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
+            Assert.Equal("The current version is the most recent version. No updates available", none.Result)
+            Dim requests As New List(Of String)
+            Using server = UpdateServer("9.9.9", requests)
+                Dim downloaded = Answer("SOFTWARE UPDATE", "OK")
+                info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
+                Assert.NotNull(Window(Of SWUpdaterForm)())
+                Assert.NotNull(downloaded.Result)
+                Assert.Equal({"/orion/Version.txt", "/orion/Setup.exe"}, requests)
+            End Using
+            OnForm(info, Sub() info.Close())
+        Finally
+            Quit(start)
+        End Try
+    End Sub
+
+    ' The check 10 s after the start runs only while the "don't check" box is unticked.
+    <Fact>
+    Public Sub TheAutomaticCheckObeysTheDontCheckBox()
+        For Each dontCheck In {True, False}
+            Global.ORION.My.MySettings.Default.SWUpdatesCheck = dontCheck
+            Dim requests As New List(Of String)
+            Dim start As StartForm = Nothing
+            Using server = UpdateServer("9.9.9", requests)
+                Dim url = Global.ORION.My.MySettings.Default.SWVersionURL
+                start = StartProgram()
+                Global.ORION.My.MySettings.Default.SWVersionURL = url
+                Try
+                    Dim downloaded = Answer("SOFTWARE UPDATE", "OK", seconds:=20)
+                    Assert.Equal(Not dontCheck, downloaded.Result IsNot Nothing)
+                    Assert.Equal(If(dontCheck, 0, 2), requests.Count)
+                Finally
+                    Quit(start)
+                End Try
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AFifthMeterIsTooMany()
+        Dim meters = Enumerable.Range(1, 5).Select(Function(i) Plug("PC-Plug", "FTFM0" & i, "_PM10D20", "66666" & i, "3")).ToArray()
+        Try
+            Dim tooMany = Answer("ERROR", "OK", seconds:=60)
+            Dim start = StartProgram()
+            Assert.Equal("Too many devices connected. Maximum number of connected devices is 4", tooMany.Result)
+            Assert.True(Until(Function() start.IsDisposed))
+        Finally
+            For Each m In meters : m.Stop() : Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AMeterThatDoesNotAnswerIsReported()
+        Environment.SetEnvironmentVariable("ORION_METERS", Folder)
+        Directory.CreateDirectory(Folder)
+        Dim socketFile = Path.Combine(Folder, "Plus2@FTMUTE")
+        File.Delete(socketFile)
+        Using silent As New Net.Sockets.Socket(Net.Sockets.AddressFamily.Unix, Net.Sockets.SocketType.Stream, Net.Sockets.ProtocolType.Unspecified)
+            silent.Bind(New Mono.Unix.UnixEndPoint(socketFile))
+            silent.Listen(1)
+            Dim notReplying = Answer("ERROR", "OK", seconds:=60)
+            Dim start = StartProgram()
+            Try
+                Assert.Equal("Device not replying" & vbCrLf & "Is it turned ON?", notReplying.Result)
+            Finally
+                Quit(start)
+                File.Delete(socketFile)
+            End Try
+        End Using
+    End Sub
 End Class
