@@ -88,6 +88,8 @@ Partial Public Class CalorimetroForm
 
     Private Sub PcPlugForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
+        OpenCoverForm.Close()
+
         ' On a disconnect Device_Disconnected was already raised, so MeClosed is raised only for a
         ' normal close.
         If DeviceDisconnectedFlag = False Then

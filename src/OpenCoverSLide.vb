@@ -1,5 +1,5 @@
 ''' <summary>
-''' Holds no logic; the calorimeter window shows it while the head cover is closed. It has no close box, so it is never disposed under the window.
+''' Holds no logic; the calorimeter window shows it while the head cover is closed. It has no close box: the window closes it as it closes itself.
 ''' </summary>
 Public Class OpenCoverSLide
 
