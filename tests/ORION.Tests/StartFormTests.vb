@@ -61,7 +61,7 @@ Public Class StartFormTests
                 Next
                 For Each w In OpenWindows()
                     threads.Add(OnForm(w, Function() Thread.CurrentThread.ManagedThreadId))
-                    Assert.True(Until(Function() OnForm(w, Function() Not CBool(CObj(w).ReadingEEPROMProgBar.Visible)), 60), w.GetType().Name & " not ready " & String.Join("|", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & ":" & f.Text)))
+                    Assert.True(Until(Function() OnForm(w, Function() Not w.Controls.Find("ReadingEEPROMProgBar", True).Single().Visible), 60), w.GetType().Name & " not ready " & String.Join("|", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & ":" & f.Text)))
                 Next
                 Assert.Equal(4, threads.Count)
                 Assert.DoesNotContain(startThread, threads)
