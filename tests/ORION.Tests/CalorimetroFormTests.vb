@@ -58,6 +58,11 @@ Public Module CalorimetroUser
                     End Sub)
     End Sub
 
+    ' A path with no file yet (a save dialog asks before overwriting one).
+    Public Function NewFile(Optional extension As String = ".txt") As String
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & extension)
+    End Function
+
     Public Function Near(expected As Double, actual As Double, Optional tolerance As Double = 0.005) As Boolean
         Return Math.Abs(actual - expected) <= tolerance * Math.Abs(expected) + 0.0005
     End Function
@@ -256,7 +261,7 @@ Public Class CalorimetroFormTests
         Assert.Equal("00|2", Shown(Function() F.StatMinTXT.Text & "|" & stats.StatisticDuration))
         OnForm(F, Sub() F.StatModeCMB.SelectedItem = "Repeated")
         Press(F.ResetStatBTN)
-        Dim file = Path.GetTempFileName()
+        Dim file = NewFile()
         Dim dialog = Answer("Save", "Save", file)
         Press(F.StatSaveBTN)
         Assert.NotNull(dialog.Result)
@@ -279,7 +284,7 @@ Public Class CalorimetroFormTests
         TypeKeys(F.LogMinutesTXT, "00")
         TypeKeys(F.LogSecondsTXT, "0.5" & vbCr)
         If Shown(Function() F.LogTimedCHBX.Checked) Then ClickOn(F.LogTimedCHBX)
-        Dim file = Path.GetTempFileName()
+        Dim file = NewFile()
         Dim dialog = Answer("Save", "Save", file)
         Press(F.SaveLogBTN)
         Assert.NotNull(dialog.Result)
@@ -299,7 +304,7 @@ Public Class CalorimetroFormTests
         TypeKeys(F.TDLogHoursTXT, "00")
         TypeKeys(F.TDLogMinutesTXT, "00")
         TypeKeys(F.TDLogSecondsTXT, "2" & vbCr)
-        Dim timed = Path.GetTempFileName()
+        Dim timed = NewFile()
         dialog = Answer("Save", "Save", timed)
         Press(F.SaveLogBTN)
         Assert.NotNull(dialog.Result)
@@ -438,7 +443,7 @@ Public Class CalorimetroFormTests
         Assert.Equal(12.0, OnForm(view, Function() CType(view.EEPROM, CalorimetroEEPROM).FSSCH))
         OnForm(view, Sub() view.Close())
 
-        Dim file = Path.GetTempFileName() & ".bmp"
+        Dim file = NewFile(".bmp")
         Dim dialog = Answer("Save", "Save", file)
         OpenTab(F.StatLogTab)
         Press(F.ScreenShotBTN)
