@@ -45,8 +45,8 @@ Partial Public Class CalorimetroForm
         DataLogging1.IsCalorimetro = True
         DataLogging1.Gain = 1
 
-        ' A disconnect reported by the sample reader closes this form through DeviceDisconnected.
-        AddHandler CalorimetroSamples1.DeviceDisconnected, AddressOf DeviceDisconnected
+        ' The reader reports a lost meter on its timer thread; the window closes on its own thread.
+        AddHandler CalorimetroSamples1.DeviceDisconnected, Sub() BeginInvoke(New Action(AddressOf DeviceDisconnected))
         AddHandler EditLambdaFormStruct.LambdaTextchanged, AddressOf LambdaTextChanged
         AddHandler DataLogging1.TimedLogStopped, AddressOf TimedLogStopped
         AddHandler DataLogging1.SetGraphForTimedLog, AddressOf SetGraphForTimedLog

@@ -9,12 +9,17 @@ Public Class CalorimetroWindow
     Public ReadOnly Form As CalorimetroForm
 
     Public Sub New()
+        Me.New(True)
+    End Sub
+
+    Friend Sub New(settle As Boolean)
         Meter.Power = 2500
         Start = StartProgram()
         Assert.True(Until(Function() OnForm(Start, Function() Start.ConnectBTN.Enabled)))
         Connect(Start, 1)
         Form = Window(Of CalorimetroForm)()
         Assert.True(Until(Function() OnForm(Form, Function() Form.MainTabCTRL.Enabled)), "tabs never enabled")
+        If Not settle Then Return
         ' What the tests take for granted, whatever an earlier run saved: scale factor 1, the number.
         OnForm(Form, Sub() Form.MainTabCTRL.SelectedTab = Form.AdvancedTab)
         TypeKeys(Form.MulFactorTXT, "1" & vbCr)
@@ -451,5 +456,58 @@ Public Class CalorimetroFormTests
         Using shot = Drawing.Image.FromFile(file)
             Assert.Equal(Shown(Function() F.Width), shot.Width.ToString())
         End Using
+    End Sub
+End Class
+
+' Closing, highlighting and losing the meter, each with a program of its own.
+<Collection("Forms")>
+Public Class CalorimetroFormClosingTests
+
+    Private Shared Function Panel(w As CalorimetroWindow) As Control
+        Return OnForm(w.Start, Function() w.Start.Controls.Find("Device1Panel", True)(0))
+    End Function
+
+    ' The window activated highlights its panel; closing saves the head's settings, closes the cover
+    ' notice and the meter, and frees the panel (one meter: ORION closes); the next opening restores them.
+    <Fact>
+    Public Sub ClosingSavesTheSettingsAndTheNextOpeningRestoresThem()
+        Dim w As New CalorimetroWindow()
+        Try
+            ClickOn(w.Form.TrendCHKBX)
+            TypeKeys(w.Form.MulFactorTXT, "3" & vbCr)
+            OnForm(w.Start, Sub() w.Start.Activate())
+            OnForm(w.Form, Sub() w.Form.Activate())
+            Assert.True(Until(Function() OnForm(w.Start, Function() Panel(w).BackColor) = Drawing.Color.LightSteelBlue), "highlight")
+            OnForm(w.Form, Sub() w.Form.Close())
+            Assert.True(Until(Function() w.Start.IsDisposed), "ORION still open")
+            Assert.Empty(Application.OpenForms.OfType(Of OpenCoverSLide)())
+        Finally
+            w.Dispose()
+        End Try
+
+        w = New CalorimetroWindow(False)
+        Try
+            Assert.Equal("True 3", OnForm(w.Form, Function() w.Form.TrendCHKBX.Checked & " " & w.Form.MulFactorTXT.Text))
+            TypeKeys(w.Form.MulFactorTXT, "1" & vbCr)
+            ClickOn(w.Form.NumberCHKBX)
+        Finally
+            w.Dispose()
+        End Try
+    End Sub
+
+    ' The meter unplugged while measuring: "Communication with device lost", Device_Disconnected
+    ' clears its panel and the window closes.
+    <Fact>
+    Public Sub UnpluggedWhileMeasuring()
+        Dim w As New CalorimetroWindow()
+        Try
+            Dim lost = Answer("CRTICAL ERROR", "OK")
+            w.Meter.Stop()
+            Assert.Contains("Communication with device lost", lost.Result)
+            Assert.True(Until(Function() w.Form.IsDisposed))
+            Assert.True(Until(Function() w.Start.IsDisposed OrElse Not OnForm(w.Start, Function() Panel(w).Visible)))
+        Finally
+            w.Dispose()
+        End Try
     End Sub
 End Class
