@@ -21,6 +21,7 @@ Partial Public Class CalorimetroForm
         ' The device is opened first because the EEPROM and sample readers below are built on
         ' COMHandle.
         OpenCommunicationCalorimetro(_deviceserial)
+        If GlobalErrorFlag Then Exit Sub
 
         CalorimetroEEPROM1 = New CalorimetroEEPROM(COMHandle)
         CalorimetroSamples1 = New PcPlugSAMPLES(COMHandle)
@@ -55,6 +56,9 @@ Partial Public Class CalorimetroForm
 
     Private Sub Calorimetro_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
+        ' A window closing on a communication error does not read the meter.
+        If GlobalErrorFlag Then Exit Sub
+
         ' Each further device window is offset 40 pixels right and down. Device 3 opens 80 pixels
         ' from the default position, and device 1 keeps it.
         Me.Location = New Point(Me.Location.X + 40 * (_devicenumber - 1), Me.Location.Y + 40 * (_devicenumber - 1))
@@ -88,7 +92,8 @@ Partial Public Class CalorimetroForm
 
     Private Sub PcPlugForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
-        OpenCoverForm.Close()
+        ' The cover notice exists once the meter has opened.
+        OpenCoverForm?.Close()
 
         ' On a disconnect Device_Disconnected was already raised, so MeClosed is raised only for a
         ' normal close.

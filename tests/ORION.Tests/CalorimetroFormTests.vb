@@ -510,4 +510,29 @@ Public Class CalorimetroFormClosingTests
             w.Dispose()
         End Try
     End Sub
+
+    ' A meter without its head, opened as LaunchCalorimetro does: the window reports the error, reads
+    ' nothing more and closes raising MeClosed.
+    <Fact>
+    Public Sub NoHeadClosesTheWindow()
+        Dim meter = Plug("Calorimetro", "FTCA02", "CALO12KW", "777102", "1")
+        meter.HeadIn = False
+        Dim closed As String = Nothing
+        Dim ui As New Thread(Sub()
+                                 Dim w As New CalorimetroForm With {.DeviceSerial = "FTCA02", .DeviceNumber = 1}
+                                 AddHandler w.MeClosed, Sub(s) closed = s
+                                 Application.Run(w)
+                             End Sub)
+        ui.SetApartmentState(ApartmentState.STA)
+        Try
+            Dim box = Answer("COM ERROR!", "OK")
+            ui.Start()
+            Assert.Contains("Critical Error in communication with sensor", box.Result)
+            Assert.True(ui.Join(20000))
+            Assert.Equal("FTCA02", closed)
+        Finally
+            meter.Stop()
+        End Try
+        Assert.Null(Answer("CRTICAL ERROR", "OK", seconds:=2).Result) ' no reader left polling
+    End Sub
 End Class
