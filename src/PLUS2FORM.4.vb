@@ -78,6 +78,8 @@ Partial Public Class Plus2FORM
     Public Sub StopReadingData()
 
         Plus2Samples1.StopReading()
+        ' Frames still queued are dropped: read as text they would break the next command's reply.
+        FT_Purge(COMHandle, FT_PURGE_RX)
         TimerAcquisition.Enabled = False
     End Sub
 

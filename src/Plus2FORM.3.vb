@@ -80,9 +80,7 @@ Partial Public Class Plus2FORM
         Else
 
             ' SetProcessLimits reads the checkbox itself, so this call switches the limits off.
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False)
 
         End If
 
@@ -415,9 +413,8 @@ Partial Public Class Plus2FORM
     ' TIMED LOG FUNTIONS
 
     Private Sub TimedLogStopped()
-        ' PerformClick runs SaveLogBTN_Click, which calls StopLogging whenever the button text is
-        ' not "SAVE...".
-        SaveLogBTN.PerformClick()
+        ' StopLogging directly: a click on SAVE would do nothing while its tab is not shown.
+        StopLogging()
         TrendGraph.Freeze_CHBX.CheckState = CheckState.Checked
     End Sub
 

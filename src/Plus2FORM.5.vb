@@ -335,6 +335,10 @@ Partial Public Class Plus2FORM
         Plus2EEPROM1.EEPROMRead = True
 
         Termi = Plus2EEPROM1.TERMI <> "0"
+        ' Calibration due (dd/mm/yyyy): past it, the status bar says so unless told not to.
+        CalDueLBL.Text = Plus2EEPROM1.CALDU
+        caldudateexpired = Date.ParseExact(Plus2EEPROM1.CALDU, "dd/MM/yyyy", CultureInfo.InvariantCulture) < Date.Today
+        CalDueExpiredLBL.Visible = caldudateexpired And Not CalDueCHBX.Checked
         SelectedGain = Plus2EEPROM1.PLUS2_Set_Gain
         Plus2Samples1.PowerSensibility = Plus2EEPROM1.WSENS
         Plus2Samples1.EnergySensibility = Plus2EEPROM1.JSENS
@@ -521,6 +525,60 @@ Partial Public Class Plus2FORM
         ' Energy and FIT show a value per pulse, with its LED
         Me.Number.EnergyLed1.Visible = MeasureMode <> 1
         Me.Graphnumber.EnergyLed1.Visible = MeasureMode <> 1
+        ' FIT results are picked up by the FIT timer
+        Me.FitAcquisitionTimer.Enabled = MeasureMode = 3
+    End Sub
+
+    ''' <summary>
+    ''' Power, energy or FIT: the boxes act as radio buttons; the reader restarts in the new mode.
+    ''' FIT runs accelerated, with continuous statistics and no needle, as the twin window sets it.
+    ''' </summary>
+    Private Sub PowerCHBX_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PowerCHBX.Click, EnergyCHBX.Click, FitCHBX.Click
+        Dim WasFit As Boolean = MeasureMode = 3
+        PowerCHBX.Checked = False
+        EnergyCHBX.Checked = False
+        FitCHBX.Checked = False
+        sender.Checked = True
+        StopReadingData()
+        SetMeasurementMode()
+
+        If MeasureMode = 3 Then
+            Me.Plus2Samples1.Acceleration = True
+            SendSerialCommand("*FAST:")
+            Me.AccStatusLBL.Text = "Response Time: ACCELERATED"
+            Me.AccStatusLBL.BackColor = Color.LightSteelBlue
+            Me.AccAccCHBX.Checked = True
+            Me.AccNaturalCHBX.Checked = False
+            Me.AccAccCHBX.Enabled = False
+            Me.AccNaturalCHBX.Enabled = False
+            ' The selection moves off "Repeated"/"Single" before they go.
+            If StatMode <> 0 Then Me.StatModeCMB.SelectedIndex = 1
+            Me.StatModeCMB.Items.Remove("Repeated")
+            Me.StatModeCMB.Items.Remove("Single")
+        ElseIf WasFit Then
+            Me.AccAccCHBX.Enabled = True
+            Me.AccNaturalCHBX.Enabled = True
+            Me.StatModeCMB.Items.AddRange({"Repeated", "Single"})
+        End If
+        For Each Box As Control In {StatHoursTXT, StatMinTXT, StatSecTXT, LogHoursTXT, LogMinutesTXT, LogSecondsTXT}
+            Box.Enabled = MeasureMode <> 3
+        Next
+        ' The needle shows power only.
+        NeedleCHKBX.Enabled = MeasureMode = 1
+        If DisplayMode = 3 And MeasureMode <> 1 Then
+            NeedleCHKBX.Checked = False
+            NumberCHKBX.Checked = True
+            DisplayMode = 1
+        End If
+        TrendGraph.Y_Title = If(MeasureMode = 2, "Energy", "Power")
+        EnergyFitChart.Y_Title = If(MeasureMode = 2, "Energy", "Power")
+        Me.StatisticsCTRL1.ResetDisplay()
+        Me.StatisticsCTRL1.ResetValues()
+        Me.Number.NumericValue = 0
+        Me.Graphnumber.NumericValue = 0
+        SetCTRLSMaxRanges()
+        StartReadingData(True)
+        SetDisplayVisible()
     End Sub
 
     Private Sub Range_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RangeAuto.Click, Range100.Click, Range1.Click, Range10.Click
@@ -774,6 +832,7 @@ Partial Public Class Plus2FORM
         DataLogging1.Temperature = If(Termi, Plus2Samples1.Temperature, -999)
         StatisticsCTRL1.Temperature = If(Termi, Plus2Samples1.Temperature, -999)
         If Termi Then Thermo2.Value = Plus2Samples1.Temperature
+        CheckDecimals()
 
         If MeasureMode = 1 Then
             Dim DoStore As Boolean = False
@@ -820,15 +879,24 @@ Partial Public Class Plus2FORM
     End Sub
 
     ''' <summary>
-    ''' The FIT LED: green ready, yellow triggered (3), red while the result is held, which is
-    ''' then shown once.
+    ''' The FIT LED: green ready, yellow triggered (3), red while the result is held.
     ''' </summary>
     Public Sub SetLedColorFIT(ByVal Ledcolor As Integer, ByVal LedState As Boolean)
         If InvokeRequired Then BeginInvoke(New Action(Of Integer, Boolean)(AddressOf SetLedColorFIT), Ledcolor, LedState) : Exit Sub
-        Dim Shown As Boolean = Number.EnergyLed1.BackColor = Color.Red
         Number.EnergyLed1.BackColor = If(Ledcolor = 1, Color.Lime, If(Ledcolor = 2, Color.Red, Color.Yellow))
         Graphnumber.EnergyLed1.BackColor = Number.EnergyLed1.BackColor
-        If Ledcolor = 2 And Not Shown Then ShowPulse(Plus2Samples1.Sample)
+    End Sub
+
+    ''' <summary>
+    ''' A FIT result the reader holds (red LED) is shown once.
+    ''' </summary>
+    Private Sub FitAcquisitionTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles FitAcquisitionTimer.Tick
+        If Number.EnergyLed1.BackColor = Color.Red Then
+            If Not FitMeasureDoneFlag Then ShowPulse(Plus2Samples1.Sample)
+            FitMeasureDoneFlag = True
+        Else
+            FitMeasureDoneFlag = False
+        End If
     End Sub
 
     ''' <summary>
@@ -842,6 +910,182 @@ Partial Public Class Plus2FORM
         Graphnumber.NumericValue = LastEnergyFITValue1.samplevalue
         EnergyFitChart.Sample = LastEnergyFITValue1.samplevalue
         DataLogging1.Sample = Value
+    End Sub
+#End Region
+
+#Region "AVERAGE, AREA DENSITY, SCREENSHOT"
+    Private Sub AverageTXT_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AverageTXT.KeyPress
+        e.Handled = onlyNumbers2(e.KeyChar)
+        ' Enter applies the average time: 0 is none, 0.2 to 99 s averages the display.
+        If Asc(e.KeyChar) = 13 Then
+            If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
+                Try
+                    AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    Plus2Samples1.ResetAvg()
+                    AverageList.Clear()
+                    If AverageVal = 0 Then
+                        AverageLBL.Visible = False
+                        ToolStripSeparator2.Visible = False
+                        AverageLBL.BackColor = Color.LightSteelBlue
+                        AverageLBL.Text = "Average: -- s"
+                        Plus2Samples1.AvgNumOfPoints = 8
+                    ElseIf AverageVal >= 0.2 And AverageVal <= 99 Then
+                        AverageLBL.Visible = True
+                        ToolStripSeparator2.Visible = True
+                        AverageLBL.BackColor = Color.FromArgb(247, 156, 66)
+                        AverageLBL.Text = "Average: " & AverageVal & " s"
+                        AverageListCount = Math.Ceiling(((AverageVal * 1000) / 125))
+                        TrendGraph.Average = True
+                        Plus2Samples1.AvgNumOfPoints = Math.Ceiling(((AverageVal * 1000) * 64) / 1000)
+                    Else
+                        AverageLBL.Text = "0"
+                        AverageVal = 0
+                        MessageBox.Show("Average time must be between 0.2s and 99s", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End If
+                Catch ex As Exception
+                    MessageBox.Show("Not a number")
+                    AverageLBL.Text = "0"
+                    AverageVal = 0
+                End Try
+            End If
+        End If
+    End Sub
+
+    Private Sub BeamCircularCHBX_CheckedChanged(sender As Object, e As EventArgs) Handles BeamCircularCHBX.CheckedChanged
+        If (BeamCircularCHBX.CheckState = CheckState.Checked) Then
+            ' Unchecking the other shape first drops its "/cm2", which is then added once here.
+            BeamRectCHBX.CheckState = CheckState.Unchecked
+            DiamLBL.Enabled = True
+            WidthLBL.Enabled = False
+            LengthLBL.Enabled = False
+            BeamCircDiamTXT.Enabled = True
+            BeamRectWidthTXT.Enabled = False
+            BeamRectLengthTXT.Enabled = False
+            BeamAreaTXT.Enabled = True
+            AreaLBL.Enabled = True
+            cm2LBL.Enabled = True
+            If Not (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then
+                ' mm to cm: a 4 mm diameter gives 0.1257 cm2.
+                Dim rad As Double = Double.Parse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture) / 2
+                BeamAreaTXT.Text = (Math.PI * (rad / 10) * (rad / 10)).ToString("#0.0000")
+            End If
+            AreaDensity(True)
+        Else
+            DiamLBL.Enabled = False
+            BeamCircDiamTXT.Enabled = False
+            BeamAreaTXT.Enabled = False
+            ' No area: _area is 1 again.
+            BeamAreaTXT.Clear()
+            AreaLBL.Enabled = False
+            cm2LBL.Enabled = False
+            AreaDensity(False)
+        End If
+    End Sub
+
+    Private Sub BeamRectCHBX_CheckedChanged(sender As Object, e As EventArgs) Handles BeamRectCHBX.CheckedChanged
+        If (BeamRectCHBX.CheckState = CheckState.Checked) Then
+            BeamCircularCHBX.CheckState = CheckState.Unchecked
+            DiamLBL.Enabled = False
+            WidthLBL.Enabled = True
+            LengthLBL.Enabled = True
+            BeamCircDiamTXT.Enabled = False
+            BeamRectWidthTXT.Enabled = True
+            BeamRectLengthTXT.Enabled = True
+            BeamAreaTXT.Enabled = True
+            AreaLBL.Enabled = True
+            cm2LBL.Enabled = True
+            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
+                Dim width As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                Dim length As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                BeamAreaTXT.Text = ((width / 10) * (length / 10)).ToString("#0.0000")
+            End If
+            AreaDensity(True)
+        Else
+            WidthLBL.Enabled = False
+            LengthLBL.Enabled = False
+            BeamRectWidthTXT.Enabled = False
+            BeamRectLengthTXT.Enabled = False
+            BeamAreaTXT.Enabled = False
+            BeamAreaTXT.Clear()
+            AreaLBL.Enabled = False
+            cm2LBL.Enabled = False
+            AreaDensity(False)
+        End If
+    End Sub
+
+    Private Sub BeamTXTs_keypress(sender As Object, e As KeyPressEventArgs) Handles BeamRectWidthTXT.KeyPress, BeamRectLengthTXT.KeyPress, BeamCircDiamTXT.KeyPress
+        e.Handled = onlyNumbers(e.KeyChar)
+        If (e.Handled = True) Then
+            MessageBox.Show("Character typed is not a number", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+    End Sub
+
+    Private Sub BeamCircDiamTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamCircDiamTXT.TextChanged
+        If (BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then
+            Dim rad As Double = Double.Parse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture) / 2
+            If (rad < 0.01) Or (rad > 99) Then
+                MessageBox.Show("Diameter value must be between 0.02mm and 198mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                BeamCircDiamTXT.Text = "2"
+                Exit Sub
+            End If
+            BeamAreaTXT.Text = (Math.PI * (rad / 10) * (rad / 10)).ToString("#0.0000")
+        End If
+        If (BeamCircularCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then BeamAreaTXT.Clear()
+    End Sub
+
+    Private Sub BeamRectLengthTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
+        If (BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then
+            Dim width As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            Dim length As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            If (width < 0.01) Or (width > 99) Or (length < 0.01) Or (length > 99) Then
+                MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                BeamRectWidthTXT.Text = "2"
+                BeamRectLengthTXT.Text = "2"
+                Exit Sub
+            End If
+            BeamAreaTXT.Text = ((width / 10) * (length / 10)).ToString("#0.0000")
+        End If
+        If (BeamRectCHBX.CheckState = CheckState.Checked And (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text))) Then BeamAreaTXT.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' Power density: the unit gets or loses "/cm2"; calls alternate True and False.
+    ''' </summary>
+    Public Sub AreaDensity(Activate As Boolean)
+        If (Activate) Then
+            MeasureUnit = MeasureUnit + "/cm2"
+        Else
+            MeasureUnit = MeasureUnit.Remove(MeasureUnit.Length - 4)
+        End If
+    End Sub
+
+    Private Sub BeamAreaTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamAreaTXT.TextChanged
+        ' Readings are divided by the beam area (cm2); no area divides by 1.
+        If Not String.IsNullOrEmpty(BeamAreaTXT.Text) Then
+            _area = Double.Parse(BeamAreaTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+        Else
+            _area = 1
+        End If
+        SetCTRLSMaxRanges()
+        SetGainsOnMeasureMode()
+    End Sub
+
+    ''' <summary>
+    ''' Saves a picture of the window, as the logged-data viewer's screenshot does.
+    ''' </summary>
+    Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScreenShotBTN.Click
+        Dim bnd As Rectangle = Me.Bounds
+        Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
+        Using grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
+            grahp.CopyFromScreen(New Point(bnd.Left, bnd.Top), New Point(0, 0), bnd.Size)
+        End Using
+        Dim fdlg As New SaveFileDialog()
+        fdlg.Filter = "BMP Files (*.bmp*)|*.bmp"
+        fdlg.OverwritePrompt = True
+        fdlg.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
+        If fdlg.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso fdlg.FileName <> "" Then
+            ScreenShotbmp.Save(fdlg.FileName)
+        End If
     End Sub
 #End Region
 
