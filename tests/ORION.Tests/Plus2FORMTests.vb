@@ -11,7 +11,6 @@ Public Class Plus2Window
     Public ReadOnly W As Plus2FORM
 
     Public Sub New()
-        AddHandler AppDomain.CurrentDomain.UnhandledException, Sub(o, e) IO.File.AppendAllText("/tmp/p2unhandled.txt", e.ExceptionObject.ToString() & vbLf)
         Meter.Zeroed = True
         Meter.Power = 0.5
         Start = StartProgram()
@@ -31,8 +30,8 @@ End Class
 ' Acting on a device window as a user does, on the window's own thread.
 Public Module WindowUser
     ' A click: buttons and check boxes alike (a check box has no PerformClick).
-    Public Sub Click(w As Form, c As Control)
-        OnForm(w, Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty}))
+    Public Sub Press(w As Form, c As Control)
+        OnForm(w, Sub() Click(c))
     End Sub
 
     ' A click whose handler shows a modal window: returns at once.
@@ -65,7 +64,7 @@ Public Class Plus2FORMTests
         W = session.W
         ' What the shared saved settings may hold otherwise: scale 1, number display, 1064 nm.
         Type(W, W.MulFactorTXT, "1")
-        Click(W, W.NumberCHKBX)
+        Press(W, W.NumberCHKBX)
         PickUserWavelength(1, "1064")
         Meter.Power = 0.5
         Meter.Zeroed = True
@@ -89,8 +88,8 @@ Public Class Plus2FORMTests
         ClickLater(W, W.SelectLambdaBTN)
         Assert.True(Until(Function() OnForm(picker, Function() picker.Visible)), "step 3")
         OnForm(picker, Sub() picker.UserLambdaTXT.Text = nm)
-        Click(picker, picker.Controls.Find("EditUserLambdaBTN" & slot, True)(0))
-        Click(picker, picker.Controls.Find("UserLambdaBTN" & slot, True)(0))
+        Press(picker, picker.Controls.Find("EditUserLambdaBTN" & slot, True)(0))
+        Press(picker, picker.Controls.Find("UserLambdaBTN" & slot, True)(0))
         Assert.True(Until(Function() OnForm(W, Function() W.LambdaLBL.Text) = nm & "nm"), "step 4")
     End Sub
 
@@ -110,31 +109,31 @@ Public Class Plus2FORMTests
     Public Sub LiveReadingInEachDisplayWithThermometerOverflowAndCool()
         Assert.True(Reads(500, "mW"), Shown())
         Dim graph = Part(Of Graph)(W, "TrendGraph")
-        Click(W, W.TrendCHKBX)
+        Press(W, W.TrendCHKBX)
         OnForm(W, Sub() graph.Freeze_CHBX.Checked = False)
-        Click(W, graph.AUTOSIZING_CHBX)
+        Press(W, graph.AUTOSIZING_CHBX)
         Dim points = OnForm(W, Function() graph.Chart1.Series(0).Points.Count)
         Assert.True(Until(Function() OnForm(W, Function() graph.Visible AndAlso graph.Chart1.Series(0).Points.Count > points + 5)), "step 5")
         Assert.True(Until(Function() OnForm(W, Function() Val(Part(Of NumberForGraph)(W, "Graphnumber").NumValueLBL.Text)) = 500), "step 6")
         ' The needle, and its tuning on the present reading
         Dim needle = Part(Of NeedleGraph)(W, "NeedleGraph1")
-        Click(W, W.NeedleCHKBX)
+        Press(W, W.NeedleCHKBX)
         Assert.True(Until(Function() OnForm(W, Function() needle.Visible AndAlso Not graph.Visible AndAlso Val(needle.NumberLBL.Text) = 500)), "step 7")
-        Click(W, needle.StartBTN)
+        Press(W, needle.StartBTN)
         Assert.True(OnForm(W, Function() needle.TuninginprogressLBL.Visible AndAlso needle.StartBTN.Text = "STOP TUNING"))
-        Click(W, needle.ResetBTN)
-        Click(W, needle.StartBTN)
+        Press(W, needle.ResetBTN)
+        Press(W, needle.StartBTN)
         Assert.True(OnForm(W, Function() Not needle.TuninginprogressLBL.Visible AndAlso needle.MaxLBL.Text = "------"))
-        Click(W, W.NumberCHKBX)
+        Press(W, W.NumberCHKBX)
         Assert.True(OnForm(W, Function() Not needle.Visible))
         Assert.Equal("T 25.3 °C", OnForm(W, Function() Part(Of StatisticsCTRL)(W, "StatisticsCTRL1").TemperatureLBL.Text))
         ' 5 W is too much for the fixed x100 range
-        Click(W, W.Range100)
+        Press(W, W.Range100)
         Meter.Power = 5
         Assert.True(Until(Function() Shown().StartsWith("-----") AndAlso OnForm(W, Function() Part(Of StatisticsCTRL)(W, "StatisticsCTRL1").OverflowLBL.Visible)), "step 8")
         Meter.Power = 0.5
         Assert.True(Reads(500, "mW"), Shown())
-        Click(W, W.RangeAuto)
+        Press(W, W.RangeAuto)
         ' A hot head asks to be cooled
         Meter.Temperature = 80
         Assert.True(Until(Function() OnForm(W, Function() W.PanelCOOL.Visible AndAlso W.COOL_LBL.Text = "COOL HEAD!")), "step 9")
@@ -145,19 +144,19 @@ Public Class Plus2FORMTests
 
     <Fact>
     Public Sub RangesMeasurementModesAndResponseTime()
-        Click(W, W.Range1)
+        Press(W, W.Range1)
         Assert.True(Reads(0.5, "W"), Shown())
         Assert.Equal("True|False|False|False", OnForm(W, Function() String.Join("|", W.Range1.Checked, W.Range10.Checked, W.Range100.Checked, W.RangeAuto.Checked)))
-        Click(W, W.Range10)
+        Press(W, W.Range10)
         Assert.True(Reads(0.5, "W"), Shown())
-        Click(W, W.Range100)
+        Press(W, W.Range100)
         Assert.True(Reads(500, "mW"), Shown())
-        Click(W, W.RangeAuto)
+        Press(W, W.RangeAuto)
         Meter.Power = 5
         Assert.True(Reads(5, "W"), Shown())
         ' Energy: one value per pulse, on the number and the pulse chart
         Meter.Power = 0
-        Click(W, W.EnergyCHBX)
+        Press(W, W.EnergyCHBX)
         Dim chart = Part(Of EnergyFitGraph)(W, "EnergyFitChart")
         Dim pulses = OnForm(W, Function() chart.Chart1.Series(0).Points.Count)
         Assert.True(Until(Function() Shown().EndsWith(" J") AndAlso OnForm(W, Function() Part(Of DisplayNumber)(W, "Number").EnergyLed1.BackColor = Color.Lime)), "step 11")
@@ -165,22 +164,22 @@ Public Class Plus2FORMTests
         Assert.True(Reads(1.0, "J", 0.03), Shown())
         Assert.Equal(pulses + 1, OnForm(W, Function() chart.Chart1.Series(0).Points.Count))
         ' FIT (its box is hidden here): the mean power after the trigger, accelerated
-        Click(W, W.FitCHBX)
+        Press(W, W.FitCHBX)
         Assert.True(OnForm(W, Function() Not W.AccNaturalCHBX.Enabled AndAlso W.StatModeCMB.Items.Count = 2))
         Thread.Sleep(1000)
         Meter.Power = 0.5
         Assert.True(Reads(0.5, "W", 0.02), Shown())
         Assert.Equal(Color.Red, OnForm(W, Function() Part(Of DisplayNumber)(W, "Number").EnergyLed1.BackColor))
-        Click(W, W.PowerCHBX)
+        Press(W, W.PowerCHBX)
         Assert.True(OnForm(W, Function() W.AccNaturalCHBX.Enabled AndAlso W.StatModeCMB.Items.Count = 4 AndAlso Not Part(Of DisplayNumber)(W, "Number").EnergyLed1.Visible))
         Assert.True(Reads(500, "mW"), Shown())
         ' Response time: the meter is told, the reading goes on
-        Click(W, W.AccNaturalCHBX)
+        Press(W, W.AccNaturalCHBX)
         Assert.False(Meter.Fast)
         Assert.Equal("Response Time: NATURAL", OnForm(W, Function() W.AccStatusLBL.Text))
         Meter.Power = 0.4
         Assert.True(Reads(400, "mW"), Shown())
-        Click(W, W.AccAccCHBX)
+        Press(W, W.AccAccCHBX)
         Assert.True(Meter.Fast)
         Assert.Equal("Response Time: ACCELERATED", OnForm(W, Function() W.AccStatusLBL.Text))
         Meter.Power = 0.5
@@ -192,7 +191,7 @@ Public Class Plus2FORMTests
         Dim picker = Part(Of LambdaEdit)(W, "EditLambdaForm")
         ClickLater(W, W.SelectLambdaBTN)
         Assert.True(Until(Function() OnForm(picker, Function() picker.Visible)), "step 12")
-        Click(picker, picker.FixedLambdaBTN2)
+        Press(picker, picker.FixedLambdaBTN2)
         Assert.True(Until(Function() OnForm(W, Function() W.LambdaLBL.Text & " " & W.LambdaTXT.Text) = "10600nm Wavelength: 10600nm"), "step 13")
         Assert.True(Reads(490, "mW"), Shown()) ' CF 0.98
         ' 1300 nm lies between the 1064 nm (1.000) and 1310 nm (0.998) rows
@@ -220,11 +219,11 @@ Public Class Plus2FORMTests
         Assert.True(Until(Function() Meter.Zeroed AndAlso Not Application.OpenForms.OfType(Of ZeroingForm)().Any(Function(z) z.Visible)), "step 15")
         Assert.True(Reads(500, "mW"), Shown())
         ' Offset: the present reading becomes the zero
-        Click(W, W.OffSetCHKBX)
+        Press(W, W.OffSetCHKBX)
         Assert.True(Reads(0, "mW"), Shown())
         Meter.Power = 0.6
         Assert.True(Reads(100, "mW"), Shown())
-        Click(W, W.OffSetCHKBX)
+        Press(W, W.OffSetCHKBX)
         Assert.True(Reads(600, "mW"), Shown())
     End Sub
 
@@ -234,7 +233,7 @@ Public Class Plus2FORMTests
         Type(W, W.LimitsMaxTXT, "600")
         Type(W, W.LimitsMINTXT, "400")
         Assert.False(OnForm(W, Function() number.ProcessMaxLine.Visible))
-        Click(W, W.SetLimitsCHBX)
+        Press(W, W.SetLimitsCHBX)
         Assert.True(OnForm(W, Function() number.ProcessMaxLine.Visible AndAlso number.ProcessMinLine.Visible AndAlso graph.ProcessLimitMax = 600 AndAlso graph.ProcessLimitMin = 400))
         Assert.True(Reads(500, "mW"), Shown())
         Assert.Equal(SystemColors.ControlText, OnForm(W, Function() number.NumericValueLBL.ForeColor))
@@ -243,7 +242,7 @@ Public Class Plus2FORMTests
         ' A maximum not above the minimum is ignored
         Type(W, W.LimitsMaxTXT, "300")
         Assert.Equal(600.0, OnForm(W, Function() graph.ProcessLimitMax))
-        Click(W, W.SetLimitsCHBX)
+        Press(W, W.SetLimitsCHBX)
         Assert.False(OnForm(W, Function() number.ProcessMaxLine.Visible))
     End Sub
 
@@ -260,7 +259,7 @@ Public Class Plus2FORMTests
         Assert.Equal("01|15|75", OnForm(W, Function() W.StatMinTXT.Text & "|" & W.StatSecTXT.Text & "|" & stats.StatisticDuration))
         Type(W, W.StatMinTXT, "00")
         Type(W, W.StatSecTXT, "1")
-        Click(W, W.ResetStatBTN)
+        Press(W, W.ResetStatBTN)
         Dim file = Path.Combine(Path.GetTempPath(), "plus2-stat-" & Process.GetCurrentProcess().Id & ".txt")
         Dim dialog = Answer("Save", "Save", file)
         ClickLater(W, W.StatSaveBTN)
@@ -269,7 +268,7 @@ Public Class Plus2FORMTests
         Dim colour = OnForm(W, Function() W.StatSavingLBL.BackColor)
         Assert.True(Until(Function() OnForm(W, Function() W.StatSavingLBL.BackColor) <> colour, 5), "step 18")
         Thread.Sleep(2500)
-        Click(W, W.StatSaveBTN)
+        Press(W, W.StatSaveBTN)
         Assert.True(OnForm(W, Function() W.StatSaveBTN.Text = "SAVE..." AndAlso Not W.StatSavingLBL.Visible AndAlso W.StatModeCMB.Enabled))
         Dim lines = IO.File.ReadAllLines(file)
         Assert.Equal("PM10D20U" & vbTab & "246802" & vbTab & "1064nm", lines(1))
@@ -293,7 +292,7 @@ Public Class Plus2FORMTests
         Assert.Contains("exceeds maximum allowed of 2 hrs", box.Result)
         Assert.Equal("00|00|10", OnForm(W, Function() W.LogHoursTXT.Text & "|" & W.LogMinutesTXT.Text & "|" & W.LogSecondsTXT.Text))
         Type(W, W.LogSecondsTXT, "0.5")
-        Click(W, W.LogTimedCHBX)
+        Press(W, W.LogTimedCHBX)
         Type(W, W.TDLogHoursTXT, "00")
         Type(W, W.TDLogMinutesTXT, "00")
         Type(W, W.TDLogSecondsTXT, "3")
@@ -307,7 +306,7 @@ Public Class Plus2FORMTests
         Dim rows = IO.File.ReadAllLines(file).Skip(3).ToArray()
         Assert.InRange(rows.Length, 6, 8)
         Assert.Contains(vbTab & "500.000", rows(2))
-        Click(W, W.LogTimedCHBX)
+        Press(W, W.LogTimedCHBX)
         ' "Load logged data" opens the file in the viewer
         dialog = Answer("Open logged data file", "Open", file)
         ClickLater(W, W.LoadLoggedDataBTN)
@@ -328,15 +327,15 @@ Public Class Plus2FORMTests
         Type(W, W.MulFactorTXT, "1")
         Assert.True(Reads(500, "mW"), Shown())
         ' More and fewer decimals
-        Click(W, W.LessDecimalBTN)
-        Click(W, W.LessDecimalBTN)
+        Press(W, W.LessDecimalBTN)
+        Press(W, W.LessDecimalBTN)
         Assert.True(Until(Function() Shown() = "500.0 mW"), Shown())
-        Click(W, W.MoreDecimalsBTN)
+        Press(W, W.MoreDecimalsBTN)
         Assert.True(Until(Function() Shown() = "500.00 mW"), Shown())
-        Click(W, W.MoreDecimalsBTN) ' five digits at most
+        Press(W, W.MoreDecimalsBTN) ' five digits at most
         Meter.Power = 0.05
         Assert.True(Until(Function() Shown() Like "50.0# mW"), Shown())
-        Click(W, W.MoreDecimalsBTN)
+        Press(W, W.MoreDecimalsBTN)
         Assert.True(Until(Function() Shown() Like "50.0## mW"), Shown())
         Meter.Power = 0.5
         ' Average
@@ -349,18 +348,18 @@ Public Class Plus2FORMTests
         Type(W, W.AverageTXT, "0")
         Assert.False(OnForm(W, Function() W.AverageLBL.Visible))
         ' Power density: a 10 mm round beam is 0.7854 cm2
-        Click(W, W.BeamCircularCHBX)
+        Press(W, W.BeamCircularCHBX)
         OnForm(W, Sub() W.BeamCircDiamTXT.Text = "10")
         Assert.Equal("0.7854", OnForm(W, Function() W.BeamAreaTXT.Text))
         Assert.True(Reads(636.62, "mW/cm2"), Shown())
         box = Answer("ERROR", "OK")
         OnForm(W, Sub() W.BeamCircDiamTXT.Text = "300")
         Assert.Contains("between 0.02mm and 198mm", box.Result)
-        Click(W, W.BeamRectCHBX)
+        Press(W, W.BeamRectCHBX)
         OnForm(W, Sub() W.BeamRectWidthTXT.Text = "10")
         OnForm(W, Sub() W.BeamRectLengthTXT.Text = "20")
         Assert.True(Reads(250, "mW/cm2"), Shown())
-        Click(W, W.BeamRectCHBX)
+        Press(W, W.BeamRectCHBX)
         Assert.True(Reads(500, "mW"), Shown())
     End Sub
 
@@ -404,18 +403,18 @@ Public Class Plus2FORMLifeTests
             OnForm(start, Sub() start.Device1Panel.BackColor = Color.Transparent)
             OnForm(w, Sub() w.Activate())
             Assert.True(Until(Function() OnForm(start, Function() start.Device1Panel.BackColor) = Color.LightSteelBlue))
-            Click(w, w.TrendCHKBX)
+            Press(w, w.TrendCHKBX)
             Type(w, w.MulFactorTXT, "2")
-            Click(w, w.CalDueCHBX)
+            Press(w, w.CalDueCHBX)
             OnForm(w, Sub() w.Close())
             ' With its only meter's window closed, ORION closes
             Assert.True(Until(Function() start.IsDisposed))
             start = StartProgram()
             w = Open(start)
             Assert.True(OnForm(w, Function() w.TrendCHKBX.Checked AndAlso Part(Of Graph)(w, "TrendGraph").Visible AndAlso w.MulFactorLBL.Text = "Scale Factor = 2" AndAlso w.CalDueCHBX.Checked AndAlso Not w.CalDueExpiredLBL.Visible))
-            Click(w, w.NumberCHKBX)
+            Press(w, w.NumberCHKBX)
             Type(w, w.MulFactorTXT, "1")
-            Click(w, w.CalDueCHBX)
+            Press(w, w.CalDueCHBX)
             OnForm(w, Sub() w.Close())
         Finally
             Quit(start)
