@@ -365,6 +365,7 @@ Partial Public Class Plus2FORM
 
     Private Sub Plus2Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         OpenCommunicationPlus2(_deviceserial)
+        If GlobalErrorFlag Then Exit Sub
 
         Plus2EEPROM1 = New Plus2EEPROM(COMHandle)
         Plus2Samples1 = New PLUS2_64_Samples(COMHandle)
@@ -404,6 +405,8 @@ Partial Public Class Plus2FORM
     End Sub
 
     Private Sub Plus2FORM_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' A window closing on a communication error does not read the meter.
+        If GlobalErrorFlag Then Exit Sub
         Me.Location = New Point((Me.Location.X + (40 * (_devicenumber - 1))), (Me.Location.Y + (40 * (_devicenumber - 1))))
         Me.ShowInTaskbar = True
         Application.DoEvents()

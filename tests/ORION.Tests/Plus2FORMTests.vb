@@ -381,11 +381,20 @@ End Class
 <Collection("Forms")>
 Public Class Plus2FORMLifeTests
 
+    Private Shared Sub CloseAll()
+        For Each f In Application.OpenForms.OfType(Of Plus2FORM)().ToArray()
+            Try
+                OnForm(f, Sub() f.Close())
+            Catch ex As Exception
+            End Try
+        Next
+    End Sub
+
     Private Shared Function Open(start As StartForm) As Plus2FORM
-        Assert.True(Until(Function() OnForm(start, Function() start.ConnectBTN.Enabled)))
+        Assert.True(Until(Function() OnForm(start, Function() start.ConnectBTN.Enabled)), "L1")
         Connect(start, 1)
         Dim w = Window(Of Plus2FORM)()
-        Assert.True(Until(Function() OnForm(w, Function() w.MainTabCTRL.Enabled), 60))
+        Assert.True(Until(Function() OnForm(w, Function() w.MainTabCTRL.Enabled), 60), "L2")
         Return w
     End Function
 
@@ -399,24 +408,25 @@ Public Class Plus2FORMLifeTests
         Try
             Dim w = Open(start)
             ' A past calibration date is shown until "don't remember me again"
-            Assert.True(OnForm(w, Function() w.CalDueLBL.Text = "15/09/2020" AndAlso w.CalDueExpiredLBL.Visible))
-            OnForm(start, Sub() start.Device1Panel.BackColor = Color.Transparent)
+            Assert.True(OnForm(w, Function() w.CalDueLBL.Text = "15/09/2020" AndAlso w.CalDueExpiredLBL.Visible), "L3")
+            OnForm(start, Sub() start.Activate())
             OnForm(w, Sub() w.Activate())
-            Assert.True(Until(Function() OnForm(start, Function() start.Device1Panel.BackColor) = Color.LightSteelBlue))
+            Assert.True(Until(Function() OnForm(start, Function() start.Device1Panel.BackColor) = Color.LightSteelBlue), "L4")
             Press(w, w.TrendCHKBX)
             Type(w, w.MulFactorTXT, "2")
             Press(w, w.CalDueCHBX)
             OnForm(w, Sub() w.Close())
             ' With its only meter's window closed, ORION closes
-            Assert.True(Until(Function() start.IsDisposed))
+            Assert.True(Until(Function() start.IsDisposed), "L5")
             start = StartProgram()
             w = Open(start)
-            Assert.True(OnForm(w, Function() w.TrendCHKBX.Checked AndAlso Part(Of Graph)(w, "TrendGraph").Visible AndAlso w.MulFactorLBL.Text = "Scale Factor = 2" AndAlso w.CalDueCHBX.Checked AndAlso Not w.CalDueExpiredLBL.Visible))
+            Assert.True(Until(Function() OnForm(w, Function() w.TrendCHKBX.Checked AndAlso Part(Of Graph)(w, "TrendGraph").Visible AndAlso w.MulFactorLBL.Text = "Scale Factor = 2" AndAlso w.CalDueCHBX.Checked AndAlso Not w.CalDueExpiredLBL.Visible)), "restored")
             Press(w, w.NumberCHKBX)
             Type(w, w.MulFactorTXT, "1")
             Press(w, w.CalDueCHBX)
             OnForm(w, Sub() w.Close())
         Finally
+            CloseAll()
             Quit(start)
             meter.Stop()
         End Try
@@ -431,9 +441,10 @@ Public Class Plus2FORMLifeTests
             Dim box = Answer("CRTICAL ERROR", "OK")
             meter.HeadIn = False
             Assert.Contains("Sensor head has been disconnected", box.Result)
-            Assert.True(Until(Function() w.IsDisposed))
+            Assert.True(Until(Function() w.IsDisposed), "L7")
             Assert.Equal("NO HEAD", OnForm(start, Function() start.Sensor1FamilyLBL.Text))
         Finally
+            CloseAll()
             Quit(start)
             meter.Stop()
         End Try
@@ -448,8 +459,9 @@ Public Class Plus2FORMLifeTests
             Dim box = Answer("CRTICAL ERROR", "OK")
             meter.Stop()
             Assert.Contains("Communication with device lost", box.Result)
-            Assert.True(Until(Function() w.IsDisposed))
+            Assert.True(Until(Function() w.IsDisposed), "L8")
         Finally
+            CloseAll()
             Quit(start)
             meter.Stop()
         End Try
@@ -462,7 +474,7 @@ Public Class Plus2FORMLifeTests
         Dim meters = {Plug("PC-Plug", "FTP2L4", "_PM10D20", "246806", "3"), Plug("Plus2", "FTP2L5", "PM10D20U", "246807", "07")}
         meters(1).HeadIn = False
         Try
-            For Each serial In {"FTP2L4", "FTP2L5"}
+            For Each serial In {"FTP2L5", "FTP2L4"}
                 Dim closed As String = Nothing
                 Dim box = Answer("COM ERROR!", "OK")
                 Dim t As New Thread(Sub()
@@ -473,10 +485,16 @@ Public Class Plus2FORMLifeTests
                 t.SetApartmentState(ApartmentState.STA)
                 t.Start()
                 Assert.Contains("Critical Error in communication with sensor", box.Result)
-                Assert.True(t.Join(20000))
+                ' Mono may drop a click that comes before the box's loop runs: the box is answered until it goes.
+                Assert.True(Until(Function()
+                                      Answer("COM ERROR!", "OK", seconds:=1).Wait()
+                                      Return t.Join(0)
+                                  End Function), serial & " still open")
                 Assert.Equal(serial, closed)
             Next
         Finally
+            Answer("COM ERROR!", "OK", seconds:=1).Wait()
+            CloseAll()
             For Each m In meters : m.Stop() : Next
         End Try
     End Sub
