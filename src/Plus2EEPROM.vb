@@ -188,7 +188,7 @@ Public Class Plus2EEPROM
                 ' offset 2.
                 Return _sn.Substring(2, 6)
             Else
-                Return _sn
+                Return _sn.Substring(2, 6)
             End If
         End Get
     End Property
@@ -203,7 +203,7 @@ Public Class Plus2EEPROM
                 ' offset 2.
                 Return _headn.Substring(2, 8)
             Else
-                Return _headn
+                Return _headn.Substring(2, 8)
             End If
         End Get
     End Property

@@ -359,6 +359,7 @@ Partial Public Class Plus2FORM
         Plus2Samples1.FITWaitForMeas = Plus2EEPROM1.WTFIT
         Plus2Samples1.FITMeasureTime = Plus2EEPROM1.MTFIT
         EEPROMForm.EEPROM = Plus2EEPROM1
+        EEPROMBTN.Enabled = True
         SetLambdaSlideMenu()
     End Sub
 #End Region
@@ -916,7 +917,7 @@ Partial Public Class Plus2FORM
     End Sub
 #End Region
 
-#Region "AVERAGE, AREA DENSITY, SCREENSHOT"
+#Region "AVERAGE, AREA DENSITY, SCREENSHOT, EEPROM"
     Private Sub AverageTXT_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AverageTXT.KeyPress
         e.Handled = onlyNumbers2(e.KeyChar)
         ' Enter applies the average time: 0 is none, 0.2 to 99 s averages the display.
@@ -1089,6 +1090,11 @@ Partial Public Class Plus2FORM
         If fdlg.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso fdlg.FileName <> "" Then
             ScreenShotbmp.Save(fdlg.FileName)
         End If
+    End Sub
+
+    Private Sub EEPROMBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EEPROMBTN.Click
+        ' The EEPROM form opens only when the password dialog returns OK.
+        If EEPROM_PW.ShowDialog() = Windows.Forms.DialogResult.OK Then EEPROMForm.ShowDialog()
     End Sub
 #End Region
 

@@ -374,6 +374,20 @@ Public Class Plus2FORMTests
             Assert.Equal(OnForm(W, Function() W.Width), bmp.Width)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TheEepromIsShownBehindItsPassword()
+        Dim password = Answer("EEPROM Password", "OK")
+        ClickLater(W, W.EEPROMBTN)
+        password.Wait()
+        Dim view As EEPROMForm = Nothing
+        Assert.True(Until(Function()
+                              view = Application.OpenForms.OfType(Of EEPROMForm)().FirstOrDefault(Function(f) f.Visible)
+                              Return view IsNot Nothing
+                          End Function), "EEPROM view")
+        Assert.Equal("PM10D20U", OnForm(view, Function() CType(view.EEPROM, Plus2EEPROM).HEADN))
+        OnForm(view, Sub() view.Close())
+    End Sub
 End Class
 
 ' Plus2FORM opened and closed: settings kept across openings, its panel in StartForm, a head or
