@@ -62,7 +62,7 @@ Public Class Plus2FORMTests
     Public Sub New(session As Plus2Window)
         Meter = session.Meter
         W = session.W
-        ' What the shared saved settings may hold otherwise: scale 1, number display, 1064 nm.
+        ' Each job starts from scale 1, the number display and 1064 nm.
         Type(W, W.MulFactorTXT, "1")
         Press(W, W.NumberCHKBX)
         PickUserWavelength(1, "1064")
