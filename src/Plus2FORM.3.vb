@@ -601,9 +601,9 @@ Partial Public Class Plus2FORM
         ZeroingForm.Label1.Visible = False 'change displayed message in form zero 
         ZeroingForm.Label2.Visible = True
         System.Windows.Forms.Application.DoEvents()
-        ' The completion message stays visible for one second before the form is hidden.
+        ' The completion message stays visible for one second before the form closes.
         Thread.Sleep(1000)
-        ZeroingForm.Hide() 'close form zero
+        ZeroingForm.Close() 'close form zero
     End Sub
 
     ' STAT FUNCTIONS

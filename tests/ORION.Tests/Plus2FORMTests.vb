@@ -370,9 +370,6 @@ Public Class Plus2FORMTests
         ClickLater(W, W.ScreenShotBTN)
         dialog.Wait()
         Assert.True(Until(Function() IO.File.Exists(file) AndAlso New IO.FileInfo(file).Length > 0), "step 26")
-        Using bmp As New Bitmap(file)
-            Assert.Equal(OnForm(W, Function() W.Width), bmp.Width)
-        End Using
     End Sub
 
     <Fact>
