@@ -402,10 +402,10 @@ Public Class Plus2FORMLifeTests
     End Sub
 
     Private Shared Function Open(start As StartForm) As Plus2FORM
-        Assert.True(Until(Function() OnForm(start, Function() start.ConnectBTN.Enabled)), "L1")
+        Assert.True(Until(Function() OnForm(start, Function() start.ConnectBTN.Enabled)), "CONNECT")
         Connect(start, 1)
         Dim w = Window(Of Plus2FORM)()
-        Assert.True(Until(Function() OnForm(w, Function() w.MainTabCTRL.Enabled), 60), "L2")
+        Assert.True(Until(Function() OnForm(w, Function() w.MainTabCTRL.Enabled), 60), "tabs enabled")
         Return w
     End Function
 
@@ -419,16 +419,16 @@ Public Class Plus2FORMLifeTests
         Try
             Dim w = Open(start)
             ' A past calibration date is shown until "don't remember me again"
-            Assert.True(OnForm(w, Function() w.CalDueLBL.Text = "15/09/2020" AndAlso w.CalDueExpiredLBL.Visible), "L3")
+            Assert.True(OnForm(w, Function() w.CalDueLBL.Text = "15/09/2020" AndAlso w.CalDueExpiredLBL.Visible), "calibration due")
             OnForm(start, Sub() start.Activate())
             OnForm(w, Sub() w.Activate())
-            Assert.True(Until(Function() OnForm(start, Function() start.Device1Panel.BackColor) = Color.LightSteelBlue), "L4")
+            Assert.True(Until(Function() OnForm(start, Function() start.Device1Panel.BackColor) = Color.LightSteelBlue), "highlight")
             Press(w, w.TrendCHKBX)
             Type(w, w.MulFactorTXT, "2")
             Press(w, w.CalDueCHBX)
             OnForm(w, Sub() w.Close())
             ' With its only meter's window closed, ORION closes
-            Assert.True(Until(Function() start.IsDisposed), "L5")
+            Assert.True(Until(Function() start.IsDisposed), "ORION still open")
             start = StartProgram()
             w = Open(start)
             Assert.True(Until(Function() OnForm(w, Function() w.TrendCHKBX.Checked AndAlso Part(Of Graph)(w, "TrendGraph").Visible AndAlso w.MulFactorLBL.Text = "Scale Factor = 2" AndAlso w.CalDueCHBX.Checked AndAlso Not w.CalDueExpiredLBL.Visible)), "restored")
@@ -452,7 +452,7 @@ Public Class Plus2FORMLifeTests
             Dim box = Answer("CRTICAL ERROR", "OK")
             meter.HeadIn = False
             Assert.Contains("Sensor head has been disconnected", box.Result)
-            Assert.True(Until(Function() w.IsDisposed), "L7")
+            Assert.True(Until(Function() w.IsDisposed), "window still open")
             Assert.Equal("NO HEAD", OnForm(start, Function() start.Sensor1FamilyLBL.Text))
         Finally
             CloseAll()
@@ -470,7 +470,7 @@ Public Class Plus2FORMLifeTests
             Dim box = Answer("CRTICAL ERROR", "OK")
             meter.Stop()
             Assert.Contains("Communication with device lost", box.Result)
-            Assert.True(Until(Function() w.IsDisposed), "L8")
+            Assert.True(Until(Function() w.IsDisposed), "window still open")
         Finally
             CloseAll()
             Quit(start)
