@@ -80,9 +80,7 @@ Partial Public Class Plus2FORM
         Else
 
             ' SetProcessLimits reads the checkbox itself, so this call switches the limits off.
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False)
 
         End If
 
@@ -415,9 +413,8 @@ Partial Public Class Plus2FORM
     ' TIMED LOG FUNTIONS
 
     Private Sub TimedLogStopped()
-        ' PerformClick runs SaveLogBTN_Click, which calls StopLogging whenever the button text is
-        ' not "SAVE...".
-        SaveLogBTN.PerformClick()
+        ' StopLogging directly: a click on SAVE would do nothing while its tab is not shown.
+        StopLogging()
         TrendGraph.Freeze_CHBX.CheckState = CheckState.Checked
     End Sub
 
@@ -604,9 +601,9 @@ Partial Public Class Plus2FORM
         ZeroingForm.Label1.Visible = False 'change displayed message in form zero 
         ZeroingForm.Label2.Visible = True
         System.Windows.Forms.Application.DoEvents()
-        ' The completion message stays visible for one second before the form is hidden.
+        ' The completion message stays visible for one second before the form closes.
         Thread.Sleep(1000)
-        ZeroingForm.Hide() 'close form zero
+        ZeroingForm.Close() 'close form zero
     End Sub
 
     ' STAT FUNCTIONS
