@@ -3,18 +3,20 @@ Imports System.Configuration
 Namespace My
 
     ' Each window keeps its head's settings under SettingsKey = head serial. Mono's settings base
-    ' class neither passes a changed key to its provider nor does its file provider use it, so the
-    ' key is handed on here and HeadSettingsProvider stores each key's values under their own names.
+    ' class doesn't pass a changed key to its provider, nor does its file provider use it, so each
+    ' read and write hands the key on here and HeadSettingsProvider stores each key's values under
+    ' their own names.
     <SettingsProvider(GetType(HeadSettingsProvider))>
     Partial Friend NotInheritable Class MySettings
 
-        Public Shadows Property SettingsKey As String
+        Default Public Overrides Property Item(propertyName As String) As Object
             Get
-                Return MyBase.SettingsKey
+                Context("SettingsKey") = SettingsKey
+                Return MyBase.Item(propertyName)
             End Get
-            Set(value As String)
-                MyBase.SettingsKey = value
-                Context("SettingsKey") = value
+            Set(value As Object)
+                Context("SettingsKey") = SettingsKey
+                MyBase.Item(propertyName) = value
             End Set
         End Property
     End Class

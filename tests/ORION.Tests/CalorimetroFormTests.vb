@@ -1,4 +1,5 @@
 Imports ORION
+Imports ORION.Tests.CalorimetroUser
 
 ' ORION started with a simulated calorimeter (2.5 kW), the meter ticked and CONNECT pressed: the
 ' window StartForm opened, kept open for a class's tests as a user keeps it.
@@ -34,25 +35,25 @@ Public Class CalorimetroWindow
 End Class
 
 ' What a user does at the window: clicks, keys typed into boxes, and what the window then shows.
-Public Module CalorimetroUser
+Public NotInheritable Class CalorimetroUser
     Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
     ' A private field of an object (the window's displays, a control's value).
-    Public Function Field(Of T)(owner As Object, name As String) As T
+    Public Shared Function Field(Of T)(owner As Object, name As String) As T
         Return CType(owner.GetType().GetField(name, Hidden).GetValue(owner), T)
     End Function
 
     ' A mouse click (check boxes have no PerformClick), on the control's own thread.
-    Public Sub ClickOn(c As Control)
+    Public Shared Sub ClickOn(c As Control)
         OnForm(c, Sub() GetType(Control).GetMethod("OnClick", Hidden).Invoke(c, {EventArgs.Empty}))
     End Sub
 
-    Public Sub Press(b As Button)
+    Public Shared Sub Press(b As Button)
         OnForm(b, Sub() b.PerformClick())
     End Sub
 
     ' Clears the box, then types each key: it goes through KeyPress and, unless handled, into the text.
-    Public Sub TypeKeys(box As TextBox, typed As String)
+    Public Shared Sub TypeKeys(box As TextBox, typed As String)
         OnForm(box, Sub()
                         box.Clear()
                         For Each c In typed
@@ -64,14 +65,14 @@ Public Module CalorimetroUser
     End Sub
 
     ' A path with no file yet (a save dialog asks before overwriting one).
-    Public Function NewFile(Optional extension As String = ".txt") As String
+    Public Shared Function NewFile(Optional extension As String = ".txt") As String
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & extension)
     End Function
 
-    Public Function Near(expected As Double, actual As Double, Optional tolerance As Double = 0.005) As Boolean
+    Public Shared Function Near(expected As Double, actual As Double, Optional tolerance As Double = 0.005) As Boolean
         Return Math.Abs(actual - expected) <= tolerance * Math.Abs(expected) + 0.0005
     End Function
-End Module
+End Class
 
 <Collection("Forms")>
 Public Class CalorimetroFormTests

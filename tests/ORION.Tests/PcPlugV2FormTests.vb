@@ -1,12 +1,13 @@
 Imports System.Globalization
 Imports System.Drawing
 Imports ORION
+Imports ORION.Tests.V2User
 
 ' The PC-Plug V2 window as a user runs it: the program started, a simulated PCPlug_V2 ticked and
 ' CONNECT pressed, then the window's controls.
-Friend Module V2User
+Friend NotInheritable Class V2User
     ' Brings the tab holding c to the front, as a user does before using it.
-    Private Sub Reach(c As Control)
+    Private Shared Sub Reach(c As Control)
         Dim p As Control = c.Parent
         Do Until p Is Nothing OrElse TypeOf p Is TabPage
             p = p.Parent
@@ -15,7 +16,7 @@ Friend Module V2User
     End Sub
 
     ' What a mouse click runs (check-box buttons have no PerformClick).
-    Public Sub ClickOn(c As Control)
+    Public Shared Sub ClickOn(c As Control)
         OnForm(c.FindForm(), Sub()
                       Reach(c)
                       GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
@@ -23,7 +24,7 @@ Friend Module V2User
     End Sub
 
     ' Types text into a box, then presses the key (Enter by default).
-    Public Sub TypeIn(box As TextBox, text As String, Optional key As Char = ChrW(13))
+    Public Shared Sub TypeIn(box As TextBox, text As String, Optional key As Char = ChrW(13))
         OnForm(box.FindForm(), Sub()
                         Reach(box)
                         box.Text = text
@@ -32,49 +33,49 @@ Friend Module V2User
     End Sub
 
     ' Presses a button whose click opens a modal window: the click returns at once.
-    Public Sub PressOpening(b As Button)
+    Public Shared Sub PressOpening(b As Button)
         b.FindForm().BeginInvoke(Sub()
                           Reach(b)
                           b.PerformClick()
                       End Sub)
     End Sub
 
-    Public Sub Close(w As PcPlugV2Form)
+    Public Shared Sub Close(w As PcPlugV2Form)
         If Not w.IsDisposed Then OnForm(w, Sub() w.Close())
         Assert.True(Until(Function() w.IsDisposed))
     End Sub
 
     ' Ends a test's program: its windows closed (each holds the meter and the reader's file), then StartForm.
-    Public Sub CloseAll(start As StartForm)
+    Public Shared Sub CloseAll(start As StartForm)
         For Each w In Application.OpenForms.OfType(Of PcPlugV2Form)().ToList()
             Close(w)
         Next
         Quit(start)
     End Sub
 
-    Public Function Big(w As PcPlugV2Form) As DisplayNumber
+    Public Shared Function Big(w As PcPlugV2Form) As DisplayNumber
         Return OnForm(w, Function() w.SplitContainer1.Panel2.Controls.OfType(Of DisplayNumber)().Single())
     End Function
 
     ' The big number as shown.
-    Public Function Shown(w As PcPlugV2Form) As String
+    Public Shared Function Shown(w As PcPlugV2Form) As String
         Dim n = Big(w)
         Return OnForm(w, Function() n.NumericValueLBL.Text)
     End Function
 
     ' Waits until the big number shows value (within tolerance).
-    Public Sub Expect(w As PcPlugV2Form, value As Double, Optional tolerance As Double = 0.003)
+    Public Shared Sub Expect(w As PcPlugV2Form, value As Double, Optional tolerance As Double = 0.003)
         Dim v As Double
         Assert.True(Until(Function() Double.TryParse(Shown(w), NumberStyles.Float, CultureInfo.InvariantCulture, v) AndAlso Math.Abs(v - value) <= tolerance, 30), "shows " & Shown(w) & ", not " & value)
     End Sub
 
     ' The StartForm panel (1-4) showing the meter with this serial, 0 when none does.
-    Public Function PanelOf(start As StartForm, serial As String) As Integer
+    Public Shared Function PanelOf(start As StartForm, serial As String) As Integer
         Return Enumerable.Range(1, 4).FirstOrDefault(Function(n) OnForm(start, Function() start.Controls.Find("Serial" & n & "Board", True)(0).Text) = serial)
     End Function
 
     ' Ticks the panel of the meter with this serial (a single meter's comes ticked) and presses CONNECT.
-    Public Function Opened(start As StartForm, serial As String) As PcPlugV2Form
+    Public Shared Function Opened(start As StartForm, serial As String) As PcPlugV2Form
         Assert.True(Until(Function() PanelOf(start, serial) > 0), serial & " not found")
         Dim panel = PanelOf(start, serial)
         Dim box = OnForm(start, Function() CType(start.Controls.Find("Connect" & panel & "CHBX", True)(0), CheckBox))
@@ -87,7 +88,7 @@ Friend Module V2User
 
     ' Picks a wavelength in the window's wavelength menu: a fixed button, or (with typed) a user
     ' button set to the typed wavelength first.
-    Public Sub PickWavelength(w As PcPlugV2Form, pick As Func(Of LambdaEdit, CheckBox), Optional typed As String = Nothing, Optional edit As Func(Of LambdaEdit, Button) = Nothing)
+    Public Shared Sub PickWavelength(w As PcPlugV2Form, pick As Func(Of LambdaEdit, CheckBox), Optional typed As String = Nothing, Optional edit As Func(Of LambdaEdit, Button) = Nothing)
         PressOpening(w.SelectLambdaBTN)
         Dim menu = Window(Of LambdaEdit)()
         If typed IsNot Nothing Then
@@ -99,7 +100,7 @@ Friend Module V2User
         ClickOn(pick(menu))
         Assert.True(Until(Function() Not OnForm(menu, Function() menu.Visible)))
     End Sub
-End Module
+End Class
 
 ' One program and one window for the window's jobs, as a user keeps it open.
 Public Class PcPlugV2Session

@@ -1,6 +1,7 @@
 Imports System.Reflection
 Imports System.Drawing
 Imports ORION
+Imports ORION.Tests.WindowUser
 
 ' Plus2FORM, the Plus2 meter's window, as StartForm opens it for a simulated Plus2 meter (thermal
 ' head, firmware 07): one window shared by the jobs a user does in it one after the other.
@@ -28,19 +29,19 @@ Public Class Plus2Window
 End Class
 
 ' Acting on a device window as a user does, on the window's own thread.
-Public Module WindowUser
+Public NotInheritable Class WindowUser
     ' A click: buttons and check boxes alike (a check box has no PerformClick).
-    Public Sub Press(w As Form, c As Control)
+    Public Shared Sub Press(w As Form, c As Control)
         OnForm(w, Sub() Click(c))
     End Sub
 
     ' A click whose handler shows a modal window: returns at once.
-    Public Sub ClickLater(w As Form, c As Control)
+    Public Shared Sub ClickLater(w As Form, c As Control)
         w.BeginInvoke(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty}))
     End Sub
 
     ' Types text into a box (replacing it) and presses Enter.
-    Public Sub Type(w As Form, box As TextBox, text As String)
+    Public Shared Sub Type(w As Form, box As TextBox, text As String)
         OnForm(w, Sub()
                       box.Text = text
                       GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyPressEventArgs(ChrW(13))})
@@ -48,10 +49,10 @@ Public Module WindowUser
     End Sub
 
     ' A window's own part (its displays, reader, wavelength picker).
-    Public Function Part(Of T)(w As Form, name As String) As T
+    Public Shared Function Part(Of T)(w As Form, name As String) As T
         Return CType(w.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w), T)
     End Function
-End Module
+End Class
 
 <Collection("Forms")>
 Public Class Plus2FORMTests

@@ -1,20 +1,21 @@
-' The windows keep each head's settings under its serial (SettingsKey).
+' The windows keep each head's settings under its serial (SettingsKey), set through their
+' ApplicationSettingsBase-typed Settings property.
 Public Class SettingsTests
     <Fact>
     Public Sub EachHeadKeepsItsOwnSettings()
         Dim heads = {"HEAD-A-" & Process.GetCurrentProcess().Id, "HEAD-B-" & Process.GetCurrentProcess().Id}
         For Each pair In {(heads(0), "532"), (heads(1), "YAG")}
-            Dim s As New ORION.My.MySettings()
+            Dim s As Configuration.ApplicationSettingsBase = New ORION.My.MySettings()
             s.SettingsKey = pair.Item1
             s.Reload()
-            s.SelectedLambda = pair.Item2
+            s("SelectedLambda") = pair.Item2
             s.Save()
         Next
         Dim read = Function(key As String)
-                       Dim s As New ORION.My.MySettings()
+                       Dim s As Configuration.ApplicationSettingsBase = New ORION.My.MySettings()
                        s.SettingsKey = key
                        s.Reload()
-                       Return s.SelectedLambda
+                       Return CType(s, ORION.My.MySettings).SelectedLambda
                    End Function
         Assert.Equal("532", read(heads(0)))
         Assert.Equal("YAG", read(heads(1)))
