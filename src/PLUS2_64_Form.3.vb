@@ -51,15 +51,60 @@ Partial Public Class PLUS2_64_Form
         End With
         EEPROMForm.EEPROM = Plus2_64_EEPROM1
         SetLambdaSlideMenu()
+        CheckCalibrationDue()
     End Sub
 
     ''' <summary>
-    ''' The window starts measuring power.
+    ''' The mode follows the POWER / ENERGY / FIT box that is down, power when none is (at start):
+    ''' energy reads in J, power and FIT in W (per cm2 with a beam area). Energy and FIT show the LED.
     ''' </summary>
     Private Sub SetMeasurementMode()
-        MeasureMode = 1
-        PowerCHBX.Checked = True
-        MeasureUnit = "W"
+        If Not (EnergyCHBX.Checked Or FitCHBX.Checked) Then PowerCHBX.Checked = True
+        MeasureMode = If(PowerCHBX.Checked, 1, If(EnergyCHBX.Checked, 2, 3))
+        MeasureUnit = If(MeasureMode = 2, "J", "W") & If(BeamCircularCHBX.Checked Or BeamRectCHBX.Checked, "/cm2", "")
+        Number.EnergyLed1.Visible = MeasureMode <> 1
+        Graphnumber.EnergyLed1.Visible = MeasureMode <> 1
+        FitAcquisitionTimer.Enabled = MeasureMode = 3
+    End Sub
+
+    ''' <summary>
+    ''' The three boxes act as radio buttons; the reader restarts in the mode chosen.
+    ''' </summary>
+    Private Sub PowerCHBX_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PowerCHBX.Click, EnergyCHBX.Click, FitCHBX.Click
+        PowerCHBX.Checked = False
+        EnergyCHBX.Checked = False
+        FitCHBX.Checked = False
+        sender.Checked = True
+        StopReadingData()
+        SetMeasurementMode()
+        If MeasureMode = 1 Then SendSerialCommand("*POWER:")
+        If MeasureMode = 3 Then SendSerialCommand("*FIT:")
+        SetCTRLSMaxRanges()
+        SetDisplayVisible()
+        StatisticsCTRL1.ResetDisplay()
+        StatisticsCTRL1.ResetValues()
+        StartReadingData(True)
+    End Sub
+
+    ''' <summary>
+    ''' The calibration due date from the EEPROM ("dd/mm/yyyy"); once passed, "Calibration Expired"
+    ''' blinks in the status bar unless "Don't remember me again" is ticked.
+    ''' </summary>
+    Private Sub CheckCalibrationDue()
+        CalDueLBL.Text = Plus2_64_EEPROM1.CALDU
+        currentDate = Date.Today
+        afterdate = Date.ParseExact(CalDueLBL.Text, "dd/MM/yyyy", CultureInfo.InvariantCulture)
+        caldudateexpired = currentDate > afterdate
+        CalDueCHBX_CheckedChanged(CalDueCHBX, EventArgs.Empty)
+    End Sub
+
+    Private Sub CalDueCHBX_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CalDueCHBX.CheckedChanged
+        CalDueExpiredLBL64.Visible = caldudateexpired And Not CalDueCHBX.Checked
+        Timer4.Enabled = CalDueExpiredLBL64.Visible
+    End Sub
+
+    Private Sub Timer4_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer4.Tick
+        CalDueExpiredLBL64.BackColor = If(CalDueExpiredLBL64.BackColor = SystemColors.Control, Color.FromArgb(247, 156, 66), SystemColors.Control)
     End Sub
 
     ''' <summary>
@@ -172,20 +217,31 @@ Partial Public Class PLUS2_64_Form
     End Sub
 
     ''' <summary>
+    ''' The four boxes act as radio buttons; their order gives display modes 1 to 4 (bars are hidden).
+    ''' </summary>
+    Private Sub NumberCHKBX_Click(ByVal sender As Object, ByVal e As EventArgs) Handles NumberCHKBX.Click, TrendCHKBX.Click, NeedleCHKBX.Click, BarsCHKBX.Click
+        Dim Boxes() As CheckBox = {NumberCHKBX, TrendCHKBX, NeedleCHKBX, BarsCHKBX}
+        For Each Box In Boxes
+            Box.Checked = False
+        Next
+        sender.Checked = True
+        DisplayMode = Array.IndexOf(Boxes, sender) + 1
+        SetDisplayVisible()
+    End Sub
+
+    ''' <summary>
     ''' As CalorimetroForm: 1 number, 2 trend (the energy chart in energy and FIT), 3 needle (power
     ''' only). The thermometer's column closes without a thermistor.
     ''' </summary>
     Private Sub SetDisplayVisible()
         TableLayoutPanel1.ColumnStyles(2).Width = If(Termi, 75, 0)
         Dim Trend As Boolean = DisplayMode = 2
-        Number.Visible = DisplayMode = 1
+        ' Energy and FIT have no needle: their value shows on the number.
+        Number.Visible = DisplayMode = 1 Or (DisplayMode = 3 And MeasureMode <> 1)
         TrendGraph.Visible = Trend And MeasureMode = 1
         EnergyFitChart.Visible = Trend And MeasureMode <> 1
         NeedleGraph1.Visible = DisplayMode = 3 And MeasureMode = 1
         Graphnumber.Visible = Trend
-        ' Without the small number the statistics take its column too.
-        TableLayoutPanel1.SetCellPosition(StatisticsCTRL1, New TableLayoutPanelCellPosition(If(Trend, 1, 0), 0))
-        TableLayoutPanel1.SetColumnSpan(StatisticsCTRL1, If(Trend, 1, 2))
         If DisplayMode = 1 Then Number.SetLines()
         If Trend And MeasureMode = 1 Then
             TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
@@ -198,6 +254,58 @@ Partial Public Class PLUS2_64_Form
             EnergyFitChart.X_Min = Convert.ToInt16(plus2formSettings.EnergyGraphXmin)
             EnergyFitChart.ResetGraphBTN.PerformClick()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' As Plus2FORMOLD: Enter sets the average time, 0 (off) or 0.2 to 99 s; the power shown is then
+    ''' the mean of the readings of that time.
+    ''' </summary>
+    Private Sub AverageTXT_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles AverageTXT.KeyPress
+        e.Handled = onlyNumbers2(e.KeyChar)
+        If Asc(e.KeyChar) = 13 And Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
+            Try
+                AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                AverageList.Clear()
+                If AverageVal = 0 Then
+                    AverageLBL64.Visible = False
+                    ToolStripSeparator9.Visible = False
+                    AverageLBL64.BackColor = Color.LightSteelBlue
+                    AverageLBL64.Text = "Average: -- s"
+                ElseIf AverageVal >= 0.2 And AverageVal <= 99 Then
+                    AverageLBL64.Visible = True
+                    ToolStripSeparator9.Visible = True
+                    AverageLBL64.BackColor = Color.FromArgb(247, 156, 66)
+                    AverageLBL64.Text = "Average: " & AverageVal & " s"
+                    AverageListCount = Math.Ceiling(AverageVal * 1000 / TimerAcquisition.Interval)
+                    TrendGraph.Average = True
+                Else
+                    AverageLBL64.Text = "0"
+                    AverageVal = 0
+                    MessageBox.Show("Average time must be between 0.2s and 99s", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
+            Catch ex As Exception
+                MessageBox.Show("Not a number")
+                AverageLBL64.Text = "0"
+                AverageVal = 0
+            End Try
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The EEPROM view opens only when the password dialog returns OK.
+    ''' </summary>
+    Private Sub EEPROMBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EEPROMBTN.Click
+        If EEPROM_PW.ShowDialog() = DialogResult.OK Then EEPROMForm.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' As LoadDataLogForm: the window as it is on screen, saved as a bitmap where the user chooses.
+    ''' </summary>
+    Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ScreenShotBTN.Click
+        Dim ScreenShotbmp As New Bitmap(Bounds.Width, Bounds.Height)
+        Graphics.FromImage(ScreenShotbmp).CopyFromScreen(Bounds.Location, Point.Empty, Bounds.Size)
+        Dim fdlg As New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True, .InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments}
+        If fdlg.ShowDialog() = DialogResult.OK AndAlso fdlg.FileName <> "" Then ScreenShotbmp.Save(fdlg.FileName, Imaging.ImageFormat.Bmp)
     End Sub
 #End Region
 
@@ -246,7 +354,12 @@ Partial Public Class PLUS2_64_Form
         StatisticsCTRL1.Gain = RangeShown
 
         If MeasureMode = 1 Then
-            SampleDEF = Plus2_64_Samples1.Sample * MultiplyFactor * SampleMultiplyFactor / _area
+            Dim Sample As Double = Plus2_64_Samples1.Sample * MultiplyFactor * SampleMultiplyFactor / _area
+            ' With an average time set, the mean is shown each time enough readings came.
+            If AverageVal > 0 Then AverageList.Add(Sample)
+            If AverageVal > 0 And AverageList.Count < AverageListCount Then Exit Sub
+            SampleDEF = If(AverageVal > 0, AverageList.Average, Sample)
+            AverageList.Clear()
             If DisplayMode = 1 Then
                 Number.NumericValue = SampleDEF
                 Number.NumericSlideVal = SampleDEF * _SlideMultFact
@@ -258,6 +371,15 @@ Partial Public Class PLUS2_64_Form
                 NeedleGraph1.NeedleValue(CInt(SampleMultiplyFactor)) = SampleDEF
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' In FIT mode the power on the head shows twice a second until a FIT result is held (red LED).
+    ''' </summary>
+    Private Sub FitAcquisitionTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles FitAcquisitionTimer.Tick
+        If Number.EnergyLed1.BackColor = Color.Red Then Exit Sub
+        Number.NumericValue = Plus2_64_Samples1.FITActualSample * MultiplyFactor / _area
+        Graphnumber.NumericValue = Plus2_64_Samples1.FITActualSample * MultiplyFactor / _area
     End Sub
 
     ''' <summary>

@@ -335,6 +335,7 @@ Partial Public Class PLUS2_64_Form
             ' *BLON: and closing the handle.
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
         ' The line runs at 38400 baud, 8 data bits, 1 stop bit, no parity and no flow control.
         ' Timeouts are 500 ms for reads and 100 ms for writes.
@@ -349,6 +350,7 @@ Partial Public Class PLUS2_64_Form
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
 
@@ -377,6 +379,7 @@ Partial Public Class PLUS2_64_Form
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
 
@@ -390,6 +393,7 @@ Partial Public Class PLUS2_64_Form
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         System.Threading.Thread.Sleep(50)
@@ -413,6 +417,7 @@ Partial Public Class PLUS2_64_Form
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
             End If
 
             System.Threading.Thread.Sleep(50)
@@ -430,6 +435,7 @@ Partial Public Class PLUS2_64_Form
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
+                Exit Sub
             End If
 
             System.Threading.Thread.Sleep(50)
@@ -451,7 +457,7 @@ Partial Public Class PLUS2_64_Form
 
     Private Sub Plus2Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         OpenCommunicationPlus2(_deviceserial)
-
+        If GlobalErrorFlag Then Exit Sub
 
 
 
@@ -501,6 +507,8 @@ Partial Public Class PLUS2_64_Form
 
 
     Private Sub Plus2FORM_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' Mono still shows a window closed in Load after a communication error.
+        If GlobalErrorFlag Then Exit Sub
         ' Each additional device window is offset by 40 pixels diagonally; device 1 stays in place
         ' and device 3 moves by 80, 80.
         Me.Location = New Point((Me.Location.X + (40 * (_devicenumber - 1))), (Me.Location.Y + (40 * (_devicenumber - 1))))
@@ -543,6 +551,8 @@ Partial Public Class PLUS2_64_Form
     ''' that notice be handled before the form closes.
     ''' </summary>
     Public Sub HeadDisconnected()
+        ' The reader raises it on its own thread: the window closes on its own.
+        If InvokeRequired Then BeginInvoke(New MethodInvoker(AddressOf HeadDisconnected)) : Return
         DeviceDisconnectedFlag = True
         FT_Close(COMHandle)
         RaiseEvent Head_Disconnected(_deviceserial)
@@ -555,6 +565,7 @@ Partial Public Class PLUS2_64_Form
     ''' Unlike HeadDisconnected, this path does not call FT_Close before closing the form.
     ''' </summary>
     Public Sub DeviceDisconnected()
+        If InvokeRequired Then BeginInvoke(New MethodInvoker(AddressOf DeviceDisconnected)) : Return
         DeviceDisconnectedFlag = True
         RaiseEvent Device_Disconnected(_deviceserial)
         System.Threading.Thread.Sleep(1000)
@@ -643,11 +654,8 @@ Partial Public Class PLUS2_64_Form
         EditLambdaForm.UserLambdaBTN6.Text = plus2formSettings.UserLambda6
         If String.Compare(plus2formSettings.UserLambda6, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN6.Enabled = True
 
-        Me.LambdaLBL.Text = plus2formSettings.SelectedLambda & "nm"
-        Me.LambdaTXT64.Text = "Wavelength: " & plus2formSettings.SelectedLambda & "nm"
-        ' The saved wavelength must be an integer string within Int16 range, or the conversion
-        ' throws.
-        LambdaSelected(Convert.ToInt16(plus2formSettings.SelectedLambda))
+        ' A saved wavelength that is no Int16 number (another window's "CO2") only shows.
+        LambdaTextChanged(plus2formSettings.SelectedLambda)
 
         ' The button whose text matches the saved wavelength exactly, using a case-sensitive
         ' comparison, is checked. If several buttons match, all of them are checked.

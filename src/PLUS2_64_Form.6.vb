@@ -57,7 +57,7 @@ Partial Public Class PLUS2_64_Form
             StatModeCMB.Enabled = False
             StatSaveBTN.Text = "STOP"
             StatSavingLBL64.Visible = True
-            ToolStripSeparator4.Visible = True
+            ToolStripSeparator10.Visible = True
             SavingStatBlinkingTimer.Enabled = True
         End If
 
@@ -75,7 +75,7 @@ Partial Public Class PLUS2_64_Form
         ' This restores the base colour so the label is in a known state next time. The blink tick
         ' toggles relative to LightSteelBlue.
         StatSavingLBL64.BackColor = Color.LightSteelBlue
-        ToolStripSeparator4.Visible = False
+        ToolStripSeparator10.Visible = False
         StatSavingLBL64.Visible = False
     End Sub
 
@@ -355,6 +355,7 @@ Partial Public Class PLUS2_64_Form
         If Plus2_64_EEPROM1.KEFUN = 9 Then
 
             EditLambdaForm.EditLambdaLBL.Text = "Edit Lambda from " & Plus2_64_EEPROM1.PDLIN & " nm to " & Plus2_64_EEPROM1.PDLFI & " nm"
+            EditLambdaForm.EditLambdaLBL.Visible = True
             EditLambdaForm.Limit_Min = Plus2_64_EEPROM1.PDLIN
             EditLambdaForm.Limit_Max = Plus2_64_EEPROM1.PDLFI
             EditLambdaForm.EditUserLambdaBTN1.Enabled = True

@@ -423,6 +423,9 @@ Public Class PLUS2_64_Samples
         D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Write_String(COMHDL, "*COMMAND:", 9, bytes_written)
         objwriter.Close()
         System.Threading.Thread.Sleep(500)
+        ' The stream's last binary frames are dropped: the next command's reply is read as a string,
+        ' which under Mono cannot hold bytes that are no valid characters.
+        D2XX_Unit_NET.FT_Purge(COMHDL, D2XX_Unit_NET.FT_PURGE_RX)
     End Sub
 
     ''' <summary>
@@ -472,6 +475,7 @@ Public Class PLUS2_64_Samples
             D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Read_Bytes(COMHDL, RxChar_iter, 1, RxDWord)
             If D2XX_Unit_NET.FT_Status <> D2XX_Unit_NET.FT_OK Then
                 ExitOnError()
+                Return
             End If
         End While
 
@@ -630,11 +634,13 @@ finceckA:
                 '0x23 is # and is the end of the line
                 If D2XX_Unit_NET.FT_Status <> D2XX_Unit_NET.FT_OK Then
                     ExitOnError()
+                    Return
                 End If
 
                 ' RxDWord 0 means the read returned no byte.
                 If RxDWord = 0 Then  'no byte received
                     ExitOnError()
+                    Return
                 End If
             End While
         Loop

@@ -9,10 +9,14 @@ Public Class Meter
     Public ReadOnly Data As New Dictionary(Of String, String)
     Public Property Temperature As Double = 25.3
     Public Property HeadIn As Boolean = True
+    ''' <summary>Plus2: the head is over temperature (status bit 3, "cool head").</summary>
+    Public Property Hot As Boolean
     ''' <summary>Relative amplitude of the noise on every reading.</summary>
     Public Property Noise As Double = 0.001
     Public Property Fast As Boolean
     Public Property Zeroed As Boolean
+    ''' <summary>A meter that does not answer: every command is ignored.</summary>
+    Public Property Silent As Boolean
     ''' <summary>POWER, FIT (host commands) or ENERGY (after a pulse).</summary>
     Public Property Mode As String = "POWER"
     ''' <summary>Wavelength slot chosen by *SETLAMn: (F96).</summary>
@@ -128,6 +132,7 @@ Public Class Meter
     End Sub
 
     Private Sub Answer(s As Socket, command As String)
+        If Silent Then Return
         Dim r As String = Reply(command)
         If r IsNot Nothing Then Send(s, Text.Encoding.ASCII.GetBytes(r & vbCr))
         If command = "*DATA:" Then
@@ -196,7 +201,7 @@ Public Class Meter
     Private Function Status(x100 As Double) As Integer
         Dim zeroDone As Boolean = Date.Now >= _zeroUntil
         If Not F38 Then Return If(zeroDone, 1, 0) Or If(HeadIn, 4, 0) Or If(CoverOpen AndAlso Description = "Calorimetro", 32, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
-        Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0)
+        Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0) Or If(Hot, 8, 0)
         For g = 0 To 2
             If Math.Abs(x100 / 10 ^ (2 - g)) > 65535 Then st = st Or (4096 << g)
         Next
