@@ -1,7 +1,7 @@
 Imports ORION
 
 ' PLUS2_64_Form, the Plus2 window in 64 mode, run as a user runs it: a simulated Plus2 plugged in,
-' ORION started, Ctrl+6 in StartForm, CONNECT. Saved settings are shared by every test run, so each
+' ORION started, Ctrl+6 in StartForm, CONNECT. The jobs share one window, so each
 ' test sets through the window what it checks.
 Public Class Plus2In64Mode
     Implements IDisposable
@@ -161,9 +161,9 @@ Public Class PLUS2_64_FormTests
         Assert.True(Until(Function() P.Shown() = "----- mW" And OnForm(W, Function() stats.OverflowLBL.Visible)), P.Shown())
         P.Meter.Power = 0.5
         Assert.True(Until(Function() P.Shown().EndsWith(" mW") And Not P.Shown().StartsWith("-")), P.Shown())
-        P.Meter.Hot = True
+        P.Meter.Temperature = 70
         Assert.True(Until(Function() OnForm(W, Function() W.PanelCOOL.Visible And W.COOL_LBL.Text = "COOL HEAD!") And P.Shown().StartsWith("-----")))
-        P.Meter.Hot = False
+        P.Meter.Temperature = 25.3
         Assert.True(Until(Function() OnForm(W, Function() Not W.PanelCOOL.Visible) And Not P.Shown().StartsWith("-")))
     End Sub
 
@@ -225,7 +225,7 @@ Public Class PLUS2_64_FormTests
         Dim dialog = OpenWavelengths()
         Dim button = OnForm(dialog, Function() dialog.Controls.Find("FixedLambdaBTN1", True).Concat(dialog.Controls.Find("FixedLambdaBTN2", True)).Concat(dialog.Controls.Find("UserLambdaBTN1", True)).Cast(Of CheckBox).First(Function(b) b.Text = lambda))
         Plus2In64Mode.Click(button)
-        Assert.True(Until(Function() Not OnForm(dialog, Function() dialog.Visible) And OnForm(W, Function() W.LambdaLBL.Text) = lambda & "nm"), OnForm(dialog, Function() dialog.Visible) & " " & OnForm(W, Function() W.LambdaLBL.Text))
+        Assert.True(Until(Function() Not OnForm(dialog, Function() dialog.Visible) And OnForm(W, Function() W.LambdaLBL.Text) = lambda & "nm"))
     End Sub
 
     ' 4. A fixed wavelength and a user wavelength change the reading by their coefficient.
@@ -472,7 +472,8 @@ Public Class PLUS2_64_FormEndTests
         End Try
     End Sub
 
-    ' 10. A head taken off while measuring: the notice, the window closes, StartForm shows NO HEAD.
+    ' 10. A head taken off while measuring: the notice, the window closes, StartForm shows NO HEAD
+    ' until it is fitted again.
     <Fact>
     Public Sub ARemovedHeadIsReported()
         Dim session As New Plus2In64Mode("FT6404", "640004")
@@ -482,6 +483,9 @@ Public Class PLUS2_64_FormEndTests
             Assert.Contains("head has been disconnected", lost.Result)
             Assert.True(Until(Function() session.Window.IsDisposed))
             Assert.True(Until(Function() OnForm(session.Start, Function() session.Start.Sensor1FamilyLBL.Text) = "NO HEAD"))
+            ' Fitted again, the panel shows it (StartForm stops polling the meter).
+            session.Meter.HeadIn = True
+            Assert.True(Until(Function() OnForm(session.Start, Function() session.Start.Sensor1FamilyLBL.Text) = "PM10-20D-HP-USB", 30))
         Finally
             session.Dispose()
         End Try
