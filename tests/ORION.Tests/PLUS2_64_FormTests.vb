@@ -519,6 +519,7 @@ Public Class PLUS2_64_FormEndTests
                            AddHandler f.MeClosed, Sub(serial) closed = serial
                            box = Answer("COM ERROR!", "OK")
                            Application.Run(f)
+                           f.Dispose() ' Mono keeps a form closed in Load among the open ones
                        End Sub)
             Assert.Contains("Critical Error in communication with sensor", box.Result)
             Assert.Equal("FT6406", closed)
