@@ -224,8 +224,11 @@ Public Class PLUS2_64_FormTests
     Private Sub PickWavelength(lambda As String)
         Dim dialog = OpenWavelengths()
         Dim button = OnForm(dialog, Function() dialog.Controls.Find("FixedLambdaBTN1", True).Concat(dialog.Controls.Find("FixedLambdaBTN2", True)).Concat(dialog.Controls.Find("UserLambdaBTN1", True)).Cast(Of CheckBox).First(Function(b) b.Text = lambda))
-        Plus2In64Mode.Click(button)
-        Assert.True(Until(Function() Not OnForm(dialog, Function() dialog.Visible) And OnForm(W, Function() W.LambdaLBL.Text) = lambda & "nm"))
+        ' Clicked again while the dialog still shows: under load a first click can come before it is ready.
+        Assert.True(Until(Function()
+                              If dialog.Visible Then Plus2In64Mode.Click(button)
+                              Return Not dialog.Visible And OnForm(W, Function() W.LambdaLBL.Text) = lambda & "nm"
+                          End Function))
     End Sub
 
     ' 4. A fixed wavelength and a user wavelength change the reading by their coefficient.
