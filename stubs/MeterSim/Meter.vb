@@ -13,6 +13,8 @@ Public Class Meter
     Public Property Noise As Double = 0.001
     Public Property Fast As Boolean
     Public Property Zeroed As Boolean
+    ''' <summary>A meter that does not answer: every command is ignored.</summary>
+    Public Property Silent As Boolean
     ''' <summary>POWER, FIT (host commands) or ENERGY (after a pulse).</summary>
     Public Property Mode As String = "POWER"
     ''' <summary>Wavelength slot chosen by *SETLAMn: (F96).</summary>
@@ -129,6 +131,7 @@ Public Class Meter
     End Sub
 
     Private Sub Answer(s As Socket, command As String)
+        If Silent Then Return
         Dim r As String = Reply(command)
         If r IsNot Nothing Then Send(s, Text.Encoding.ASCII.GetBytes(r & vbCr))
         If command = "*DATA:" Then
