@@ -144,29 +144,6 @@ Partial Public Class Plus2FORMOLD
 
     End Sub
 
-    Private Function onlyNumbers(ByVal KeyChar As Char) As Boolean
-        Dim Permitted As String = "0123456789-.,"
-        ' Returns True for a character that must be rejected, because the caller stores the result
-        ' in e.Handled. Backspace (8) and Enter (13) always pass.
-        If Permitted.IndexOf(KeyChar) = -1 And Asc(KeyChar) <> 8 And Asc(KeyChar) <> 13 Then
-            Return True
-        Else
-            Return False
-        End If
-    End Function
-
-    ''' <summary>
-    ''' Same filter without the minus sign, so a negative average cannot be typed.
-    ''' </summary>
-    Private Function onlyNumbers2(ByVal KeyChar As Char) As Boolean
-        Dim Permitted As String = "0123456789.,"
-        If Permitted.IndexOf(KeyChar) = -1 And Asc(KeyChar) <> 8 And Asc(KeyChar) <> 13 Then
-            Return True
-        Else
-            Return False
-        End If
-    End Function
-
     Private Sub AverageTXT_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AverageTXT.KeyPress
 
         e.Handled = onlyNumbers2(e.KeyChar)

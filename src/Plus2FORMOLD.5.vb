@@ -58,8 +58,19 @@ Partial Public Class Plus2FORMOLD
         TrendGraph.IsPLUS2 = True
         Plus2Samples1OLD.StatCTRL = StatisticsCTRL1
 
+        AddHandler EditLambdaFormOLD.LambdaTextchanged, AddressOf LambdaTextChanged
+        AddHandler EditLambdaFormOLD.UserLambda1Added, Sub(UserLambda) plus2formSettings.UserLambda1 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda2Added, Sub(UserLambda) plus2formSettings.UserLambda2 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda3Added, Sub(UserLambda) plus2formSettings.UserLambda3 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda4Added, Sub(UserLambda) plus2formSettings.UserLambda4 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda5Added, Sub(UserLambda) plus2formSettings.UserLambda5 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda6Added, Sub(UserLambda) plus2formSettings.UserLambda6 = UserLambda
+        AddHandler Plus2Samples1OLD.SetLedColorEnergy, AddressOf SetLedColorEnergy
+        AddHandler Plus2Samples1OLD.SetLedColorFIT, AddressOf SetLedColorFIT
         AddHandler Plus2Samples1OLD.DeviceDisconnected, AddressOf DeviceDisconnected
         AddHandler Plus2Samples1OLD.HeadDisconnected, AddressOf HeadDisconnected
+        AddHandler DataLogging1.TimedLogStopped, AddressOf TimedLogStopped
+        AddHandler DataLogging1.SetGraphForTimedLog, AddressOf SetGraphForTimedLog
     End Sub
 
     Private Sub Plus2FORMOLD_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
@@ -90,6 +101,19 @@ Partial Public Class Plus2FORMOLD
             AccStatusLBL.Text = "Response Time: ACCELERATED"
             AccStatusLBL.BackColor = Color.LightSteelBlue
         End If
+
+        ' The user wavelengths and the one selected are this head's saved ones.
+        Dim UserButtons As CheckBox() = {EditLambdaFormOLD.UserLambdaBTN1, EditLambdaFormOLD.UserLambdaBTN2, EditLambdaFormOLD.UserLambdaBTN3, EditLambdaFormOLD.UserLambdaBTN4, EditLambdaFormOLD.UserLambdaBTN5, EditLambdaFormOLD.UserLambdaBTN6}
+        Dim UserLambdas As String() = {plus2formSettings.UserLambda1, plus2formSettings.UserLambda2, plus2formSettings.UserLambda3, plus2formSettings.UserLambda4, plus2formSettings.UserLambda5, plus2formSettings.UserLambda6}
+        For i As Integer = 0 To 5
+            UserButtons(i).Text = UserLambdas(i)
+            UserButtons(i).Enabled = UserLambdas(i) <> "-----"
+        Next
+        Dim SelectedLambda As String = plus2formSettings.SelectedLambda
+        LambdaTextChanged(SelectedLambda)
+        For Each Btn In UserButtons.Concat({EditLambdaFormOLD.FixedLambdaBTN1, EditLambdaFormOLD.FixedLambdaBTN2, EditLambdaFormOLD.FixedLambdaBTN3, EditLambdaFormOLD.FixedLambdaBTN4})
+            Btn.Checked = Btn.Text = SelectedLambda
+        Next
 
         ' The meter starts on the automatic range.
         RangeAuto.Checked = True
@@ -138,6 +162,7 @@ Partial Public Class Plus2FORMOLD
         Plus2Samples1OLD.COTEA = Plus2EEPROMOLD1.COTEA
         Plus2Samples1OLD.COTEB = Plus2EEPROMOLD1.COTEB
         LambdaCoeffArray = Plus2EEPROMOLD1.LambdaCoefficients
+        SetLambdaSlideMenu()
         EEPROMForm.EEPROM = Plus2EEPROMOLD1
         EEPROMBTN.Enabled = True
     End Sub
@@ -202,6 +227,15 @@ Partial Public Class Plus2FORMOLD
         SetCTRLSMaxRanges()
     End Sub
 
+    ''' <summary>
+    ''' 1, 10 or 100: the range chosen, or on the automatic range the reader's channel (its
+    ''' pulses and FIT values read on x10).
+    ''' </summary>
+    Private Function RangeInUse() As Integer
+        If Gain <> 2 Then Return Gain
+        Return If(MeasureMode = 1, Plus2Samples1OLD.AutoGain, 10)
+    End Function
+
     Public Sub SetGainRanges()
         Plus2Samples1OLD.SelectedGain = SelectedGain
     End Sub
@@ -222,14 +256,14 @@ Partial Public Class Plus2FORMOLD
     ''' range is on it, reads in milli-units); every display gets the unit.
     ''' </summary>
     Public Sub DefineMeasurementUnit()
-        If Gain = 100 Or (Gain = 2 And Plus2Samples1OLD.AutoGain = 100) Then
+        oldvalue = RangeInUse()
+        If oldvalue = 100 Then
             MeasureUnitPrefix = _RangesMeasUnitPrefix100
             SampleMultiplyFactor = _RangesMulFact100
         Else
             MeasureUnitPrefix = _RangesMeasUnitPrefix
             SampleMultiplyFactor = _RangesMulFact
         End If
-        oldvalue = Plus2Samples1OLD.AutoGain
         Number.MeasureUnit = MeasureUnitPrefix & MeasureUnit
         Graphnumber.MeasureUnit = MeasureUnitPrefix & MeasureUnit
         StatisticsCTRL1.MeasureUnit = MeasureUnitPrefix & MeasureUnit
@@ -243,8 +277,7 @@ Partial Public Class Plus2FORMOLD
     ''' Bar, needle and graph scales run to the full scale of the range in use.
     ''' </summary>
     Public Sub SetCTRLSMaxRanges()
-        Dim RangeGain As Integer = If(Gain = 2, Plus2Samples1OLD.AutoGain, Gain)
-        Dim FullScale As Double = Math.Round(If(MeasureMode = 2, Plus2EEPROMOLD1.FSSCJ, Plus2EEPROMOLD1.FSSCH) * 10 / RangeGain * MultiplyFactor / _area, 3)
+        Dim FullScale As Double = Math.Round(If(MeasureMode = 2, Plus2EEPROMOLD1.FSSCJ, Plus2EEPROMOLD1.FSSCH) * 10 / RangeInUse() * MultiplyFactor / _area, 3)
         TrendGraph.YMinRealD = 0
         TrendGraph.YMinVisualD = 0
         TrendGraph.YMin_TXTBX.Text = 0
@@ -289,19 +322,19 @@ Partial Public Class Plus2FORMOLD
     End Sub
 
     ''' <summary>
-    ''' 1 number, 2 trend (energy and FIT: one point per pulse), 3 needle (power only); the
-    ''' thermometer's column only for a head with a thermistor.
+    ''' 1 number, 2 trend (energy and FIT: one point per pulse) with the small number, 3 needle
+    ''' (power); the thermometer's column only for a head with a thermistor.
     ''' </summary>
     Public Sub SetDisplayVisible()
         TableLayoutPanel1.ColumnStyles(2).Width = If(Termi, 75, 0)
-        Number.Visible = DisplayMode = 1
+        ' No needle in energy and FIT: the number shows instead.
+        Number.Visible = DisplayMode = 1 Or (DisplayMode = 3 And MeasureMode <> 1)
         TrendGraph.Visible = DisplayMode = 2 And MeasureMode = 1
         EnergyFitChart.Visible = DisplayMode = 2 And MeasureMode <> 1
         NeedleGraph1.Visible = DisplayMode = 3 And MeasureMode = 1
         Graphnumber.Visible = DisplayMode = 2
-        ' Without the small number the statistics take its column too.
-        TableLayoutPanel1.SetCellPosition(StatisticsCTRL1, New TableLayoutPanelCellPosition(If(DisplayMode = 2, 1, 0), 0))
-        TableLayoutPanel1.SetColumnSpan(StatisticsCTRL1, If(DisplayMode = 2, 1, 2))
+        ' Without the small number its column closes and the statistics take its room.
+        TableLayoutPanel1.ColumnStyles(0).Width = If(DisplayMode = 2, 310, 0)
         If DisplayMode = 1 Then Number.SetLines()
         If DisplayMode = 2 And MeasureMode = 1 Then
             TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
@@ -323,9 +356,10 @@ Partial Public Class Plus2FORMOLD
     ''' </summary>
     Private Sub UpdateDisplay()
         ' The automatic range changed channel: new unit prefix and scales.
-        If Gain = 2 And Plus2Samples1OLD.AutoGain <> oldvalue Then
+        If RangeInUse() <> oldvalue Then
             DefineMeasurementUnit()
             SetCTRLSMaxRanges()
+            Offset(OffSetCHKBX.Checked, True)
         End If
         StatisticsCTRL1.Area = _area
         DataLogging1.OverFlowAlarm = Plus2Samples1OLD.Overflow
@@ -336,7 +370,7 @@ Partial Public Class Plus2FORMOLD
             Number.NumericValueLBL.Text = "-----"
             Graphnumber.NumValueLBL.Text = "-----"
             Number.NumericSlideVal = 9999999
-            StatisticsCTRL1.OverflowLBL.Text = If(Plus2Samples1OLD.Cool, "COOL HEAD!!", "OVERFLOW")
+            StatisticsCTRL1.OverflowLBL.Text = If(Plus2Samples1OLD.Cool, "COOL HEAD!!", "OVERFLOW!!")
             StatisticsCTRL1.OverflowLBL.BringToFront()
             If Plus2Samples1OLD.Cool Then PanelCOOL.BringToFront()
             Exit Sub
@@ -348,7 +382,7 @@ Partial Public Class Plus2FORMOLD
         TrendGraph.Precision = Decimals
         StatisticsCTRL1.Precision = Decimals
         DataLogging1.Precision = Decimals
-        DataLogging1.Gain = If(Gain = 2, Plus2Samples1OLD.AutoGain, Gain)
+        DataLogging1.Gain = RangeInUse()
         StatisticsCTRL1.Gain = DataLogging1.Gain
         If Termi Then
             Thermo2.Value = Plus2Samples1OLD.Temperature
@@ -402,8 +436,13 @@ Partial Public Class Plus2FORMOLD
         Plus2Samples1OLD.StartReading(InitAlgo1Flag)
     End Sub
 
+    ''' <summary>
+    ''' The frames already sent are dropped: read as text they are not characters (Mono throws on
+    ''' them).
+    ''' </summary>
     Public Sub StopReadingData()
         Plus2Samples1OLD.StopReading()
+        FT_Purge(COMHandle, FT_PURGE_RX)
         TimerAcquisition.Enabled = False
     End Sub
 #End Region

@@ -416,7 +416,7 @@ Public Class Plus2SAMPLESOLD
         'Start ReadDataThread if not already started
         If ReadDataThread.ThreadState = Threading.ThreadState.Unstarted Then ReadDataThread.Start()
         'Restart ReadDataThread if already closed
-        If ReadDataThread.ThreadState = Threading.ThreadState.Stopped Or ReadDataThread.ThreadState = Threading.ThreadState.Aborted Then
+        If (ReadDataThread.ThreadState And (Threading.ThreadState.Stopped Or Threading.ThreadState.Aborted)) <> 0 Then
             ' A stopped or aborted thread cannot be started again, so a new one is created. While
             ' the previous thread is still running or only abort-requested, neither branch matches
             ' and no thread starts.

@@ -9,6 +9,8 @@ Public Class Meter
     Public ReadOnly Data As New Dictionary(Of String, String)
     Public Property Temperature As Double = 25.3
     Public Property HeadIn As Boolean = True
+    ''' <summary>Plus2: the head is over temperature (status bit 3, "cool head").</summary>
+    Public Property Hot As Boolean
     ''' <summary>Relative amplitude of the noise on every reading.</summary>
     Public Property Noise As Double = 0.001
     Public Property Fast As Boolean
@@ -186,9 +188,11 @@ Public Class Meter
         Return If(Description = "Calorimetro", v / 1000, v)
     End Function
 
-    ''' <summary>F38 x100-channel counts, the inverse of the host's Algo3 maths (protocol.md §4.5).</summary>
+    ''' <summary>F38 x100-channel counts, the inverse of the host's Algo3 maths (protocol.md §4.5); a Plus2 with
+    ''' firmware 0-4 inverts the old reader's (64-count means over 128·32768/7/64, C = COTEA·T + COTEB).</summary>
     Private Function Counts() As Double
         If Not F38 Then Return 0
+        If Description = "Plus2" AndAlso CInt(Firmware) < 5 Then Return Math.Round(Signal() * Value("*WSENS:") * 128 * 32768 / 7 / 64 / (Value("*COTEA:") * Temperature + Value("*COTEB:")))
         Dim coteb As Double = Value("*COTEB:")
         Return Math.Round(Signal() * Value("*WSENS:") * CountsPerUnit / (coteb + (1 - coteb) / 20 * Temperature))
     End Function
@@ -196,7 +200,7 @@ Public Class Meter
     Private Function Status(x100 As Double) As Integer
         Dim zeroDone As Boolean = Date.Now >= _zeroUntil
         If Not F38 Then Return If(zeroDone, 1, 0) Or If(HeadIn, 4, 0) Or If(CoverOpen AndAlso Description = "Calorimetro", 32, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
-        Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0)
+        Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0) Or If(Hot, 8, 0)
         For g = 0 To 2
             If Math.Abs(x100 / 10 ^ (2 - g)) > 65535 Then st = st Or (4096 << g)
         Next

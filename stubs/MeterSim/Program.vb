@@ -1,5 +1,5 @@
 ' Stand-in for one meter, run by hand: MeterSim description serial headName headSerial firmware [hardware]
-' Lines on standard input: "<W>" or "<W>W" power, "<J>J" one pulse, "head out", "head in", "temp <°C>",
+' Lines on standard input: "<W>" or "<W>W" power, "<J>J" one pulse, "head out", "head in", "head hot", "head cool", "temp <°C>",
 ' "flow <l/s>", "cover open", "cover closed", "quit". Ctrl+C, SIGTERM or "quit" unplugs it; the end of the input does not.
 
 Module Program
@@ -13,6 +13,8 @@ Module Program
                                         Dim d As Double = 0
                                         If w = "head out" OrElse w = "head in" Then
                                             m.HeadIn = w = "head in"
+                                        ElseIf w = "head hot" OrElse w = "head cool" Then
+                                            m.Hot = w = "head hot"
                                         ElseIf w.StartsWith("temp ") Then
                                             m.Temperature = Double.Parse(w.Substring(5), CultureInfo.InvariantCulture)
                                         ElseIf w.StartsWith("flow ") Then
