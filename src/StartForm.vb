@@ -189,6 +189,12 @@ Public Class StartForm
                     SymedorDevices += 1
                     LPDevicesFound += 1
                     Generic_FTDI_serialnumber = GetFTDISerial(i)
+                    ' The limit is checked before the fifth meter would need a fifth slot.
+                    If SymedorDevices > 4 Then
+                        MessageBox.Show("Too many devices connected. Maximum number of connected devices is 4", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Application.Exit()
+                        Exit Sub
+                    End If
                     ' Slots are filled in discovery order: the nth meter found goes to
                     ' LpSensorList(n - 1) and to panel n.
                     LpSensorList(SymedorDevices - 1) = New LP_Sensor_Class
@@ -196,11 +202,6 @@ Public Class StartForm
                     LpSensorList(SymedorDevices - 1).PositionAvailable = False
                     SerialsPresent.Add(Generic_FTDI_serialnumber)
                     SerialsAvailable.Add(Generic_FTDI_serialnumber)
-                    If SymedorDevices > 4 Then
-                        MessageBox.Show("Too many devices connected. Maximum number of connected devices is 4", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        Application.Exit()
-                        Exit Sub
-                    End If
                     SensorFoundLBL.Text = "Sensors found: " & SymedorDevices
                     '--->> Correzione della visualizzazione
                     SetElectronicPicture(Generic_FTDI_Description, Generic_FTDI_serialnumber, SymedorDevices)
@@ -920,6 +921,8 @@ Public Class StartForm
 
     '--->> Questo porta la scritta no head ed abbassa il flag di connected
     Private Sub HeadDisconnected(LPSerialBoard As String)
+        ' Raised from a device window's thread: handled on this form's own.
+        If InvokeRequired Then Invoke(Sub() HeadDisconnected(LPSerialBoard)) : Exit Sub
         ' Marks the head as missing on the matching panel, makes the meter connectable again and
         ' starts a thread that waits for a head to be fitted. CheckForHeadInsertionThread keeps
         ' only the latest thread started.
@@ -1118,6 +1121,8 @@ Public Class StartForm
 
     '--->> Quando uno strumento viene chiuso il suo parallelo viene resettato su connesso e riportato nella lista di quelli disponibili
     Private Sub ChildFormClosed(ByVal SensorSerial As String)
+        ' Raised from a device window's thread: handled on this form's own.
+        If InvokeRequired Then Invoke(Sub() ChildFormClosed(SensorSerial)) : Exit Sub
         ' Resets the panel of the closed window to unticked and connectable, and returns its
         ' serial to SerialsAvailable. With only one meter, the whole program then closes.
         If String.Compare(SensorSerial, Serial1Board.Text) = 0 Then
@@ -1164,6 +1169,8 @@ Public Class StartForm
 
     '--->> Coi Plug non si dovrebbe mai entrare visto che l'utente non ha possibilità  di spegnerli, ma solo di disconnetterli
     Private Sub Child_Device_Disconnected(ByVal SensorSerial As String)
+        ' Raised from a device window's thread: handled on this form's own.
+        If InvokeRequired Then Invoke(Sub() Child_Device_Disconnected(SensorSerial)) : Exit Sub
         ' Precondition: the serial must be in SerialsPresent. Otherwise IndexOf gives -1 and
         ' RemoveAt throws.
         Dim serialremove As Integer = SerialsPresent.IndexOf(SensorSerial)

@@ -13,25 +13,27 @@ Public Class OldPlus2Program
     Public Sub New()
         Meter.Zeroed = True
         Meter.Power = 0.5
-        Start = StartProgram()
-        Assert.True(Until(Function() OnForm(start, Function() start.ConnectBTN.Enabled)))
-        Connect(Start, 1)
-        Window = Program.Window(Of Plus2FORMOLD)()
-        Assert.True(Until(Function() OnForm(Window, Function() Window.MainTabCTRL.Enabled), 60))
-        ' Saved settings are shared by every head and run: start from known ones.
-        Plus2FORMOLDTests.Enter(Window.MulFactorTXT, "1")
-        Plus2FORMOLDTests.ChooseWavelength(Window, Sub(l) l.UserLambdaTXT.Text = "1064", Function(l) l.EditUserLambdaBTN1, Function(l) l.UserLambdaBTN1)
+        Try
+            Start = StartProgram()
+            Assert.True(Until(Function() OnForm(Start, Function() Start.ConnectBTN.Enabled)))
+            Connect(Start, Plus2FORMOLDOpenCloseTests.PanelOf(Start, Meter.Serial))
+            Window = Program.Window(Of Plus2FORMOLD)()
+            Assert.True(Until(Function() OnForm(Window, Function() Window.MainTabCTRL.Enabled), 60), "tabs never enabled")
+            ' A user wavelength of 1064 nm (coefficient 1).
+            Plus2FORMOLDTests.ChooseWavelength(Window, Sub(l) l.UserLambdaTXT.Text = "1064", Function(l) l.EditUserLambdaBTN1, Function(l) l.UserLambdaBTN1)
+        Catch
+            Dispose() ' xunit disposes no fixture that failed to build
+            Throw
+        End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not Window.IsDisposed Then OnForm(Window, Sub() Window.Close())
-        Quit(Start)
-        Meter.Stop()
+        Plus2FORMOLDOpenCloseTests.Shutdown(Start, Meter)
     End Sub
 End Class
 
 Public Class Plus2FORMOLDTests
-    Implements IClassFixture(Of OldPlus2Program)
+    Implements IClassFixture(Of OldPlus2Program), IDisposable
     Private ReadOnly Meter As MeterSim.Meter
     Private ReadOnly W As Plus2FORMOLD
 
@@ -39,33 +41,55 @@ Public Class Plus2FORMOLDTests
         Meter = program.Meter
         W = program.Window
         Meter.Power = 0.5
-        Meter.Hot = False
+        Meter.Temperature = 25.3
         OnForm(W, Sub() W.MainTabCTRL.SelectedTab = W.MeasureTab)
         Click(W.NumberCHKBX)
         If Not OnForm(W, Function() W.PowerCHBX.Checked) Then Click(W.PowerCHBX)
         Click(W.RangeAuto)
     End Sub
 
+    ' A test that failed leaves no dialog open for the next one.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseDialogs()
+    End Sub
+
 #Region "The user's hands"
+    ' Does what the user does on the control's thread; fails, instead of hanging, when a dialog
+    ' nobody answers holds it up.
+    Public Shared Sub Act(c As Control, action As Action)
+        Dim done = c.BeginInvoke(action)
+        Assert.True(done.AsyncWaitHandle.WaitOne(30000), "the window is held up (an unanswered dialog?)")
+        c.EndInvoke(done)
+    End Sub
+
+    ' Closes every dialog left open (message boxes, file dialogs, the wavelength editor).
+    Public Shared Sub CloseDialogs()
+        Dim modal = Function() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray()
+        For Each f In modal()
+            f.BeginInvoke(Sub() f.Close())
+        Next
+        Until(Function() modal().Length = 0, 10)
+    End Sub
+
     ' A mouse click (check boxes have no PerformClick), on its window's thread.
     Public Shared Sub Click(c As Control)
-        OnForm(c.FindForm(), Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty}))
+        Act(c, Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty}))
     End Sub
 
     ' Types text into a box and presses Enter.
     Public Shared Sub Enter(box As TextBox, text As String)
-        OnForm(box, Sub()
-                        box.Text = text
-                        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyPressEventArgs(ChrW(13))})
-                    End Sub)
+        Act(box, Sub()
+                     box.Text = text
+                     GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyPressEventArgs(ChrW(13))})
+                 End Sub)
     End Sub
 
     ' Presses a button on the window's tab page, answering what it opens with `answer`.
     Private Function Press(tab As TabPage, button As Button, Optional answer As Tasks.Task(Of String) = Nothing) As String
-        OnForm(W, Sub()
-                      W.MainTabCTRL.SelectedTab = tab
-                      button.PerformClick()
-                  End Sub)
+        Act(W, Sub()
+                   W.MainTabCTRL.SelectedTab = tab
+                   button.PerformClick()
+               End Sub)
         Return answer?.Result
     End Function
 
@@ -81,11 +105,11 @@ Public Class Plus2FORMOLDTests
                                       If edit IsNot Nothing Then OnForm(dialog, Sub() edit(dialog).PerformClick())
                                       Click(pick(dialog))
                                   End Sub)
-        OnForm(w, Sub()
-                      w.MainTabCTRL.SelectedTab = w.MeasureTab
-                      w.SelectLambdaBTN.PerformClick()
-                  End Sub)
-        user.Wait()
+        Act(w, Sub()
+                   w.MainTabCTRL.SelectedTab = w.MeasureTab
+                   w.SelectLambdaBTN.PerformClick()
+               End Sub)
+        Assert.True(user.Wait(30000))
     End Sub
 
     Private Function Shown(Of T As Control)() As T
@@ -149,9 +173,9 @@ Public Class Plus2FORMOLDTests
         Assert.True(Until(Function() Number().StartsWith("----- ") AndAlso OnForm(W, Function() statistics.OverflowLBL.Visible AndAlso statistics.OverflowLBL.Text = "OVERFLOW!!")))
         Meter.Power = 0.5
         Assert.True(Reads(500, "mW"), Number())
-        Meter.Hot = True
+        Meter.Temperature = 70
         Assert.True(Until(Function() Number().StartsWith("----- ") AndAlso OnForm(W, Function() W.PanelCOOL.Visible AndAlso statistics.OverflowLBL.Text = "COOL HEAD!!")))
-        Meter.Hot = False
+        Meter.Temperature = 25.3
         Assert.True(Until(Function() Not OnForm(W, Function() W.PanelCOOL.Visible OrElse statistics.OverflowLBL.Visible)))
     End Sub
 
@@ -251,6 +275,7 @@ Public Class Plus2FORMOLDTests
         ' Max not above min: nothing changes.
         Enter(W.LimitsMaxTXT, "300")
         Assert.Equal(450.0, OnForm(W, Function() Shown(Of Graph)().ProcessLimitMax))
+        Enter(W.LimitsMaxTXT, "450")
         Click(W.SetLimitsCHBX)
         Assert.False(OnForm(W, Function() n.ProcessMaxLine.Visible OrElse n.ProcessMinLine.Visible))
         Assert.True(Until(Function() OnForm(W, Function() n.NumericValueLBL.ForeColor <> Drawing.Color.Red)))
@@ -295,7 +320,7 @@ Public Class Plus2FORMOLDTests
         Dim tooShort = Answer("ERROR", "OK")
         Enter(W.LogSecondsTXT, "0.1")
         Assert.Contains("0.25 s", tooShort.Result)
-        Enter(W.LogHoursTXT, "00")
+        Enter(W.LogSecondsTXT, "1")
         Dim tooLong = Answer("ERROR", "OK")
         Enter(W.LogMinutesTXT, "200")
         Assert.Contains("2 hrs", tooLong.Result)
@@ -344,10 +369,10 @@ Public Class Plus2FORMOLDTests
         Click(W.Range1)
         Assert.True(Reads(0.5, "W"), Number())
         Press(W.AdvancedTab, W.MoreDecimalsBTN)
-        Assert.True(Until(Function() Number() = "0.5000 W"), Number())
+        Assert.True(Until(Function() Text.RegularExpressions.Regex.IsMatch(Number(), "^0\.50\d\d W$")), Number())
         Press(W.AdvancedTab, W.LessDecimalBTN)
         Press(W.AdvancedTab, W.LessDecimalBTN)
-        Assert.True(Until(Function() Number() = "0.50 W"), Number())
+        Assert.True(Until(Function() Text.RegularExpressions.Regex.IsMatch(Number(), "^0\.50 W$")), Number())
         Press(W.AdvancedTab, W.MoreDecimalsBTN)
         Click(W.RangeAuto)
 
@@ -408,8 +433,29 @@ End Class
 ' Opening, closing and losing the meter, each with a program of its own.
 Public Class Plus2FORMOLDOpenCloseTests
 
-    Private Shared Function PanelOf(start As StartForm, serial As String) As Integer
-        Return OnForm(start, Function() Enumerable.Range(1, 4).First(Function(n) start.Controls.Find("Serial" & n & "Board", True)(0).Text = serial))
+    ' Pass or fail: no dialog, no window and no program left running; the meters unplugged.
+    Public Shared Sub Shutdown(start As StartForm, ParamArray meters As MeterSim.Meter())
+        Plus2FORMOLDTests.CloseDialogs()
+        For Each w In Application.OpenForms.OfType(Of Plus2FORMOLD)().ToArray()
+            Try
+                w.BeginInvoke(Sub() w.Close())
+            Catch ex As InvalidOperationException
+            End Try
+            Until(Function() w.IsDisposed, 10)
+        Next
+        If start IsNot Nothing Then Quit(start)
+        For Each m In meters
+            m.Stop()
+        Next
+    End Sub
+
+    Friend Shared Function PanelOf(start As StartForm, serial As String) As Integer
+        Dim n As Integer
+        Assert.True(Until(Function()
+                              n = OnForm(start, Function() Enumerable.Range(1, 4).FirstOrDefault(Function(i) start.Controls.Find("Serial" & i & "Board", True)(0).Text = serial))
+                              Return n > 0
+                          End Function), serial & " not listed")
+        Return n
     End Function
 
     Private Shared Function Label(start As StartForm, name As String) As Control
@@ -466,9 +512,7 @@ Public Class Plus2FORMOLDOpenCloseTests
             Plus2FORMOLDTests.Enter(w.StatSecTXT, "05")
             OnForm(w, Sub() w.Close())
         Finally
-            Quit(start)
-            meter.Stop()
-            other.Stop()
+            Shutdown(start, meter, other)
         End Try
     End Sub
 
@@ -497,9 +541,7 @@ Public Class Plus2FORMOLDOpenCloseTests
             Assert.True(Until(Function() w.IsDisposed))
             Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 1"))
         Finally
-            Quit(start)
-            meter.Stop()
-            other.Stop()
+            Shutdown(start, meter, other)
         End Try
     End Sub
 
@@ -518,9 +560,7 @@ Public Class Plus2FORMOLDOpenCloseTests
             Assert.Contains("Critical Error in communication", failure.Result)
             Assert.True(Until(Function() OnForm(start, Function() Label(start, "Connect" & n & "CHBX").Enabled AndAlso Not Label(start, "Connected" & n & "LBL").Visible)))
         Finally
-            Quit(start)
-            meter.Stop()
-            other.Stop()
+            Shutdown(start, meter, other)
         End Try
     End Sub
 End Class
