@@ -2,64 +2,26 @@ Imports System.Globalization
 Imports System.Reflection
 Imports ORION
 
-' A user at Plus2FORMOLD, the window StartForm opens for a Plus2 with firmware 0-4 (0.5 W on the
-' head; the automatic range reads it on x100, in mW).
-Public Class OldPlus2Program
-    Implements IDisposable
-    Public ReadOnly Meter As MeterSim.Meter = Plug("Plus2", "FTOLD1", "PM10D20U", "510001", "03")
-    Public ReadOnly Start As StartForm
-    Public ReadOnly Window As Plus2FORMOLD
-
-    Public Sub New()
-        Meter.Zeroed = True
-        Meter.Power = 0.5
-        Try
-            Start = StartProgram()
-            Assert.True(Until(Function() OnForm(Start, Function() Start.ConnectBTN.Enabled)))
-            Connect(Start, Plus2FORMOLDOpenCloseTests.PanelOf(Start, Meter.Serial))
-            Window = Program.Window(Of Plus2FORMOLD)()
-            Assert.True(Until(Function() OnForm(Window, Function() Window.MainTabCTRL.Enabled), 60), "tabs never enabled")
-            ' A user wavelength of 1064 nm (coefficient 1).
-            Plus2FORMOLDTests.ChooseWavelength(Window, Sub(l) l.UserLambdaTXT.Text = "1064", Function(l) l.EditUserLambdaBTN1, Function(l) l.UserLambdaBTN1)
-        Catch
-            Dispose() ' xunit disposes no fixture that failed to build
-            Throw
-        End Try
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Plus2FORMOLDOpenCloseTests.Shutdown(Start, Meter)
-    End Sub
-End Class
-
-Public Class Plus2FORMOLDTests
-    Implements IClassFixture(Of OldPlus2Program), IDisposable
-    Private ReadOnly Meter As MeterSim.Meter
-    Private ReadOnly W As Plus2FORMOLD
-
-    Public Sub New(program As OldPlus2Program)
-        Meter = program.Meter
-        W = program.Window
-        Meter.Power = 0.5
-        Meter.Temperature = 25.3
-        OnForm(W, Sub() W.MainTabCTRL.SelectedTab = W.MeasureTab)
-        Click(W.NumberCHKBX)
-        If Not OnForm(W, Function() W.PowerCHBX.Checked) Then Click(W.PowerCHBX)
-        Click(W.RangeAuto)
-    End Sub
-
-    ' A test that failed leaves no dialog open for the next one.
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseDialogs()
-    End Sub
-
-#Region "The user's hands"
+' The user's hands at the program, for the tests of Plus2FORMOLD.
+Public MustInherit Class OldPlus2User
     ' Does what the user does on the control's thread; fails, instead of hanging, when a dialog
     ' nobody answers holds it up.
-    Public Shared Sub Act(c As Control, action As Action)
-        Dim done = c.BeginInvoke(action)
+    Public Shared Function OnForm(Of T)(c As Control, fn As Func(Of T)) As T
+        If Not c.InvokeRequired Then Return fn()
+        Dim done = c.BeginInvoke(fn)
         Assert.True(done.AsyncWaitHandle.WaitOne(30000), "the window is held up (an unanswered dialog?)")
-        c.EndInvoke(done)
+        Return CType(c.EndInvoke(done), T)
+    End Function
+
+    Public Shared Sub Act(c As Control, action As Action)
+        OnForm(c, Function()
+                      action()
+                      Return True
+                  End Function)
+    End Sub
+
+    Public Shared Sub OnForm(c As Control, action As Action)
+        Act(c, action)
     End Sub
 
     ' Closes every dialog left open (message boxes, file dialogs, the wavelength editor).
@@ -84,6 +46,86 @@ Public Class Plus2FORMOLDTests
                  End Sub)
     End Sub
 
+    ' Pass or fail: no dialog, no window and no program left running; the meters unplugged.
+    Public Shared Sub Shutdown(start As StartForm, ParamArray meters As MeterSim.Meter())
+        CloseDialogs()
+        For Each w In Application.OpenForms.OfType(Of Plus2FORMOLD)().ToArray()
+            Try
+                w.BeginInvoke(Sub() w.Close())
+            Catch ex As InvalidOperationException
+            End Try
+            Until(Function() w.IsDisposed, 10)
+        Next
+        If start IsNot Nothing Then Tasks.Task.Run(Sub() Quit(start)).Wait(30000)
+        For Each m In meters
+            m.Stop()
+        Next
+    End Sub
+
+    Public Shared Function PanelOf(start As StartForm, serial As String) As Integer
+        Dim n As Integer
+        Assert.True(Until(Function()
+                              n = OnForm(start, Function() Enumerable.Range(1, 4).FirstOrDefault(Function(i) start.Controls.Find("Serial" & i & "Board", True)(0).Text = serial))
+                              Return n > 0
+                          End Function), serial & " not listed")
+        Return n
+    End Function
+End Class
+
+' A user at Plus2FORMOLD, the window StartForm opens for a Plus2 with firmware 0-4 (0.5 W on the
+' head; the automatic range reads it on x100, in mW).
+Public Class OldPlus2Program
+    Inherits OldPlus2User
+    Implements IDisposable
+    Public ReadOnly Meter As MeterSim.Meter = Plug("Plus2", "FTOLD1", "PM10D20U", "510001", "03")
+    Public ReadOnly Start As StartForm
+    Public ReadOnly Window As Plus2FORMOLD
+
+    Public Sub New()
+        Meter.Zeroed = True
+        Meter.Power = 0.5
+        Try
+            Start = StartProgram()
+            Assert.True(Until(Function() OnForm(Start, Function() Start.ConnectBTN.Enabled)))
+            Connect(Start, PanelOf(Start, Meter.Serial))
+            Window = Program.Window(Of Plus2FORMOLD)()
+            Assert.True(Until(Function() OnForm(Window, Function() Window.MainTabCTRL.Enabled), 60), "tabs never enabled")
+            ' A user wavelength of 1064 nm (coefficient 1).
+            Plus2FORMOLDTests.ChooseWavelength(Window, Sub(l) l.UserLambdaTXT.Text = "1064", Function(l) l.EditUserLambdaBTN1, Function(l) l.UserLambdaBTN1)
+        Catch
+            Dispose() ' xunit disposes no fixture that failed to build
+            Throw
+        End Try
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Shutdown(Start, Meter)
+    End Sub
+End Class
+
+Public Class Plus2FORMOLDTests
+    Inherits OldPlus2User
+    Implements IClassFixture(Of OldPlus2Program), IDisposable
+    Private ReadOnly Meter As MeterSim.Meter
+    Private ReadOnly W As Plus2FORMOLD
+
+    Public Sub New(program As OldPlus2Program)
+        Meter = program.Meter
+        W = program.Window
+        Meter.Power = 0.5
+        Meter.Temperature = 25.3
+        OnForm(W, Sub() W.MainTabCTRL.SelectedTab = W.MeasureTab)
+        Click(W.NumberCHKBX)
+        If Not OnForm(W, Function() W.PowerCHBX.Checked) Then Click(W.PowerCHBX)
+        Click(W.RangeAuto)
+    End Sub
+
+    ' A test that failed leaves no dialog open for the next one.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseDialogs()
+    End Sub
+
+#Region "The user's hands"
     ' Presses a button on the window's tab page, answering what it opens with `answer`.
     Private Function Press(tab As TabPage, button As Button, Optional answer As Tasks.Task(Of String) = Nothing) As String
         Act(W, Sub()
@@ -432,31 +474,7 @@ End Class
 
 ' Opening, closing and losing the meter, each with a program of its own.
 Public Class Plus2FORMOLDOpenCloseTests
-
-    ' Pass or fail: no dialog, no window and no program left running; the meters unplugged.
-    Public Shared Sub Shutdown(start As StartForm, ParamArray meters As MeterSim.Meter())
-        Plus2FORMOLDTests.CloseDialogs()
-        For Each w In Application.OpenForms.OfType(Of Plus2FORMOLD)().ToArray()
-            Try
-                w.BeginInvoke(Sub() w.Close())
-            Catch ex As InvalidOperationException
-            End Try
-            Until(Function() w.IsDisposed, 10)
-        Next
-        If start IsNot Nothing Then Quit(start)
-        For Each m In meters
-            m.Stop()
-        Next
-    End Sub
-
-    Friend Shared Function PanelOf(start As StartForm, serial As String) As Integer
-        Dim n As Integer
-        Assert.True(Until(Function()
-                              n = OnForm(start, Function() Enumerable.Range(1, 4).FirstOrDefault(Function(i) start.Controls.Find("Serial" & i & "Board", True)(0).Text = serial))
-                              Return n > 0
-                          End Function), serial & " not listed")
-        Return n
-    End Function
+    Inherits OldPlus2User
 
     Private Shared Function Label(start As StartForm, name As String) As Control
         Return start.Controls.Find(name, True)(0)
@@ -465,7 +483,7 @@ Public Class Plus2FORMOLDOpenCloseTests
     ' Ticks the meter's panel and presses CONNECT, as a user does (two meters: none is pre-ticked).
     Private Shared Sub Tick(start As StartForm, serial As String)
         Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 2"))
-        Plus2FORMOLDTests.Click(Label(start, "Connect" & PanelOf(start, serial) & "CHBX"))
+        Click(Label(start, "Connect" & PanelOf(start, serial) & "CHBX"))
         OnForm(start, Sub() start.ConnectBTN.PerformClick())
     End Sub
 
@@ -494,10 +512,10 @@ Public Class Plus2FORMOLDOpenCloseTests
             OnForm(w, Sub() w.Activate())
             Assert.True(Until(Function() OnForm(start, Function() Label(start, "Device" & n & "Panel").BackColor = Drawing.Color.LightSteelBlue)))
 
-            Plus2FORMOLDTests.Click(w.TrendCHKBX)
+            Click(w.TrendCHKBX)
             OnForm(w, Sub() w.MainTabCTRL.SelectedTab = w.AdvancedTab)
-            Plus2FORMOLDTests.Click(w.AccNaturalCHBX)
-            Plus2FORMOLDTests.Enter(w.StatSecTXT, "07")
+            Click(w.AccNaturalCHBX)
+            Enter(w.StatSecTXT, "07")
             OnForm(w, Sub() w.Close())
             Assert.True(Until(Function() OnForm(start, Function() Label(start, "Connect" & n & "CHBX").Enabled AndAlso Not Label(start, "Connected" & n & "LBL").Visible)))
             Quit(start)
@@ -507,9 +525,9 @@ Public Class Plus2FORMOLDOpenCloseTests
             Assert.True(OnForm(w, Function() w.TrendCHKBX.Checked AndAlso w.MainTabCTRL.SelectedTab Is w.AdvancedTab AndAlso w.StatSecTXT.Text = "07"))
             Assert.True(Until(Function() Not meter.Fast))
             Assert.Equal("Response Time: NATURAL", OnForm(w, Function() w.AccStatusLBL.Text))
-            Plus2FORMOLDTests.Click(w.AccAccCHBX)
-            Plus2FORMOLDTests.Click(w.NumberCHKBX)
-            Plus2FORMOLDTests.Enter(w.StatSecTXT, "05")
+            Click(w.AccAccCHBX)
+            Click(w.NumberCHKBX)
+            Enter(w.StatSecTXT, "05")
             OnForm(w, Sub() w.Close())
         Finally
             Shutdown(start, meter, other)
