@@ -242,9 +242,10 @@ Public Class Plus2FORMOLDTests
         Click(W.TrendCHKBX)
         Assert.Equal("10 J|1 J|100 mJ", OnForm(W, Function() W.Range10.Text & "|" & W.Range1.Text.Replace("100 J", "1 J") & "|" & W.Range100.Text.Replace("1000 mJ", "100 mJ")))
         Thread.Sleep(2500)
-        Meter.Pulse(1.0)
         Dim chart = Shown(Of EnergyFitGraph)()
-        Assert.True(Until(Function() OnForm(W, Function() chart.Visible AndAlso chart.Chart1.Series(0).Points.Count = 1 AndAlso Shown(Of NumberForGraph)().NumValueLBL.Text = "1.000")))
+        Dim points = OnForm(W, Function() chart.Chart1.Series(0).Points.Count)
+        Meter.Pulse(1.0)
+        Assert.True(Until(Function() OnForm(W, Function() chart.Visible AndAlso chart.Chart1.Series(0).Points.Count = points + 1 AndAlso Shown(Of NumberForGraph)().NumValueLBL.Text = "1.000")))
         Assert.Equal(Drawing.Color.Red, OnForm(W, Function() Shown(Of DisplayNumber)().EnergyLed1.BackColor))
         Click(W.NumberCHKBX)
         Assert.Equal("1.000 J", Number())
@@ -260,6 +261,18 @@ Public Class Plus2FORMOLDTests
         Assert.True(Until(Function() Meter.Fast))
         Assert.Equal("Response Time: ACCELERATED", OnForm(W, Function() W.AccStatusLBL.Text))
         Assert.True(Reads(500, "mW"), Number())
+    End Sub
+
+    ' FIT: power over the threshold, a wait, then the mean of the measuring time is held (red LED).
+    <Fact>
+    Public Sub FitHoldsTheMeanPowerOfAMeasurement()
+        Meter.Power = 0
+        Click(W.FitCHBX)
+        Thread.Sleep(1500)
+        Meter.Power = 0.5
+        Assert.True(Until(Function() OnForm(W, Function() Shown(Of DisplayNumber)().EnergyLed1.BackColor = Drawing.Color.Red)))
+        Assert.True(Reads(0.5, "W"), Number())
+        Click(W.PowerCHBX)
     End Sub
 
     <Fact>
