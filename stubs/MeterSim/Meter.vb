@@ -190,9 +190,11 @@ Public Class Meter
         Return If(Description = "Calorimetro", v / 1000, v)
     End Function
 
-    ''' <summary>F38 x100-channel counts, the inverse of the host's Algo3 maths (protocol.md §4.5).</summary>
+    ''' <summary>F38 x100-channel counts, the inverse of the host's Algo3 maths (protocol.md §4.5); a Plus2 with
+    ''' firmware 0-4 inverts the old reader's (64-count means over 128·32768/7/64, C = COTEA·T + COTEB).</summary>
     Private Function Counts() As Double
         If Not F38 Then Return 0
+        If Description = "Plus2" AndAlso CInt(Firmware) < 5 Then Return Math.Round(Signal() * Value("*WSENS:") * 128 * 32768 / 7 / 64 / (Value("*COTEA:") * Temperature + Value("*COTEB:")))
         Dim coteb As Double = Value("*COTEB:")
         Return Math.Round(Signal() * Value("*WSENS:") * CountsPerUnit / (coteb + (1 - coteb) / 20 * Temperature))
     End Function
