@@ -471,7 +471,7 @@ Public Class PLUS2_64_Samples
         While (RxChar_iter <> &H3B)
             D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Read_Bytes(COMHDL, RxChar_iter, 1, RxDWord)
             If D2XX_Unit_NET.FT_Status <> D2XX_Unit_NET.FT_OK Then
-                ExitOnError()
+                ExitOnError() : Return
             End If
         End While
 
@@ -629,12 +629,12 @@ finceckA:
                 D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Read_Bytes(COMHDL, RxChar, 1, RxDWord)
                 '0x23 is # and is the end of the line
                 If D2XX_Unit_NET.FT_Status <> D2XX_Unit_NET.FT_OK Then
-                    ExitOnError()
+                    ExitOnError() : Return
                 End If
 
                 ' RxDWord 0 means the read returned no byte.
                 If RxDWord = 0 Then  'no byte received
-                    ExitOnError()
+                    ExitOnError() : Return
                 End If
             End While
         Loop
@@ -824,6 +824,7 @@ finceckA:
         FITTimerMeasuringFlag = True
     End Sub
     Private Sub ManageStatus(ByVal StatusString)
+        Status = StatusString
         ' Index 15 is bit 0. A 0 here ends the read loop after the current packet. MessageBox.Show
         ' blocks the read thread until the user closes it.
         If StatusString(15) = "0" Then      'Miniplug is disconnected from the Head

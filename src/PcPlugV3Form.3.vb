@@ -498,8 +498,8 @@ Partial Public Class PcPlugV3Form
     ''' FormClosing still runs its cleanup.
     ''' </summary>
     Public Sub HeadDisconnected()
-        ' The reader raises it on its thread: the window closes on its own.
-        If InvokeRequired Then Invoke(New MethodInvoker(AddressOf HeadDisconnected)) : Return
+        ' The reader raises it on its thread, which then ends: the window closes on its own.
+        If InvokeRequired Then BeginInvoke(New MethodInvoker(AddressOf HeadDisconnected)) : Return
         DeviceDisconnectedFlag = True
         FT_Close(COMHandle)
         RaiseEvent Head_Disconnected(_deviceserial)
@@ -512,8 +512,8 @@ Partial Public Class PcPlugV3Form
     ''' Unlike HeadDisconnected, this method leaves the handle for FormClosing to close.
     ''' </summary>
     Public Sub DeviceDisconnected()
-        ' The reader raises it on its thread: the window closes on its own.
-        If InvokeRequired Then Invoke(New MethodInvoker(AddressOf DeviceDisconnected)) : Return
+        ' The reader raises it on its thread, which then ends: the window closes on its own.
+        If InvokeRequired Then BeginInvoke(New MethodInvoker(AddressOf DeviceDisconnected)) : Return
         DeviceDisconnectedFlag = True
         RaiseEvent Device_Disconnected(_deviceserial)
         Threading.Thread.Sleep(1000)

@@ -48,6 +48,8 @@ Partial Public Class PcPlugV3Form
     Public Sub Run()
         ApplySettingsPlus2Form()
         ReadEEPROM()
+        ShowCalibrationDue()
+        ShowFilter50()
         Thread.Sleep(500)
         Application.DoEvents()
         SetMeasurementMode()
@@ -102,33 +104,27 @@ Partial Public Class PcPlugV3Form
     End Sub
 
     ''' <summary>
-    ''' Reads every EEPROM value once, moving the progress bar; later reads come from the EEPROM
-    ''' object's cache. A photodiode head (KEFUN 9) has a PD wavelength table, the others the L/CF
-    ''' table. The reader then gets its calibration.
+    ''' Reads every EEPROM value once, moving the progress bar, then keeps them (EEPROMRead), so no
+    ''' later read talks to the meter while it streams. Only a PD head (KEFUN 9) has the PD table.
+    ''' The reader gets its calibration; the wavelength menu and the EEPROM view are filled.
     ''' </summary>
     Private Sub ReadEEPROM()
         Dim PD As Boolean = PcPlugV3EEPROM1.KEFUN = 9
-        Dim Names As New List(Of String)("SN HEADN EPROM SERNU TERMI CALDU WSENS PMSEW FSSCH KDERP HRAPP STHFW HOFTF ENOMJ JSENS EMSEJ FSADJ FSSCJ KDERE HRAPE STHEJ HOFTE WTFIT MTFIT COTEA COTEB PNOMW FSADC VISCA KDER1 KDER2 KDER3 T1 T2 T3 PLUS2_Set_Gain".Split(" "c))
-        If PD Then
-            Names.AddRange({"PDLIN", "PDLFI", "PDLST"})
-        Else
-            Names.AddRange("L200 L266 L355 L532 L625 L700 L835 L925 L1064 L1310 L1480 L1550 L1625 L2100 L2940 L10600 CF200 CF266 CF355 CF532 CF625 CF700 CF835 CF925 CF1064 CF1310 CF1480 CF1550 CF1625 CF2100 CF2940 CF10600".Split(" "c))
-        End If
-        For i = 0 To Names.Count - 1
-            CallByName(PcPlugV3EEPROM1, Names(i), CallType.Get)
-            ReadingEEPROMProgBar.Value = (i + 1) * 100 \ Names.Count
+        Dim Fields = GetType(PcPlugV3EEPROM).GetProperties().Where(Function(f) Not f.CanWrite AndAlso f.GetIndexParameters().Length = 0 AndAlso Not f.PropertyType.IsArray AndAlso (PD OrElse Not f.Name.StartsWith("PD"))).ToList()
+        ReadingEEPROMProgBar.Maximum = Fields.Count
+        For Each Field In Fields
+            Field.GetValue(PcPlugV3EEPROM1)
+            ReadingEEPROMProgBar.Value += 1
             Application.DoEvents()
         Next
         If PD Then
-            ' PDLST sized the table: one point every PDLST nm from PDLIN to PDLFI.
-            howmanyPDlambdas = CInt((PcPlugV3EEPROM1.PDLFI - PcPlugV3EEPROM1.PDLIN) / PcPlugV3EEPROM1.PDLST) + 1
+            howmanyPDlambdas = PcPlugV3EEPROM1.LambdaCoefficientsPD.GetLength(0)
             For i = 0 To howmanyPDlambdas - 1
                 CallByName(PcPlugV3EEPROM1, "PDSXXX", CallType.Get, i)
             Next
             LambdaCoeffArrayPD = PcPlugV3EEPROM1.LambdaCoefficientsPD
-        Else
-            LambdaCoeffArray = PcPlugV3EEPROM1.LambdaCoefficients
         End If
+        LambdaCoeffArray = PcPlugV3EEPROM1.LambdaCoefficients
         PcPlugV3EEPROM1.EEPROMRead = True
 
         Termi = PcPlugV3EEPROM1.TERMI <> "0"
@@ -203,14 +199,16 @@ Partial Public Class PcPlugV3Form
 #Region "RANGES, UNITS AND DISPLAYS"
 
     ''' <summary>
-    ''' The range buttons show their full scale (x1 ten times FSSCH, x10 FSSCH, x100 a tenth of it);
-    ''' the window starts in auto range.
+    ''' As PLUS2_64_Form: the range buttons show their full scale, x1 ten times FSSCH, x10 FSSCH,
+    ''' x100 a tenth of it in mW, the unit the x100 range reads in; the window starts in auto range.
     ''' </summary>
     Public Sub SetGainRanges()
         Dim FS As Double = PcPlugV3EEPROM1.FSSCH
-        Range1.Text = (FS * 10).ToString(CultureInfo.InvariantCulture) & " W"
-        Range10.Text = FS.ToString(CultureInfo.InvariantCulture) & " W"
-        Range100.Text = (FS * 100).ToString(CultureInfo.InvariantCulture) & " mW"
+        _RangesMeasUnitPrefix100 = "m"
+        _RangesMulFact100 = 1000
+        Range1.Text = "0 - " & FS * 10 & " W"
+        Range10.Text = "0 - " & FS & " W"
+        Range100.Text = "0 - " & FS / 10 * _RangesMulFact100 & " " & _RangesMeasUnitPrefix100 & "W"
         RangeAuto.Checked = True
         ChangeRange(2)
     End Sub
@@ -227,15 +225,18 @@ Partial Public Class PcPlugV3Form
     End Sub
 
     ''' <summary>
-    ''' In power mode the x100 range (fixed, or chosen by auto range) reads in mW, the others in W;
-    ''' energy reads in J.
+    ''' In power the x100 range (fixed, or the one auto range is on) reads in mW, the others in W;
+    ''' energy and FIT, which pick their channel themselves, read in J and W.
     ''' </summary>
     Private Sub SetGainsOnMeasureMode()
         RangeShown = If(Gain = 2, PcPlugV3Samples1.AutoGain, Gain)
-        Dim mW As Boolean = MeasureMode <> 2 And RangeShown = 100
-        MeasureUnitPrefix = If(mW, "m", "")
-        SampleMultiplyFactor = If(mW, 1000, 1)
-        _RangesMulFact = SampleMultiplyFactor
+        If MeasureMode = 1 And RangeShown = 100 Then
+            MeasureUnitPrefix = _RangesMeasUnitPrefix100
+            SampleMultiplyFactor = _RangesMulFact100
+        Else
+            MeasureUnitPrefix = _RangesMeasUnitPrefix
+            SampleMultiplyFactor = _RangesMulFact
+        End If
         DefineMeasurementUnit()
     End Sub
 
@@ -256,10 +257,10 @@ Partial Public Class PcPlugV3Form
         Number.SlideMin = 0
         Number.SlideMinLabel = "0"
 
-        TrendGraph.YMaxRealD = FullScale / _RangesMulFact
-        TrendGraph(_RangesMulFact) = FullScale
+        TrendGraph.YMaxRealD = FullScale / SampleMultiplyFactor
+        TrendGraph(SampleMultiplyFactor) = FullScale
         NeedleGraph1.Max = FullScale
-        TrendGraph.YMax_TXTBX.Text = TrendGraph(_RangesMulFact).ToString(CultureInfo.InvariantCulture)
+        TrendGraph.YMax_TXTBX.Text = TrendGraph(SampleMultiplyFactor).ToString(CultureInfo.InvariantCulture)
     End Sub
 
     ''' <summary>
@@ -324,9 +325,12 @@ Partial Public Class PcPlugV3Form
         EnergyFitChart.Visible = Trend And MeasureMode <> 1
         NeedleGraph1.Visible = DisplayMode = 3 And MeasureMode = 1
         Graphnumber.Visible = Trend
-        ' Without the small number the statistics take its column too.
+        ' Without the small number the statistics take its column too; it leaves the row, as under
+        ' Mono a hidden control keeps its cell.
+        If Not Trend Then TableLayoutPanel1.Controls.Remove(Graphnumber)
         TableLayoutPanel1.SetCellPosition(StatisticsCTRL1, New TableLayoutPanelCellPosition(If(Trend, 1, 0), 0))
         TableLayoutPanel1.SetColumnSpan(StatisticsCTRL1, If(Trend, 1, 2))
+        If Trend Then TableLayoutPanel1.Controls.Add(Graphnumber, 0, 0)
         If DisplayMode = 1 Then Number.SetLines()
         If Trend And MeasureMode = 1 Then
             TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
@@ -357,10 +361,21 @@ Partial Public Class PcPlugV3Form
     ''' </summary>
     Private Sub UpdateDisplay()
         StatisticsCTRL1.Area = _area
-        ' Auto range changed the reader's gain: unit and scales follow.
+        ' Auto range moved the reader's gain: unit, scales and offset follow.
         If Gain = 2 And PcPlugV3Samples1.AutoGain <> RangeShown Then
             SetGainsOnMeasureMode()
             SetCTRLSMaxRanges()
+            If OffSetCHKBX.Checked Then Offset(True, True)
+        End If
+
+        ' The status panel (Extras, hidden in the designer): the meter's 16 status bits, bit 0 (head
+        ' present) first.
+        Dim Status As String = PcPlugV3Samples1.Status
+        If Status IsNot Nothing Then
+            Dim Bits() As Label = {Label56, Label57, Label58, Label59, Label60, Label61, Label62, Label71, Label63, Label64, Label65, Label66, Label67, Label68, Label69, Label70}
+            For i = 0 To 15
+                Bits(i).Text = Status(15 - i)
+            Next
         End If
 
         DataLogging1.OverFlowAlarm = PcPlugV3Samples1.Overflow
@@ -376,6 +391,12 @@ Partial Public Class PcPlugV3Form
             Exit Sub
         End If
 
+        CheckDecimals()
+        Number.Precision = Decimals
+        Graphnumber.Precision = Decimals
+        NeedleGraph1.Precision = Decimals
+        StatisticsCTRL1.Precision = Decimals
+        DataLogging1.Precision = Decimals
         ' -999 stands for no temperature when the head has no thermistor.
         Dim Temperature As Double = If(Termi, PcPlugV3Samples1.Temperature, -999)
         If Termi Then
@@ -383,6 +404,7 @@ Partial Public Class PcPlugV3Form
             TrendGraph.Temp = Temperature
         End If
         DataLogging1.Temperature = Temperature
+        DataLogging1.Gain = RangeShown
         StatisticsCTRL1.Temperature = Temperature
         StatisticsCTRL1.Gain = RangeShown
 
@@ -421,37 +443,41 @@ Partial Public Class PcPlugV3Form
     ' LEDs change on the window's thread. Green: ready, red: triggered or measuring, yellow: FIT
     ' triggered, grey: measure done.
     Private Sub EnergyReady()
-        BeginInvoke(Sub() SetLed(Color.LimeGreen))
+        ReaderEvent(2, Color.LimeGreen)
     End Sub
 
     Private Sub EnergyTriggered()
-        BeginInvoke(Sub() SetLed(Color.Red))
+        ReaderEvent(2, Color.Red)
     End Sub
 
     Private Sub EnergyMeasureDone()
-        Dim Energy As Double = PcPlugV3Samples1.Sample
-        BeginInvoke(Sub()
-                        SetLed(Color.Gray)
-                        ShowEnergyFitValue(Energy)
-                    End Sub)
+        ReaderEvent(2, Color.Gray, PcPlugV3Samples1.Sample)
     End Sub
 
     Private Sub FitReady()
-        BeginInvoke(Sub() SetLed(Color.LimeGreen))
+        ReaderEvent(3, Color.LimeGreen)
     End Sub
 
     Private Sub FitTriggered()
-        BeginInvoke(Sub() SetLed(Color.Yellow))
+        ReaderEvent(3, Color.Yellow)
     End Sub
 
     ''' <summary>
     ''' Raised on every sample while the FIT value is held: it is shown once.
     ''' </summary>
     Private Sub FitMeasDone_Wait()
-        Dim Fit As Double = PcPlugV3Samples1.Sample
+        ReaderEvent(3, Color.Red, PcPlugV3Samples1.Sample)
+    End Sub
+
+    ''' <summary>
+    ''' An event of measure mode Mode: the LEDs turn Led, and a value that came with it is shown when
+    ''' they change. Events still queued from a mode left behind are dropped.
+    ''' </summary>
+    Private Sub ReaderEvent(ByVal Mode As Integer, ByVal Led As Color, Optional ByVal Value As Double = Double.NaN)
         BeginInvoke(Sub()
-                        If Number.EnergyLed1.BackColor <> Color.Red Then ShowEnergyFitValue(Fit)
-                        SetLed(Color.Red)
+                        If MeasureMode <> Mode Then Exit Sub
+                        If Not Double.IsNaN(Value) And Number.EnergyLed1.BackColor <> Led Then ShowEnergyFitValue(Value)
+                        SetLed(Led)
                     End Sub)
     End Sub
 
@@ -467,6 +493,7 @@ Partial Public Class PcPlugV3Form
         LastEnergyFITValue1.samplevalue = Value * MultiplyFactor * SampleMultiplyFactor / _area
         LastEnergyFITValue1.gain = RangeShown
         Number.NumericValue = LastEnergyFITValue1.samplevalue
+        Number.NumericSlideVal = LastEnergyFITValue1.samplevalue
         Graphnumber.NumericValue = LastEnergyFITValue1.samplevalue
         EnergyFitChart.Sample = LastEnergyFITValue1.samplevalue
         DataLogging1.Sample = Value

@@ -1164,6 +1164,7 @@ Public Class StartForm
 
     '--->> Coi Plug non si dovrebbe mai entrare visto che l'utente non ha possibilità  di spegnerli, ma solo di disconnetterli
     Private Sub Child_Device_Disconnected(ByVal SensorSerial As String)
+        If InvokeRequired Then Invoke(Sub() Child_Device_Disconnected(SensorSerial)) : Return
         ' Precondition: the serial must be in SerialsPresent. Otherwise IndexOf gives -1 and
         ' RemoveAt throws.
         Dim serialremove As Integer = SerialsPresent.IndexOf(SensorSerial)

@@ -29,6 +29,7 @@ Public Class Meter
     Private ReadOnly _rnd As New Random()
     Private Const Offset As Double = 0.002              ' W read until the first *ZERO:
     Private Const CountsPerUnit As Double = 8000.0 * 1.171429
+    Private Const HotHead As Double = 60                ' °C from which an F38 head reports over-temperature
 
     Public Sub New(description As String, serial As String, headName As String, headSerial As String, firmware As String, Optional hardware As String = "66")
         Me.Description = description : Me.Serial = serial : Me.HeadName = headName
@@ -196,7 +197,7 @@ Public Class Meter
     Private Function Status(x100 As Double) As Integer
         Dim zeroDone As Boolean = Date.Now >= _zeroUntil
         If Not F38 Then Return If(zeroDone, 1, 0) Or If(HeadIn, 4, 0) Or If(CoverOpen AndAlso Description = "Calorimetro", 32, 0) Or If(Reading() > Value("*FSSCH:"), 64, 0)
-        Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0)
+        Dim st As Integer = If(HeadIn, 3, 0) Or If(zeroDone, 4, 0) Or If(Temperature >= HotHead, 8, 0)
         For g = 0 To 2
             If Math.Abs(x100 / 10 ^ (2 - g)) > 65535 Then st = st Or (4096 << g)
         Next
