@@ -109,7 +109,7 @@ Public Class PcPlugV3FormTests
             Click(W, c)
         Next
         Type(W, W.MulFactorTXT, "1")
-        Assert.True(Until(Function() Near(2.5, Shown(W))), "shown " & Shown(W))
+        Assert.True(Until(Function() Near(2.5, Shown(W))), "shown " & Shown(W) & OnForm(W, Function() String.Join("|", W.LambdaLBL.Text, W.MulFactorLBL.Text, Part(Of DisplayNumber)(W, "Number").MeasureLBL.Text, W.PowerCHBX.Checked, W.RangeAuto.Checked, W.OffSetCHKBX.Checked, W.AverageLBL.Text, W.Text)) & Meter.Zeroed & Meter.Power & "|" & Part(Of PLUS2_64_Samples)(W, "PcPlugV3Samples1").Sample & "|" & Part(Of Thread)(Part(Of PLUS2_64_Samples)(W, "PcPlugV3Samples1"), "ReadDataThread").ThreadState.ToString() & "|" & OnForm(W, Function() W.TimerAcquisition.Enabled))
     End Sub
 
     ' 1. Opening: head in the title, EEPROM read (bar gone, range captions, wavelength table,
@@ -321,6 +321,7 @@ Public Class PcPlugV3FormTests
         box = Answer("ERROR", "OK")
         Type(W, W.TDLogHoursTXT, "700")
         Assert.Contains("600 hrs", box.Result)
+        Assert.True(Until(Function() OnForm(W, Function() W.TDLogSecondsTXT.Text) = "10"))
         Type(W, W.TDLogHoursTXT, "0")
         Type(W, W.TDLogSecondsTXT, "0")
         box = Answer("ERROR!", "OK")
