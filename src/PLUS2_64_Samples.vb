@@ -418,7 +418,6 @@ Public Class PLUS2_64_Samples
                 ' The thread is stopped before "*COMMAND:" is sent, so no read on the same handle
                 ' runs during the write.
                 ReadDataThread.Abort()
-                ReadDataThread.Join()
             End If
         End If
 

@@ -158,7 +158,7 @@ Partial Public Class PcPlugV3Form
         End Set
     End Property
 
-    Private ReadOnly Property Settings As System.Configuration.ApplicationSettingsBase
+    Private ReadOnly Property Settings As My.MySettings
         Get
             ' The settings object is created once on first use, and save and apply share this
             ' instance.

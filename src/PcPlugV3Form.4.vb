@@ -166,19 +166,24 @@ Partial Public Class PcPlugV3Form
 
     ''' <summary>
     ''' As PLUS2_64_Form: two "*COMMAND:" exchanges clear what is queued, then Command is sent and
-    ''' the bytes that came within 50 ms are its reply.
+    ''' the bytes that came within 50 ms are its reply. They are read as bytes: the stream's
+    ''' leftovers are not text, and Mono refuses them as a string.
     ''' </summary>
     Public Function SendSerialCommand(ByVal Command As String) As String
         Dim BytesWritten As Integer = 0
         Dim AvaiableRx As Integer = 0
         Dim Buffer As String = String.Empty
         Dim BytesRead As Integer = 0
+        Dim RxByte As Byte
         For Each Sent In {"*COMMAND:", "*COMMAND:", Command}
             FT_Status = FT_Write_String(COMHandle, Sent, Sent.Length, BytesWritten)
             Thread.Sleep(50)
             FT_Status = FT_GetQueueStatus(COMHandle, AvaiableRx)
-            Buffer = Space(AvaiableRx)
-            FT_Status = FT_Read_String(COMHandle, Buffer, AvaiableRx, BytesRead)
+            Buffer = String.Empty
+            For i = 1 To AvaiableRx
+                FT_Status = FT_Read_Bytes(COMHandle, RxByte, 1, BytesRead)
+                Buffer &= ChrW(RxByte)
+            Next
             Thread.Sleep(50)
         Next
         Return Buffer

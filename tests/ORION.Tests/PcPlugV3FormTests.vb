@@ -72,8 +72,6 @@ Public Class PcPlugV3FormTests
         Public ReadOnly Meter As MeterSim.Meter = Plug("PCPlug_V3", "FTV3A1", "PM10D20U", "310001", "7")
         Public ReadOnly Start As StartForm
         Public ReadOnly W As PcPlugV3Form
-        ' The saved wavelength, put back at the end: the tests choose theirs and closing saves it.
-        Private ReadOnly SavedLambda As String = New Global.ORION.My.MySettings().SelectedLambda
 
         Public Sub New()
             Meter.Zeroed = True
@@ -83,9 +81,6 @@ Public Class PcPlugV3FormTests
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Close(W, Start, Meter)
-            Dim saved As New Global.ORION.My.MySettings()
-            saved.SelectedLambda = SavedLambda
-            saved.Save()
         End Sub
     End Class
 
@@ -97,7 +92,7 @@ Public Class PcPlugV3FormTests
         W = opened.W
         Meter.Power = 2.5
         ' A known wavelength (1064 nm, coefficient 1), the live number in auto range and no scale
-        ' factor, as a user would set them (the saved settings are shared by every run).
+        ' factor, as a user would set them.
         Dim lambda = Part(Of LambdaEdit)(W, "EditLambdaForm")
         Click(W, W.SelectLambdaBTN)
         Assert.True(Until(Function() OnForm(W, Function() lambda.Visible)))
@@ -109,7 +104,7 @@ Public Class PcPlugV3FormTests
             Click(W, c)
         Next
         Type(W, W.MulFactorTXT, "1")
-        Assert.True(Until(Function() Near(2.5, Shown(W))), "shown " & Shown(W) & OnForm(W, Function() String.Join("|", W.LambdaLBL.Text, W.MulFactorLBL.Text, Part(Of DisplayNumber)(W, "Number").MeasureLBL.Text, W.PowerCHBX.Checked, W.RangeAuto.Checked, W.OffSetCHKBX.Checked, W.AverageLBL.Text, W.Text)) & Meter.Zeroed & Meter.Power & "|" & Part(Of PLUS2_64_Samples)(W, "PcPlugV3Samples1").Sample & "|" & Part(Of Thread)(Part(Of PLUS2_64_Samples)(W, "PcPlugV3Samples1"), "ReadDataThread").ThreadState.ToString() & "|" & OnForm(W, Function() W.TimerAcquisition.Enabled))
+        Assert.True(Until(Function() Near(2.5, Shown(W))), "shown " & Shown(W))
     End Sub
 
     ' 1. Opening: head in the title, EEPROM read (bar gone, range captions, wavelength table,
@@ -431,8 +426,7 @@ Public Class PcPlugV3FormClosingTests
     Inherits V3Window
 
     ' 10. Activating highlights the panel; closing saves this head's settings, closes the meter and
-    ' frees the panel (with one meter ORION closes); the next opening restores them. (The saved file
-    ' is shared by every run on the machine, so each check follows its write at once.)
+    ' frees the panel (with one meter ORION closes); the next opening restores them.
     <Fact>
     Public Sub ClosingSavesSettingsAndOpeningRestoresThem()
         Dim meter = Plug("PCPlug_V3", "FTV3C1", "PM10D20U", "310002", "7")
@@ -449,19 +443,23 @@ Public Class PcPlugV3FormClosingTests
             Type(w, w.StatHoursTXT, "11")
             Dim closing = w
             w.Invoke(Sub() closing.Close())
-            Assert.Equal("11", New Global.ORION.My.MySettings().StatHours)
+            Dim saved = Function(head As String)
+                            Dim settings As New Global.ORION.My.MySettings()
+                            settings.SettingsKey = head
+                            settings.Reload()
+                            Return settings.StatHours
+                        End Function
+            Assert.Equal("11", saved("310002"))
+            Assert.NotEqual("11", saved("310009"))
             Assert.True(Until(Function() s.IsDisposed))
 
             start = StartProgram()
-            Dim saved As New Global.ORION.My.MySettings()
-            saved.StatHours = "12"
-            saved.Save()
             s = start
             Assert.True(Until(Function() OnForm(s, Function() s.ConnectBTN.Enabled)))
             Connect(start, 1)
             w = Window(Of PcPlugV3Form)()
             Dim opened = w
-            Assert.True(Until(Function() OnForm(opened, Function() opened.StatHoursTXT.Text) = "12", 60))
+            Assert.True(Until(Function() OnForm(opened, Function() opened.StatHoursTXT.Text) = "11", 60))
         Finally
             Close(w, start, meter)
         End Try
