@@ -335,10 +335,12 @@ Public Class PcPlugV3FormTests
         dialog = Answer("Open logged data file", "Open", file)
         Click(W, W.LoadLoggedDataBTN)
         Assert.NotNull(dialog.Result)
-        Assert.True(Until(Function() Application.OpenForms.OfType(Of LoadDataLogForm)().Any(Function(f) f.Visible)))
-        For Each f In Application.OpenForms.OfType(Of LoadDataLogForm)().ToArray()
-            f.Invoke(Sub() f.Close())
-        Next
+        Dim viewer As LoadDataLogForm = Nothing
+        Assert.True(Until(Function()
+                              viewer = Application.OpenForms.OfType(Of LoadDataLogForm)().FirstOrDefault(Function(f) f.Visible)
+                              Return viewer IsNot Nothing
+                          End Function))
+        viewer.Invoke(Sub() viewer.Close())
         Click(W, W.LogTimedCHBX)
     End Sub
 
