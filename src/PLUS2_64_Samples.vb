@@ -831,6 +831,7 @@ finceckA:
         FITTimerMeasuringFlag = True
     End Sub
     Private Sub ManageStatus(ByVal StatusString)
+        Status = StatusString
         ' Index 15 is bit 0. A 0 here ends the read loop after the current packet. MessageBox.Show
         ' blocks the read thread until the user closes it.
         If StatusString(15) = "0" Then      'Miniplug is disconnected from the Head
