@@ -474,6 +474,11 @@ Public Class PcLinkFORMClosingTests
         End Try
     End Sub
 
+End Class
+
+' After this error ORION ends, so it runs in a program (test host) of its own.
+Public Class PcLinkFORMNoHeadTests
+
     ' A meter without its head: the window reports the error and closes, freeing the panel.
     <Fact>
     Public Sub NoHeadClosesTheWindow()

@@ -42,8 +42,14 @@ Public Module UserDriver
                                                            If fileName IsNot Nothing Then
                                                                AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox)).Text = fileName
                                                            End If
-                                                           AllControls(f).OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
                                                        End Sub)
+                                              ' Mono drops a click that comes before the box's own loop runs: press again while it stays.
+                                              Do
+                                                  Try
+                                                      f.Invoke(Sub() AllControls(f).OfType(Of Button)().First(Function(b) b.Text = button).PerformClick())
+                                                  Catch ex As Exception
+                                                  End Try
+                                              Loop Until Program.Until(Function() f.IsDisposed OrElse Not f.Visible, 2) OrElse Date.Now > deadline
                                               Return text
                                           End If
                                       Next
