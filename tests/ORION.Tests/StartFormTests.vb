@@ -115,7 +115,7 @@ Public Class StartFormTests
             Assert.True(Until(Function() OnForm(start, Function() start.RectangleShape1.Visible AndAlso start.Device1Panel.BackColor = Drawing.Color.LightSteelBlue)), "PC-Plug panel highlighted")
             OnForm(pcplug, Sub() pcplug.Close())
             Assert.True(Until(Function() OnForm(start, Function() Not start.Connected1LBL.Visible AndAlso start.Connect1CHBX.Enabled)), "PC-Plug panel freed")
-            Dim lost = Answer("", "OK", seconds:=30) ' the window's own notice of the head removed
+            Dim lost = Answer("CRTICAL ERROR", "OK", seconds:=30) ' the window's own notice of the head removed
             meters(1).StandardInput.WriteLine("head out")
             Assert.True(Until(Function() OnForm(start, Function() start.Sensor2FamilyLBL.Text) = "NO HEAD", 30), "NO HEAD")
             Assert.NotNull(lost.Result)
