@@ -359,7 +359,7 @@ Public Class PLUS2_64_FormTests
         Plus2In64Mode.Click(W.LoadLoggedDataBTN)
         open.Wait()
         Dim viewer = Program.Window(Of LoadDataLogForm)()
-        Assert.Equal("PM10D20U 640002", OnForm(viewer, Function() viewer.HeadLBL.Text & " " & viewer.SerialLBL.Text))
+        Assert.True(Until(Function() OnForm(viewer, Function() viewer.HeadLBL.Text & " " & viewer.SerialLBL.Text) = "PM10D20U 640002"))
         OnForm(viewer, Sub() viewer.Close())
     End Sub
 

@@ -344,7 +344,8 @@ Public Class PcLinkFORMTests
                               viewer = Application.OpenForms.OfType(Of LoadDataLogForm)().FirstOrDefault()
                               Return viewer IsNot Nothing
                           End Function))
-        Assert.Equal("2.500 246810", OnForm(viewer, Function() viewer.MaxLBL.Text & " " & viewer.SerialLBL.Text))
+        ' The viewer's labels keep their designer text ("55.555", "---") until the file is read.
+        Assert.True(Until(Function() OnForm(viewer, Function() viewer.MaxLBL.Text & " " & viewer.SerialLBL.Text) = "2.500 246810"))
         OnForm(viewer, Sub() viewer.Close())
     End Sub
 

@@ -404,7 +404,7 @@ Public Class Plus2FORMOLDTests
                               viewer = Application.OpenForms.OfType(Of LoadDataLogForm)().FirstOrDefault(Function(f) f.Visible)
                               Return viewer IsNot Nothing
                           End Function))
-        Assert.Equal("PM10D20U 510001 1064nm", OnForm(viewer, Function() viewer.HeadLBL.Text & " " & viewer.SerialLBL.Text & " " & viewer.WavelengthLBL.Text))
+        Assert.True(Until(Function() OnForm(viewer, Function() viewer.HeadLBL.Text & " " & viewer.SerialLBL.Text & " " & viewer.WavelengthLBL.Text) = "PM10D20U 510001 1064nm"))
         Assert.InRange(CInt(OnForm(viewer, Function() viewer.NumSamplesLBL.Text)), 8, 10)
         OnForm(viewer, Sub() viewer.Close())
     End Sub
