@@ -34,10 +34,6 @@ Public Class PcLinkProgram
         End Try
         Quit(Start)
         Meter.Stop()
-        ' Mono keeps one settings set for all heads: the other windows read a wavelength number there.
-        Dim saved As New Global.ORION.My.MySettings()
-        saved.SelectedLambda = "0"
-        saved.Save()
     End Sub
 
     ' The first control of type T in c (on its thread).
