@@ -167,6 +167,8 @@ Public Class StartFormTests
 
     <Fact>
     Public Sub AboutChecksForUpdatesOnRequest()
+        ' "Don't check": the automatic check 10 s after the start would ask the server too.
+        Global.ORION.My.MySettings.Default.SWUpdatesCheck = True
         Dim start = StartProgram()
         Try
             start.BeginInvoke(Sub() start.Button1.PerformClick())
