@@ -324,11 +324,7 @@ Public Class CalorimetroFormTests
         dialog = Answer("Open logged data file", "Open", timed)
         Press(F.LoadLoggedDataBTN)
         Assert.NotNull(dialog.Result)
-        Dim viewer As LoadDataLogForm = Nothing
-        Assert.True(Until(Function()
-                              viewer = Application.OpenForms.OfType(Of LoadDataLogForm)().FirstOrDefault(Function(v) v.Visible)
-                              Return viewer IsNot Nothing
-                          End Function))
+        Dim viewer = Window(Of LoadDataLogForm)(20)
         OnForm(viewer, Sub() viewer.Close())
     End Sub
 

@@ -335,11 +335,7 @@ Public Class PcLinkFORMTests
         dialog = Answer("Open", "Open", file)
         P.Press(W.LoadLoggedDataBTN)
         dialog.Wait()
-        Dim viewer As LoadDataLogForm = Nothing
-        Assert.True(Until(Function()
-                              viewer = Application.OpenForms.OfType(Of LoadDataLogForm)().FirstOrDefault()
-                              Return viewer IsNot Nothing
-                          End Function))
+        Dim viewer = Window(Of LoadDataLogForm)(20)
         ' The viewer's labels keep their designer text ("55.555", "---") until the file is read.
         Assert.True(Until(Function() OnForm(viewer, Function() viewer.MaxLBL.Text & " " & viewer.SerialLBL.Text) = "2.500 246810"))
         OnForm(viewer, Sub() viewer.Close())

@@ -325,11 +325,7 @@ Public Class PcPlugFormTests
         dialog = Answer("Open", "Open", file)
         P.Press(W.LoadLoggedDataBTN)
         dialog.Wait()
-        Dim viewer As LoadDataLogForm = Nothing
-        Assert.True(Until(Function()
-                              viewer = Application.OpenForms.OfType(Of LoadDataLogForm)().FirstOrDefault()
-                              Return viewer IsNot Nothing
-                          End Function))
+        Dim viewer = Window(Of LoadDataLogForm)(20)
         Assert.True(Until(Function() OnForm(viewer, Function() viewer.MaxLBL.Text & " " & viewer.SerialLBL.Text) = "2.500 654321"))
         OnForm(viewer, Sub() viewer.Close())
     End Sub

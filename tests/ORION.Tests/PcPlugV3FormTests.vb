@@ -335,11 +335,7 @@ Public Class PcPlugV3FormTests
         dialog = Answer("Open logged data file", "Open", file)
         Click(W, W.LoadLoggedDataBTN)
         Assert.NotNull(dialog.Result)
-        Dim viewer As LoadDataLogForm = Nothing
-        Assert.True(Until(Function()
-                              viewer = Application.OpenForms.OfType(Of LoadDataLogForm)().FirstOrDefault(Function(f) f.Visible)
-                              Return viewer IsNot Nothing
-                          End Function))
+        Dim viewer = Window(Of LoadDataLogForm)(20)
         viewer.Invoke(Sub() viewer.Close())
         Click(W, W.LogTimedCHBX)
     End Sub

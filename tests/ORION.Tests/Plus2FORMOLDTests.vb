@@ -399,11 +399,7 @@ Public Class Plus2FORMOLDTests
         Click(W.LogTimedCHBX)
 
         Press(W.StatLogTab, W.LoadLoggedDataBTN, Answer("Open", "Open", file))
-        Dim viewer As LoadDataLogForm = Nothing
-        Assert.True(Until(Function()
-                              viewer = Application.OpenForms.OfType(Of LoadDataLogForm)().FirstOrDefault(Function(f) f.Visible)
-                              Return viewer IsNot Nothing
-                          End Function))
+        Dim viewer = Window(Of LoadDataLogForm)(20)
         Assert.True(Until(Function() OnForm(viewer, Function() viewer.HeadLBL.Text & " " & viewer.SerialLBL.Text & " " & viewer.WavelengthLBL.Text) = "PM10D20U 510001 1064nm"))
         Assert.InRange(CInt(OnForm(viewer, Function() viewer.NumSamplesLBL.Text)), 8, 10)
         OnForm(viewer, Sub() viewer.Close())
