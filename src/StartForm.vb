@@ -887,6 +887,7 @@ Public Class StartForm
         AddHandler NewPCPlug.MeClosed, AddressOf ChildFormClosed
         AddHandler NewPCPlug.HighligthInStart, AddressOf HighlightDevice
         AddHandler NewPCPlug.Device_Disconnected, AddressOf Child_Device_Disconnected
+        AddHandler NewPCPlug.Head_Disconnected, AddressOf HeadDisconnected
         Application.Run(NewPCPlug)
     End Sub
 
@@ -897,6 +898,7 @@ Public Class StartForm
         AddHandler NewPCPlug.MeClosed, AddressOf ChildFormClosed
         AddHandler NewPCPlug.HighligthInStart, AddressOf HighlightDevice
         AddHandler NewPCPlug.Device_Disconnected, AddressOf Child_Device_Disconnected
+        AddHandler NewPCPlug.Head_Disconnected, AddressOf HeadDisconnected
         Application.Run(NewPCPlug)
     End Sub
 

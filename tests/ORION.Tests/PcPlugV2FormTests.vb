@@ -504,6 +504,7 @@ Public Class PcPlugV2FormTests
             meter.HeadIn = False
             Assert.Equal("WARNING! Sensor head has been disconnected from electronics!", told.Result)
             Assert.True(Until(Function() w.IsDisposed))
+            Assert.True(Until(Function() OnForm(start, Function() start.Sensor1FamilyLBL.Text) = "NO HEAD"))
         Finally
             CloseAll(start)
             meter.Stop()

@@ -463,7 +463,8 @@ Public Class PcPlugV3FormClosingTests
         End Try
     End Sub
 
-    ' 10. The head removed while measuring: the reader's message, then the window closes.
+    ' 10. The head removed while measuring: the reader's message, then the window closes, StartForm
+    ' shows NO HEAD, and the meter plugged in again can be connected.
     <Fact>
     Public Sub HeadRemovedClosesTheWindow()
         Dim meter = Plug("PCPlug_V3", "FTV3C2", "PM10D20U", "310003", "7")
@@ -474,8 +475,13 @@ Public Class PcPlugV3FormClosingTests
             Dim box = Answer("CRTICAL ERROR", "OK")
             meter.HeadIn = False
             Assert.Contains("head has been disconnected", box.Result)
-            Dim closed = w
+            Dim closed = w, s = start
             Assert.True(Until(Function() closed.IsDisposed))
+            Assert.True(Until(Function() OnForm(s, Function() s.Sensor1FamilyLBL.Text) = "NO HEAD"))
+            meter.Stop()
+            Assert.True(Until(Function() OnForm(s, Function() Not s.Device1Panel.Visible)))
+            meter = Plug("PCPlug_V3", "FTV3C2", "PM10D20U", "310003", "7")
+            Assert.True(Until(Function() OnForm(s, Function() s.ConnectBTN.Enabled AndAlso s.Sensor1FamilyLBL.Text = "PM10-20D-HP-USB"), 60))
         Finally
             Close(w, start, meter)
         End Try
