@@ -1,7 +1,8 @@
 Module D2XX_Unit_NET
     ' FTDI D2XX driver calls (FTD2XX.DLL) and the constants the program uses.
 
-    Public FT_Status As Integer
+    ' Each thread (StartForm's polling, every window's reader) sees the status of its own call.
+    <ThreadStatic> Public FT_Status As Integer
 
     Public Const FT_OK As Integer = 0
     Public Const FT_OPEN_BY_SERIAL_NUMBER As Integer = 1

@@ -1,5 +1,6 @@
 Public Class SWUpdaterForm
-    Public Event DownloadComplete()
+    ' Shared: StartForm attaches it once, and each offer runs on a new default instance.
+    Public Shared Event DownloadComplete()
     Private ReadOnly SetupFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "Setup.exe")
 
     ''' <summary>
@@ -28,7 +29,7 @@ Public Class SWUpdaterForm
         Else
             MessageBox.Show("Download failed: " & Failure.Message, "SOFTWARE UPDATE", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
-        RaiseEvent DownloadComplete()
         Me.Close()
+        RaiseEvent DownloadComplete()
     End Sub
 End Class
