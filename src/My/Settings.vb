@@ -56,7 +56,7 @@ Namespace My
             Dim key As String = CStr(context("SettingsKey"))
             Dim renamed As New SettingsPropertyValueCollection()
             For Each v As SettingsPropertyValue In collection
-                renamed.Add(If(String.IsNullOrEmpty(key), v, New SettingsPropertyValue(KeyedCopy(v.Property, key)) With {.PropertyValue = v.PropertyValue}))
+                renamed.Add(New SettingsPropertyValue(If(String.IsNullOrEmpty(key), v.Property, KeyedCopy(v.Property, key))) With {.PropertyValue = v.PropertyValue})
             Next
             SyncLock FileLock
                 MyBase.SetPropertyValues(context, renamed)

@@ -21,4 +21,18 @@ Public Class SettingsTests
         Assert.Equal("YAG", read(heads(1)))
         Assert.Equal("0", read("HEAD-NEVER-SAVED"))
     End Sub
+
+    ' A setting without a head key, set once, outlives a later run that saves without changing it.
+    <Fact>
+    Public Sub AnUnkeyedSettingSurvivesARunThatDoesNotChangeIt()
+        Dim first As New ORION.My.MySettings()
+        first.SWVersionURL = "http://127.0.0.1:8/orion/Version.txt"
+        first.Save()
+        Dim later As New ORION.My.MySettings()
+        Dim check = later.SWUpdatesCheck ' the run reads its settings, changes none, saves on exit
+        later.Save()
+        Dim read As New ORION.My.MySettings()
+        Assert.Equal("http://127.0.0.1:8/orion/Version.txt", read.SWVersionURL)
+        Assert.Equal(check, read.SWUpdatesCheck)
+    End Sub
 End Class
