@@ -61,10 +61,11 @@ Public Class DataLogging
 
     ''' <summary>
     ''' Asks for the file, writes the header and the first sample and starts the timer. False when
-    ''' the user cancels. TimedLogFlag and TimedDuration are read from the first tick on, as some
-    ''' windows set them after Save.
+    ''' the user cancels, or when no sampling rate was set (a field left empty). TimedLogFlag and
+    ''' TimedDuration are read from the first tick on, as some windows set them after Save.
     ''' </summary>
     Public Function Save(ByVal HeadName As String, ByVal HeadSerial As String, ByVal Lambda As String, ByVal FormBounds As Rectangle) As Boolean
+        If SampleRate <= 0 Then Return False
         Dim fdlg As New SaveFileDialog()
         fdlg.Filter = "TXT Files (*.txt*)|*.txt"
         fdlg.OverwritePrompt = True

@@ -460,6 +460,23 @@ End Class
 <Collection("Forms")>
 Public Class CalorimetroFormClosingTests
 
+    ' A fresh window's log with a sampling-rate field left empty: the message, then no file and no log.
+    <Fact>
+    Public Sub ALogWithAnEmptyRateFieldIsNotStarted()
+        Dim w As New CalorimetroWindow(False)
+        Try
+            OnForm(w.Form, Sub() w.Form.MainTabCTRL.SelectedTab = w.Form.StatLogTab)
+            TypeKeys(w.Form.LogSecondsTXT, "")
+            Dim message = Answer("ERROR", "OK"), dialog = Answer("Save", "Save", NewFile(), seconds:=5)
+            w.Form.BeginInvoke(Sub() w.Form.SaveLogBTN.PerformClick())
+            Assert.Contains("complete all sampling rate fields", message.Result)
+            Assert.Null(dialog.Result)
+            Assert.Equal("SAVE...", OnForm(w.Form, Function() w.Form.SaveLogBTN.Text))
+        Finally
+            w.Dispose()
+        End Try
+    End Sub
+
     Private Shared Function Panel(w As CalorimetroWindow) As Control
         Return OnForm(w.Start, Function() w.Start.Controls.Find("Device1Panel", True)(0))
     End Function
