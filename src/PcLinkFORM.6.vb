@@ -9,6 +9,7 @@ Partial Public Class PcLinkFORM
     Private Sub PcLinkFORM_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         OpenCommunicationPcLink(_deviceserial)
+        If GlobalErrorFlag Then Exit Sub
 
         PcLinkEEPROM1 = New PcLinkEEPROM(COMHandle)
         PcLinkSamples1 = New PcPlugSAMPLES(COMHandle)

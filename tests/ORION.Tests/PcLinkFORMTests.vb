@@ -472,7 +472,7 @@ End Class
 ' After this error ORION ends, so it runs in a program (test host) of its own.
 Public Class PcLinkFORMNoHeadTests
 
-    ' A meter without its head: the window reports the error and closes, freeing the panel.
+    ' A meter without its head: the window reports the error and closes; its only meter gone, ORION ends.
     <Fact>
     Public Sub NoHeadClosesTheWindow()
         Dim meter = Plug("PC-Link", "FTPL02", "PL10D20U", "246810", "1")
@@ -483,7 +483,7 @@ Public Class PcLinkFORMNoHeadTests
             Dim box = Answer("COM ERROR!", "OK")
             Connect(start, 1)
             Assert.Contains("Critical Error in communication with sensor", box.Result)
-            Assert.True(Until(Function() start.IsDisposed OrElse Not Application.OpenForms.OfType(Of PcLinkFORM)().Any()))
+            Assert.True(Until(Function() start.IsDisposed))
         Finally
             Quit(start)
             meter.Stop()
