@@ -49,41 +49,45 @@ Partial Class StatisticsCTRL
         '
         'TableLayoutPanel1
         '
-        Me.TableLayoutPanel1.ColumnCount = 2
-        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 55.0!))
-        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 45.0!))
+        ' The windows give it a wide, low slot (about 780 x 80): four title-value pairs a row, in three
+        ' rows, each column as wide as its longest text needs.
+        Me.TableLayoutPanel1.ColumnCount = 8
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 19.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 10.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 12.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 10.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 11.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 10.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 16.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 12.0!))
         Me.TableLayoutPanel1.Controls.Add(Me.NumSamplesTitleLBL, 0, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.NumSamplesLBL, 1, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.MaxTitleLBL, 0, 1)
-        Me.TableLayoutPanel1.Controls.Add(Me.MaxLBL, 1, 1)
-        Me.TableLayoutPanel1.Controls.Add(Me.MinTitleLBL, 0, 2)
-        Me.TableLayoutPanel1.Controls.Add(Me.MinLBL, 1, 2)
-        Me.TableLayoutPanel1.Controls.Add(Me.AverageTitleLBL, 0, 3)
-        Me.TableLayoutPanel1.Controls.Add(Me.AverageLBL, 1, 3)
-        Me.TableLayoutPanel1.Controls.Add(Me.StandDevTitleLBL, 0, 4)
-        Me.TableLayoutPanel1.Controls.Add(Me.StandDevLBL, 1, 4)
-        Me.TableLayoutPanel1.Controls.Add(Me.PTPTitleLBL, 0, 5)
-        Me.TableLayoutPanel1.Controls.Add(Me.PTPLBL, 1, 5)
-        Me.TableLayoutPanel1.Controls.Add(Me.RMSTitleLBL, 0, 6)
-        Me.TableLayoutPanel1.Controls.Add(Me.RMSLBL, 1, 6)
-        Me.TableLayoutPanel1.Controls.Add(Me.TimeTitleLBL, 0, 7)
-        Me.TableLayoutPanel1.Controls.Add(Me.TimeLBL, 1, 7)
-        Me.TableLayoutPanel1.Controls.Add(Me.TemperatureLBL, 0, 8)
-        Me.TableLayoutPanel1.Controls.Add(Me.GainLBL, 1, 8)
+        Me.TableLayoutPanel1.Controls.Add(Me.MaxTitleLBL, 2, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.MaxLBL, 3, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.MinTitleLBL, 4, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.MinLBL, 5, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.AverageTitleLBL, 6, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.AverageLBL, 7, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.StandDevTitleLBL, 0, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.StandDevLBL, 1, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.PTPTitleLBL, 2, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.PTPLBL, 3, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.RMSTitleLBL, 4, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.RMSLBL, 5, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.TimeTitleLBL, 6, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.TimeLBL, 7, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.TemperatureLBL, 0, 2)
+        Me.TableLayoutPanel1.Controls.Add(Me.GainLBL, 2, 2)
+        Me.TableLayoutPanel1.SetColumnSpan(Me.TemperatureLBL, 2)
+        Me.TableLayoutPanel1.SetColumnSpan(Me.GainLBL, 2)
         Me.TableLayoutPanel1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(0, 0)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
-        Me.TableLayoutPanel1.RowCount = 9
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 11.1!))
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 11.1!))
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 11.1!))
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 11.1!))
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 11.1!))
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 11.1!))
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 11.1!))
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 11.1!))
-        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 11.1!))
-        Me.TableLayoutPanel1.Size = New System.Drawing.Size(250, 412)
+        Me.TableLayoutPanel1.RowCount = 3
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 33.3!))
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 33.3!))
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 33.3!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(780, 80)
         Me.TableLayoutPanel1.TabIndex = 0
         '
         'NumSamplesTitleLBL
@@ -253,7 +257,7 @@ Partial Class StatisticsCTRL
         Me.Font = New System.Drawing.Font("Calibri", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Margin = New System.Windows.Forms.Padding(0)
         Me.Name = "StatisticsCTRL"
-        Me.Size = New System.Drawing.Size(250, 412)
+        Me.Size = New System.Drawing.Size(780, 80)
         Me.TableLayoutPanel1.ResumeLayout(False)
         Me.ResumeLayout(False)
 

@@ -318,6 +318,16 @@ Public Class PLUS2_64_FormTests
                                          End Function))
     End Sub
 
+    ' 7. The statistics fit the window's slot: each label as tall as its font and as wide as its text.
+    <Fact>
+    Public Sub StatisticsAreReadableInTheirSlot()
+        Dim stats = P.Display(Of StatisticsCTRL)()
+        OnForm(W, Sub() W.StatModeCMB.SelectedItem = "Continuos")
+        Assert.True(Until(Function() OnForm(W, Function() stats.MaxLBL.Text) <> "------"))
+        Dim clipped = OnForm(W, Function() String.Join(", ", stats.TableLayoutPanel1.Controls.OfType(Of Label)().Where(Function(l) l.Height < l.Font.Height OrElse l.Width < TextRenderer.MeasureText(l.Text, l.Font).Width).Select(Function(l) l.Name & " " & l.Bounds.ToString() & " " & l.Text)))
+        Assert.True(clipped = "", clipped)
+    End Sub
+
     ' 8. The rate and duration fields refuse what the code rules out.
     <Fact>
     Public Sub LoggingRefusesBadRates()
