@@ -1,12 +1,12 @@
 Public Class SWUpdaterForm
-    ' Shared: StartForm attaches it once, and each offer runs on a new default instance.
-    Public Shared Event DownloadComplete()
+    Public Event DownloadComplete()
     Private ReadOnly SetupFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "Setup.exe")
 
     ''' <summary>
     ''' Downloads Setup.exe from the folder of the version file (My.Settings.SWVersionURL) into the temp folder; nothing is run.
     ''' </summary>
-    Private Sub SWUpdaterForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub SWUpdaterForm_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Not Visible Then Return
         Threading.Tasks.Task.Run(Sub()
                                      Dim Failure As Exception = Nothing
                                      Try
@@ -21,7 +21,8 @@ Public Class SWUpdaterForm
     End Sub
 
     ''' <summary>
-    ''' Closing lets the next Show start a fresh download on a new default instance.
+    ''' Hidden, not closed: the default instance, with the handler StartForm attached once, serves
+    ''' the next offer, and each Show starts a fresh download.
     ''' </summary>
     Private Sub DownloadEnded(ByVal Failure As Exception)
         If Failure Is Nothing Then
@@ -29,7 +30,7 @@ Public Class SWUpdaterForm
         Else
             MessageBox.Show("Download failed: " & Failure.Message, "SOFTWARE UPDATE", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
-        Me.Close()
+        Me.Hide()
         RaiseEvent DownloadComplete()
     End Sub
 End Class

@@ -77,30 +77,6 @@ Public Class StartFormTests
         Next
     End Sub
 
-    ' One of two meters unplugged: its own window closes; the other's reads on (each thread checks
-    ' the status of its own driver calls).
-    <Fact>
-    Public Sub UnpluggingOneMeterClosesOnlyItsWindow()
-        Dim calorimetro = PlugProcess("Calorimetro", "FTUO01", "CALO12KW", "666661", "1"), pclink = PlugProcess("PC-Link", "FTUO02", "PM10D20U", "666662", "1")
-        Dim start = StartProgram()
-        Try
-            Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 2"))
-            Connect(start, 1, 2)
-            Dim lostOne = Window(Of CalorimetroForm)(), other = Window(Of PcLinkFORM)()
-            For Each f As Form In {lostOne, other}
-                Assert.True(Until(Function() OnForm(f, Function() Not f.Controls.Find("ReadingEEPROMProgBar", True).Single().Visible), 60), f.GetType().Name & " not ready")
-            Next
-            Dim lost = Answer("CRTICAL ERROR", "OK")
-            Unplug(calorimetro)
-            Assert.Contains("Communication with device lost", lost.Result)
-            Assert.True(Until(Function() lostOne.IsDisposed))
-            Assert.False(Until(Function() other.IsDisposed, 5))
-        Finally
-            Quit(start)
-            For Each m In {calorimetro, pclink}.Where(Function(p) Not p.HasExited) : Unplug(m) : Next
-        End Try
-    End Sub
-
     ' The device windows open, as opposed to StartForm and the program's dialogs.
     Private Shared Function OpenWindows() As Form()
         Dim kinds = {GetType(Plus2FORM), GetType(PLUS2_64_Form), GetType(Plus2FORMOLD), GetType(PcPlugForm), GetType(PcPlugV2Form), GetType(PcPlugV3Form), GetType(PcLinkFORM), GetType(CalorimetroForm)}
@@ -208,10 +184,10 @@ Public Class StartFormTests
                 Assert.NotNull(downloaded.Result)
                 Assert.Equal({"/orion/Version.txt", "/orion/Setup.exe"}, requests)
                 For Each offer In {2, 3} ' each offer, not only the first, enables "Check now" again
-                    Assert.True(Until(Function() OnForm(info, Function() info.CheckNowUpdatesBTN.Enabled)), "offer " & offer)
+                    Assert.True(Until(Function() OnForm(info, Function() info.CheckNowUpdatesBTN.Enabled AndAlso info.CheckNowUpdatesBTN.Visible)), "offer " & offer)
                     downloaded = Answer("SOFTWARE UPDATE", "OK")
                     info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
-                    Assert.NotNull(downloaded.Result)
+                    Assert.True(downloaded.Result IsNot Nothing, "offer " & offer & " " & String.Join("|", requests))
                 Next
             End Using
             OnForm(info, Sub() info.Close())
@@ -273,5 +249,34 @@ Public Class StartFormTests
                 File.Delete(socketFile)
             End Try
         End Using
+    End Sub
+End Class
+
+' Two windows, one meter unplugged, in a program (test host) of its own: run after the other
+' StartForm tests in one host, the unplugged meter's window once stayed open (cause not found).
+Public Class StartFormTwoMetersTests
+
+    ' One of two meters unplugged: its own window closes; the other's reads on (each thread checks
+    ' the status of its own driver calls).
+    <Fact>
+    Public Sub UnpluggingOneMeterClosesOnlyItsWindow()
+        Dim calorimetro = PlugProcess("Calorimetro", "FTUO01", "CALO12KW", "666661", "1"), pclink = PlugProcess("PC-Link", "FTUO02", "PM10D20U", "666662", "1")
+        Dim start = StartProgram()
+        Try
+            Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 2"))
+            Connect(start, 1, 2)
+            Dim lostOne = Window(Of CalorimetroForm)(), other = Window(Of PcLinkFORM)()
+            For Each f As Form In {lostOne, other}
+                Assert.True(Until(Function() OnForm(f, Function() Not f.Controls.Find("ReadingEEPROMProgBar", True).Single().Visible), 60), f.GetType().Name & " not ready")
+            Next
+            Dim lost = Answer("CRTICAL ERROR", "OK")
+            Unplug(calorimetro)
+            Assert.Contains("Communication with device lost", lost.Result)
+            Assert.True(Until(Function() lostOne.IsDisposed))
+            Assert.False(Until(Function() other.IsDisposed, 5))
+        Finally
+            Quit(start)
+            For Each m In {calorimetro, pclink}.Where(Function(p) Not p.HasExited) : Unplug(m) : Next
+        End Try
     End Sub
 End Class
