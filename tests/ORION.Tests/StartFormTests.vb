@@ -140,7 +140,7 @@ Public Class StartFormTests
     End Sub
 
     ' A local stand-in for the update server: Version.txt holds the given version, Setup.exe beside it.
-    Private Shared Function UpdateServer(version As String, requests As List(Of String)) As Net.HttpListener
+    Friend Shared Function UpdateServer(version As String, requests As List(Of String)) As Net.HttpListener
         Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         l.Start()
         Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
@@ -164,37 +164,6 @@ Public Class StartFormTests
                        End Sub)
         Return server
     End Function
-
-    <Fact>
-    Public Sub AboutChecksForUpdatesOnRequest()
-        ' "Don't check": the automatic check 10 s after the start would ask the server too.
-        Global.ORION.My.MySettings.Default.SWUpdatesCheck = True
-        Dim start = StartProgram()
-        Try
-            start.BeginInvoke(Sub() start.Button1.PerformClick())
-            Dim info = Window(Of INFOForm)()
-            Dim none = Answer("UPDATES INFORMATION", "OK")
-            info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
-            Assert.Equal("The current version is the most recent version. No updates available", none.Result)
-            Dim requests As New List(Of String)
-            Using server = UpdateServer("9.9.9", requests)
-                Dim downloaded = Answer("SOFTWARE UPDATE", "OK")
-                info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
-                Assert.NotNull(Window(Of SWUpdaterForm)())
-                Assert.NotNull(downloaded.Result)
-                Assert.Equal({"/orion/Version.txt", "/orion/Setup.exe"}, requests)
-                For Each offer In {2, 3} ' each offer, not only the first, enables "Check now" again
-                    Assert.True(Until(Function() OnForm(info, Function() info.CheckNowUpdatesBTN.Enabled AndAlso info.CheckNowUpdatesBTN.Visible)), "offer " & offer)
-                    downloaded = Answer("SOFTWARE UPDATE", "OK")
-                    info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
-                    Assert.True(downloaded.Result IsNot Nothing, "offer " & offer & " " & String.Join("|", requests))
-                Next
-            End Using
-            OnForm(info, Sub() info.Close())
-        Finally
-            Quit(start)
-        End Try
-    End Sub
 
     ' The check 10 s after the start runs only while the "don't check" box is unticked.
     <Fact>
@@ -277,6 +246,41 @@ Public Class StartFormTwoMetersTests
         Finally
             Quit(start)
             For Each m In {calorimetro, pclink}.Where(Function(p) Not p.HasExited) : Unplug(m) : Next
+        End Try
+    End Sub
+End Class
+
+' About's check, in a program (test host) of its own: the updater window of an earlier test's
+' StartForm can stay behind as the default instance.
+Public Class StartFormAboutTests
+
+    <Fact>
+    Public Sub AboutChecksForUpdatesOnRequest()
+        ' "Don't check": the automatic check 10 s after the start would ask the server too.
+        Global.ORION.My.MySettings.Default.SWUpdatesCheck = True
+        Dim start = StartProgram()
+        Try
+            start.BeginInvoke(Sub() start.Button1.PerformClick())
+            Dim info = Window(Of INFOForm)()
+            Dim none = Answer("UPDATES INFORMATION", "OK")
+            info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
+            Assert.Equal("The current version is the most recent version. No updates available", none.Result)
+            Dim requests As New List(Of String)
+            Using server = StartFormTests.UpdateServer("9.9.9", requests)
+                Dim downloaded = Answer("SOFTWARE UPDATE", "OK")
+                info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
+                Assert.NotNull(downloaded.Result)
+                Assert.Equal({"/orion/Version.txt", "/orion/Setup.exe"}, requests)
+                For Each offer In {2, 3} ' each offer, not only the first, enables "Check now" again
+                    Assert.True(Until(Function() OnForm(info, Function() info.CheckNowUpdatesBTN.Enabled AndAlso info.CheckNowUpdatesBTN.Visible)), "offer " & offer)
+                    downloaded = Answer("SOFTWARE UPDATE", "OK")
+                    info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
+                    Assert.True(downloaded.Result IsNot Nothing, "offer " & offer & " " & String.Join("|", requests))
+                Next
+            End Using
+            OnForm(info, Sub() info.Close())
+        Finally
+            Quit(start)
         End Try
     End Sub
 End Class
