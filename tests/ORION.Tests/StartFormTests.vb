@@ -222,7 +222,7 @@ Public Class StartFormTests
 End Class
 
 ' Two windows, one meter unplugged, in a program (test host) of its own: run after the other
-' StartForm tests in one host, the unplugged meter's window once stayed open (cause not found).
+' StartForm tests in one host, the unplugged meter's window stayed open (cause not found).
 Public Class StartFormTwoMetersTests
 
     ' One of two meters unplugged: its own window closes; the other's reads on (each thread checks
@@ -267,15 +267,12 @@ Public Class StartFormAboutTests
             Assert.Equal("The current version is the most recent version. No updates available", none.Result)
             Dim requests As New List(Of String)
             Using server = StartFormTests.UpdateServer("9.9.9", requests)
-                Dim downloaded = Answer("SOFTWARE UPDATE", "OK")
-                info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
-                Assert.NotNull(downloaded.Result)
-                Assert.Equal({"/orion/Version.txt", "/orion/Setup.exe"}, requests)
-                For Each offer In {2, 3} ' each offer, not only the first, enables "Check now" again
+                For Each offer In {1, 2, 3} ' each offer, not only the first, enables "Check now" again
                     Assert.True(Until(Function() OnForm(info, Function() info.CheckNowUpdatesBTN.Enabled AndAlso info.CheckNowUpdatesBTN.Visible)), "offer " & offer)
-                    downloaded = Answer("SOFTWARE UPDATE", "OK")
+                    Dim downloaded = Answer("SOFTWARE UPDATE", "OK")
                     info.BeginInvoke(Sub() info.CheckNowUpdatesBTN.PerformClick())
                     Assert.True(downloaded.Result IsNot Nothing, "offer " & offer & " " & String.Join("|", requests))
+                    Assert.Equal(Enumerable.Repeat({"/orion/Version.txt", "/orion/Setup.exe"}, offer).SelectMany(Function(r) r), requests)
                 Next
             End Using
             OnForm(info, Sub() info.Close())
