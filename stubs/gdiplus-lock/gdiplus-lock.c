@@ -1,11 +1,13 @@
 /*
- * Not a stand-in: a lock for Mono's System.Drawing library, libgdiplus, which draws and measures
- * text with Pango through one font map that all threads share. ORION runs each meter's window on
- * its own thread, and text drawn by two windows at once corrupts that font map: Pango warnings,
- * then a crash or a stalled window (seen under Mono; GDI+ on Windows has no such limit).
+ * Not a stand-in: a lock for Mono's System.Drawing library, libgdiplus, which is not safe to call
+ * from several threads at once. ORION runs each meter's window on its own thread: text drawn by
+ * two windows at once corrupts the Pango font map all threads share (Pango warnings, then a crash
+ * or a stalled window), and drawing on one thread while another thread, or the finalizer, frees
+ * GDI+ objects corrupts the heap (seen under Mono; GDI+ on Windows has no such limit).
  * Built into libgdiplus-lock.so, which needs libgdiplus, and mapped in place of it by a Mono
- * config (MONO_CONFIG, see .ci/run): the text and font calls below run one at a time, every other
- * Gdip call reaches libgdiplus unchanged.
+ * config (MONO_CONFIG, see .ci/run): every Gdip call that names.h lists (libgdiplus's own Gdip
+ * exports, listed by .ci/run with nm) runs one at a time, then returns what libgdiplus returned.
+ * x86-64 only: one trampoline passes any call on, its registers and stack arguments unchanged.
  */
 #define _GNU_SOURCE
 #include <dlfcn.h>
@@ -13,31 +15,39 @@
 
 static pthread_mutex_t lock = PTHREAD_RECURSIVE_MUTEX_INITIALIZER_NP;
 
-#define LOCKED(name, params, args) \
-    int name params { \
-        static int (*real) params; \
-        if (!real) real = (int (*) params) dlsym(RTLD_NEXT, #name); \
-        pthread_mutex_lock(&lock); \
-        int status = real args; \
-        pthread_mutex_unlock(&lock); \
-        return status; \
-    }
+__attribute__((visibility("hidden"), used)) void gdiplus_lock_enter(void) { pthread_mutex_lock(&lock); }
+__attribute__((visibility("hidden"), used)) void gdiplus_lock_leave(void) { pthread_mutex_unlock(&lock); }
+__attribute__((visibility("hidden"), used)) void *gdiplus_lock_real(const char *name) { return dlsym(RTLD_NEXT, name); }
 
-typedef void *P;
-LOCKED(GdipDrawString, (P g, P s, int n, P f, P r, P fmt, P b), (g, s, n, f, r, fmt, b))
-LOCKED(GdipMeasureString, (P g, P s, int n, P f, P r, P fmt, P box, P fitted, P lines), (g, s, n, f, r, fmt, box, fitted, lines))
-LOCKED(GdipMeasureCharacterRanges, (P g, P s, int n, P f, P r, P fmt, int count, P regions), (g, s, n, f, r, fmt, count, regions))
-LOCKED(GdipAddPathString, (P path, P s, int n, P family, int style, float size, P r, P fmt), (path, s, n, family, style, size, r, fmt))
-LOCKED(GdipAddPathStringI, (P path, P s, int n, P family, int style, float size, P r, P fmt), (path, s, n, family, style, size, r, fmt))
-LOCKED(GdipCreateFont, (P family, float size, int style, int unit, P font), (family, size, style, unit, font))
-LOCKED(GdipCreateFontFromLogfontA, (P dc, P logfont, P font), (dc, logfont, font))
-LOCKED(GdipCreateFontFromLogfontW, (P dc, P logfont, P font), (dc, logfont, font))
-LOCKED(GdipCreateFontFromHfontA, (P dc, P hfont, P font), (dc, hfont, font))
-LOCKED(GdipCloneFont, (P f, P clone), (f, clone))
-LOCKED(GdipDeleteFont, (P f), (f))
-LOCKED(GdipGetFontHeight, (P f, P g, P height), (f, g, height))
-LOCKED(GdipGetFontHeightGivenDPI, (P f, float dpi, P height), (f, dpi, height))
-LOCKED(GdipGetLogFontA, (P f, P g, P logfont), (f, g, logfont))
-LOCKED(GdipGetLogFontW, (P f, P g, P logfont), (f, g, logfont))
-LOCKED(GdipCreateFontFamilyFromName, (P name, P collection, P family), (name, collection, family))
-LOCKED(GdipDeleteFontFamily, (P family), (family))
+/* %r11 points at the call's slot {libgdiplus's function, its name}. The frame keeps the argument
+ * registers (-8 to -192) and a copy of the caller's first 16 stack words (at %rsp), where the
+ * real function looks for its stack arguments. */
+__asm__(
+    ".text\n"
+    "gdiplus_lock_call:\n  .cfi_startproc\n"
+    "  push %rbp\n  .cfi_def_cfa_offset 16\n  .cfi_offset %rbp, -16\n  mov %rsp, %rbp\n  .cfi_def_cfa_register %rbp\n  sub $320, %rsp\n"
+    "  mov %rdi, -8(%rbp)\n  mov %rsi, -16(%rbp)\n  mov %rdx, -24(%rbp)\n  mov %rcx, -32(%rbp)\n"
+    "  mov %r8, -40(%rbp)\n  mov %r9, -48(%rbp)\n  mov %r11, -56(%rbp)\n  mov %rax, -64(%rbp)\n"
+    "  movdqu %xmm0, -80(%rbp)\n  movdqu %xmm1, -96(%rbp)\n  movdqu %xmm2, -112(%rbp)\n  movdqu %xmm3, -128(%rbp)\n"
+    "  movdqu %xmm4, -144(%rbp)\n  movdqu %xmm5, -160(%rbp)\n  movdqu %xmm6, -176(%rbp)\n  movdqu %xmm7, -192(%rbp)\n"
+    "  call gdiplus_lock_enter\n"
+    "  mov -56(%rbp), %r11\n  cmpq $0, (%r11)\n  jne 1f\n"
+    "  mov 8(%r11), %rdi\n  call gdiplus_lock_real\n  mov -56(%rbp), %r11\n  mov %rax, (%r11)\n"
+    "1:\n  xor %ecx, %ecx\n"
+    "2:\n  mov 16(%rbp,%rcx,8), %rax\n  mov %rax, (%rsp,%rcx,8)\n  inc %ecx\n  cmp $16, %ecx\n  jne 2b\n"
+    "  mov -8(%rbp), %rdi\n  mov -16(%rbp), %rsi\n  mov -24(%rbp), %rdx\n  mov -32(%rbp), %rcx\n"
+    "  mov -40(%rbp), %r8\n  mov -48(%rbp), %r9\n  mov -64(%rbp), %rax\n"
+    "  movdqu -80(%rbp), %xmm0\n  movdqu -96(%rbp), %xmm1\n  movdqu -112(%rbp), %xmm2\n  movdqu -128(%rbp), %xmm3\n"
+    "  movdqu -144(%rbp), %xmm4\n  movdqu -160(%rbp), %xmm5\n  movdqu -176(%rbp), %xmm6\n  movdqu -192(%rbp), %xmm7\n"
+    "  mov -56(%rbp), %r11\n  call *(%r11)\n"
+    "  mov %rax, -8(%rbp)\n  mov %rdx, -16(%rbp)\n  movdqu %xmm0, -80(%rbp)\n  movdqu %xmm1, -96(%rbp)\n"
+    "  call gdiplus_lock_leave\n"
+    "  mov -8(%rbp), %rax\n  mov -16(%rbp), %rdx\n  movdqu -80(%rbp), %xmm0\n  movdqu -96(%rbp), %xmm1\n"
+    "  leave\n  .cfi_def_cfa %rsp, 8\n  ret\n  .cfi_endproc\n");
+
+#define WRAP(name) __asm__( \
+    ".text\n.globl " #name "\n.type " #name ", @function\n" #name ":\n" \
+    "  .cfi_startproc\n  lea slot_" #name "(%rip), %r11\n  jmp gdiplus_lock_call\n  .cfi_endproc\n" \
+    ".data\n.balign 8\nslot_" #name ": .quad 0, name_" #name "\n" \
+    ".section .rodata\nname_" #name ": .asciz \"" #name "\"\n.text\n");
+#include "names.h"
