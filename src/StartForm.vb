@@ -1054,8 +1054,8 @@ Public Class StartForm
 
                 D2XX_Unit_NET.FT_Close(comhandle)
                 ' The panel is redrawn from a fresh probe, which reads the head name and serial
-                ' again.
-                SetElectronicPicture(DescriptionBoard, SerialBoard, devicenumber)
+                ' again, on the UI thread, as it touches controls.
+                Me.Invoke(Sub() SetElectronicPicture(DescriptionBoard, SerialBoard, devicenumber))
             Case Else
                 Exit Sub
 
