@@ -168,7 +168,10 @@ Public Class StartForm
         End If
         If Not DeviceInsertRemovalthread Is Nothing Then
             ' The thread may be waiting in Invoke for this one: serve it while waiting for its end.
-            Do While DeviceInsertRemovalthread.IsAlive : Application.DoEvents() : Thread.Sleep(10) : Loop
+            ' Not past 10 s: a close in Child_Device_Disconnected's DoEvents runs inside the very
+            ' Invoke the thread waits on, which returns, and the thread ends, only after this.
+            Dim deadline As Date = Date.Now.AddSeconds(10)
+            Do While DeviceInsertRemovalthread.IsAlive And Date.Now < deadline : Application.DoEvents() : Thread.Sleep(10) : Loop
         End If
     End Sub
 
