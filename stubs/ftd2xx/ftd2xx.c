@@ -1,6 +1,9 @@
 /* Stand-in for the FTDI D2XX driver (FTD2XX.DLL): each FT_ call goes to a simulated meter, a
    Unix-domain stream socket "<description>@<serial>" in $ORION_METERS (default /tmp/orion-meters).
-   FT_SetBaudRate tells the meter the host baud in-band as a NUL byte, the baud in decimal, '\n'. */
+   FT_SetBaudRate tells the meter the host baud in-band as a NUL byte, the baud in decimal, '\n'.
+   A real meter's reply is queued within the program's fixed pause; the simulated one, another
+   thread or process, can be held up by a busy machine, so after a write FT_GetQueueStatus waits up
+   to the read time-out for the first bytes of the reply (asked: written, nothing received since). */
 #include <dirent.h>
 #include <poll.h>
 #include <stdint.h>
@@ -15,7 +18,7 @@
 
 enum { FT_OK, FT_INVALID_HANDLE, FT_DEVICE_NOT_FOUND, FT_DEVICE_NOT_OPENED, FT_IO_ERROR };
 #define SLOTS 256
-static struct { int h, fd, readMs; } slot[SLOTS];
+static struct { int h, fd, readMs, asked; } slot[SLOTS];
 static int lastHandle;
 
 static const char *dir(void) { const char *d = getenv("ORION_METERS"); return d && *d ? d : "/tmp/orion-meters"; }
@@ -64,7 +67,7 @@ int FT_OpenEx(const char *serial, int flags, int *handle) {
     freeNames(v, n);
     if (fd < 0) return FT_DEVICE_NOT_FOUND;
     int h = __sync_add_and_fetch(&lastHandle, 1);
-    slot[h % SLOTS].fd = fd; slot[h % SLOTS].readMs = 0; slot[h % SLOTS].h = h;
+    slot[h % SLOTS].fd = fd; slot[h % SLOTS].readMs = 0; slot[h % SLOTS].asked = 0; slot[h % SLOTS].h = h;
     *handle = h;
     return FT_OK;
 }
@@ -83,6 +86,7 @@ int FT_Write(int h, const void *buf, int size, int *written) {
     *written = 0;
     if (send(fd, buf, size, MSG_NOSIGNAL) != size) return FT_IO_ERROR;
     *written = size;
+    slot[h % SLOTS].asked = 1;
     return FT_OK;
 }
 
@@ -96,6 +100,7 @@ int FT_Read(int h, void *buf, int size, int *got) {
         ssize_t r = recv(fd, (char *)buf + *got, size - *got, 0);
         if (r <= 0) return FT_IO_ERROR;
         *got += r;
+        slot[h % SLOTS].asked = 0;
     }
     return FT_OK;
 }
@@ -104,7 +109,8 @@ int FT_GetQueueStatus(int h, int *rx) {
     int fd = fdOf(h);
     if (fd < 0) return FT_INVALID_HANDLE;
     struct pollfd p = { fd, POLLIN, 0 };
-    int readable = poll(&p, 1, 0) > 0;
+    int readable = poll(&p, 1, slot[h % SLOTS].asked ? slot[h % SLOTS].readMs : 0) > 0;
+    slot[h % SLOTS].asked = 0;
     if (ioctl(fd, FIONREAD, rx)) return FT_IO_ERROR;
     return readable && *rx == 0 ? FT_IO_ERROR : FT_OK; /* readable with nothing queued: meter gone */
 }
