@@ -4,27 +4,26 @@ Imports ORION
 ' device windows it opens on theirs.
 Public Module Program
 
+    ' Mono's ShowDialog (each dialog and message box) disables every open form, those of other
+    ' threads too, from the dialog's thread: a form repainting meanwhile can find its double
+    ' buffer replaced (Region.Exclude fails in DoubleBuffer.End). Mono hides that control and,
+    ' with no handler, ends the program (Application.Exit), windows of all meters with it. That
+    ' paint failure is let pass, as the exception dialog's Continue does under .NET; any other
+    ' still ends the program as Mono does.
+    Sub New()
+        AddHandler Application.ThreadException, Sub(o, e)
+                                                    If Not e.Exception.StackTrace.Contains("DoubleBuffer.End") Then
+                                                        Console.WriteLine(e.Exception)
+                                                        Application.Exit()
+                                                    End If
+                                                End Sub
+    End Sub
+
     ' Starts StartForm as My.Application does (its default instance run as the main form) and
     ' returns it once shown.
     Public Function StartProgram() As StartForm
         Directory.CreateDirectory("D:") ' the sample readers' file D:\Data.txt, as Mono maps it
         Global.ORION.My.MySettings.Default.SWVersionURL = "http://127.0.0.1:9/Version.txt" ' no update server unless a test starts one
-        ' Mono's ShowDialog (each dialog and message box) disables every open form, those of other
-        ' threads too, from the dialog's thread: a form repainting meanwhile can find its double
-        ' buffer replaced (Region.Exclude fails in DoubleBuffer.End). Mono hides that control and,
-        ' with no handler, ends the program (Application.Exit), windows of all meters with it. That
-        ' paint failure is let pass, as the exception dialog's Continue does under .NET; any other
-        ' still ends the program as Mono does.
-        Static handled As Boolean
-        If Not handled Then
-            handled = True
-            AddHandler Application.ThreadException, Sub(o, e)
-                                                        If Not e.Exception.StackTrace.Contains("DoubleBuffer.End") Then
-                                                            Console.WriteLine(e.Exception)
-                                                            Application.Exit()
-                                                        End If
-                                                    End Sub
-        End If
         Dim shown As New ManualResetEventSlim()
         Dim form As StartForm = Nothing
         Dim t As New Thread(Sub()
