@@ -59,11 +59,15 @@ Public Module Program
         Return False
     End Function
 
+    ' Mono makes a form visible before its Load has run (Load runs once the window is mapped), so
+    ' Window counts a window as open once it is loaded too.
+    Private ReadOnly Loaded As Reflection.PropertyInfo = GetType(Form).GetProperty("IsLoaded", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
     ' The newest open, visible window of type T (a device window StartForm opened), waited for.
     Public Function Window(Of T As Form)(Optional seconds As Integer = 60) As T
         Dim found As T = Nothing
         Assert.True(Until(Function()
-                              found = Application.OpenForms.Cast(Of Form)().OfType(Of T)().LastOrDefault(Function(f) f.Visible)
+                              found = Application.OpenForms.Cast(Of Form)().OfType(Of T)().LastOrDefault(Function(f) f.Visible AndAlso CBool(Loaded.GetValue(f)))
                               Return found IsNot Nothing
                           End Function, seconds), GetType(T).Name & " not open")
         Return found
