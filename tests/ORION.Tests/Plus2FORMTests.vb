@@ -456,6 +456,10 @@ Public Class Plus2FORMLifeTests
             Assert.True(Until(Function() w.IsDisposed), "window still open")
             Assert.Equal("NO HEAD", OnForm(start, Function() start.Sensor1FamilyLBL.Text))
         Finally
+            ' Fitted again, so that StartForm stops polling the meter: polled once unplugged, it
+            ' showed its COM ERROR box in a later test.
+            meter.HeadIn = True
+            Until(Function() OnForm(start, Function() start.Sensor1FamilyLBL.Text) <> "NO HEAD", 30)
             CloseAll()
             Quit(start)
             meter.Stop()
