@@ -29,7 +29,18 @@ Public Module Program
         Dim t As New Thread(Sub()
                                 form = Global.ORION.My.MyProject.Forms.StartForm
                                 AddHandler form.Shown, Sub() shown.Set()
-                                Application.Run(form)
+                                ' Mono's X11 driver handles the events of every thread's windows on whichever
+                                ' thread reads them, and now and then fails on another thread's window (seen:
+                                ' "Collection was modified" in Hwnd.AddInvalidArea). That failure comes out of
+                                ' Application.Run, past the ThreadException handler, and ended StartForm's
+                                ' thread while its window stayed: the loop goes on instead.
+                                Do
+                                    Try
+                                        Application.Run(form)
+                                        Exit Do
+                                    Catch ex As InvalidOperationException When ex.StackTrace.Contains("XplatUIX11.") AndAlso Not form.IsDisposed
+                                    End Try
+                                Loop
                             End Sub) With {.IsBackground = True}
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
