@@ -66,7 +66,7 @@ Public NotInheritable Class CalorimetroUser
 
     ' A path with no file yet (a save dialog asks before overwriting one).
     Public Shared Function NewFile(Optional extension As String = ".txt") As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & extension)
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & extension)
     End Function
 
     Public Shared Function Near(expected As Double, actual As Double, Optional tolerance As Double = 0.005) As Boolean

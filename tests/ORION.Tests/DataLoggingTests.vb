@@ -2,7 +2,7 @@ Imports System.Drawing
 
 Public Class DataLoggingTests
     Private Shared Function NewFile() As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".txt")
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & ".txt")
     End Function
 
     Private Shared Sub SetSample(log As ORION.DataLogging, value As Double)

@@ -114,7 +114,7 @@ Public Class PLUS2_64_FormTests
     End Sub
 
     Private Shared Function NewFile(extension As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & extension)
     End Function
 
     ' 1. Opening: head in the title, EEPROM read (progress bar done, ranges from FSSCH), tabs enabled,

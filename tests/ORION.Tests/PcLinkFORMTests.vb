@@ -108,7 +108,7 @@ Public Class PcLinkFORMTests
     End Function
 
     Private Shared Function NewFile(extension As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & extension)
     End Function
 
     ' 1. Head name and serial in the title, the EEPROM read (bar full, then hidden), the gain and the

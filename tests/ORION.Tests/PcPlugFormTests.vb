@@ -114,7 +114,7 @@ Public Class PcPlugFormTests
     End Function
 
     Private Shared Function NewFile(extension As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & extension)
     End Function
 
     ' 1. The head's part number and serial in the title, the EEPROM read (bar full, then hidden), the

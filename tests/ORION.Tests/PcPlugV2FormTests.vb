@@ -324,7 +324,7 @@ Public Class PcPlugV2FormJobTests
 
     <Fact>
     Public Sub StatisticsOfTheChosenTypeAndDurationAreSavedUntilStopped()
-        Dim file = Path.Combine(Path.GetTempPath(), "v2-stat-" & Guid.NewGuid().ToString("N") & ".txt")
+        Dim file = Path.Combine(Path.GetTempPath(), "v2-stat-" & Guid.NewGuid().ToString("N").Remove(8) & ".txt")
         OnForm(W, Sub() W.StatModeCMB.SelectedIndex = 0)
         Assert.False(OnForm(W, Function() W.StatSaveBTN.Enabled))
         OnForm(W, Sub() W.StatModeCMB.SelectedIndex = 2) ' Repeated
@@ -348,7 +348,7 @@ Public Class PcPlugV2FormJobTests
 
     <Fact>
     Public Sub ATimedLogStopsByItselfAndTheViewerLoadsIt()
-        Dim file = Path.Combine(Path.GetTempPath(), "v2-log-" & Guid.NewGuid().ToString("N") & ".txt")
+        Dim file = Path.Combine(Path.GetTempPath(), "v2-log-" & Guid.NewGuid().ToString("N").Remove(8) & ".txt")
         Dim refused = Answer("ERROR", "OK")
         TypeIn(W.LogSecondsTXT, "0.1")
         Assert.Contains("Minimum logging time is 0.25 s", refused.Result)
@@ -443,7 +443,7 @@ Public Class PcPlugV2FormJobTests
         Assert.IsType(Of PcPlugV2EEPROM)(OnForm(view, Function() view.EEPROM))
         OnForm(view, Sub() view.Close())
 
-        Dim picture = Path.Combine(Path.GetTempPath(), "v2-shot-" & Guid.NewGuid().ToString("N") & ".bmp")
+        Dim picture = Path.Combine(Path.GetTempPath(), "v2-shot-" & Guid.NewGuid().ToString("N").Remove(8) & ".bmp")
         Dim dialog = Answer("Save", "Save", picture)
         PressOpening(W.ScreenShotBTN)
         Assert.NotNull(dialog.Result)

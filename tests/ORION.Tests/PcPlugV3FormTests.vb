@@ -47,7 +47,7 @@ Public MustInherit Class V3Window
     End Function
 
     Protected Shared Function TempFile(ext As String) As String
-        Return Path.Combine(Path.GetTempPath(), "orion-v3-" & Guid.NewGuid().ToString("N") & ext)
+        Return Path.Combine(Path.GetTempPath(), "orion-v3-" & Guid.NewGuid().ToString("N").Remove(8) & ext)
     End Function
 
     ' Closes the window and the program, unplugs the meter.

@@ -179,7 +179,7 @@ Public Class Plus2FORMOLDTests
     End Function
 
     Private Shared Function NewFile(extension As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & extension)
     End Function
 #End Region
 

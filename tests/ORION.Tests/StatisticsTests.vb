@@ -33,7 +33,7 @@ Public Class StatisticsTests
 
     <Fact>
     Public Sub ModesOverKnownSeries()
-        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".txt")
+        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & ".txt")
         Dim rows As String() = Nothing
         OnUiThread(Sub()
                        Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture

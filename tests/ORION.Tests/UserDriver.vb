@@ -24,7 +24,10 @@ Public Module UserDriver
 
     ' Waits for a visible window whose title starts with `title`, types `fileName` into a file
     ' dialog's name box when given, presses the button captioned `button` and returns the text
-    ' the window showed (Nothing when no such window came within the time-out).
+    ' the window showed (Nothing when no such window came within the time-out). A name that fits
+    ' the box is typed (the tests' short temporary names): Mono scrolls a longer one, and its
+    ' scroll waits for an X event that another window's thread can take first, the dialog then
+    ' hung for good (seen: a screenshot's Save box).
     Public Function Answer(title As String, button As String, Optional fileName As String = Nothing, Optional seconds As Integer = 60) As Tasks.Task(Of String)
         Return Tasks.Task.Run(Function()
                                   Dim deadline = Date.Now.AddSeconds(seconds)
