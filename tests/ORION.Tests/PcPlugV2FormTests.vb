@@ -98,7 +98,8 @@ Friend NotInheritable Class V2User
                          End Sub)
         End If
         ClickOn(pick(menu))
-        Assert.True(Until(Function() Not OnForm(menu, Function() menu.Visible)))
+        ' Once closed, Mono may already have destroyed its handle (no Invoke on it is possible then).
+        Assert.True(Until(Function() Not menu.IsHandleCreated OrElse Not OnForm(menu, Function() menu.Visible)))
     End Sub
 End Class
 
