@@ -31,14 +31,14 @@ Public Module Program
                                 AddHandler form.Shown, Sub() shown.Set()
                                 ' Mono's X11 driver handles the events of every thread's windows on whichever
                                 ' thread reads them, and now and then fails on another thread's window (seen:
-                                ' "Collection was modified" in Hwnd.AddInvalidArea). That failure comes out of
+                                ' "Collection was modified" in Hwnd.AddInvalidArea). Such a failure comes out of
                                 ' Application.Run, past the ThreadException handler, and ended StartForm's
                                 ' thread while its window stayed: the loop goes on instead.
                                 Do
                                     Try
                                         Application.Run(form)
                                         Exit Do
-                                    Catch ex As InvalidOperationException When ex.StackTrace.Contains("XplatUIX11.") AndAlso Not form.IsDisposed
+                                    Catch ex As Exception When ex.StackTrace.Contains("XplatUIX11.") AndAlso Not form.IsDisposed
                                     End Try
                                 Loop
                             End Sub) With {.IsBackground = True}
