@@ -39,12 +39,14 @@ Partial Public Class PcLinkFORM
 
     Private Sub PcLinkFORM_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
+        ' A window closing on a communication error does not read the meter.
+        If GlobalErrorFlag Then Exit Sub
+
         Me.Location = New Point(Me.Location.X + 40 * (_devicenumber - 1), Me.Location.Y + 40 * (_devicenumber - 1))
         Me.ShowInTaskbar = True
 
         Application.DoEvents()
-        ' After a failed opening the window is closing: the meter is not read.
-        If GlobalErrorFlag = False Then Run()
+        Run()
 
     End Sub
 

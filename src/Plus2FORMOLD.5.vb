@@ -74,6 +74,8 @@ Partial Public Class Plus2FORMOLD
     End Sub
 
     Private Sub Plus2FORMOLD_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' A window closing on a communication error does not read the meter.
+        If GlobalErrorFlag Then Exit Sub
         ' Each further device window opens 40 pixels lower and to the right.
         Me.Location = New Point(Me.Location.X + 40 * (_devicenumber - 1), Me.Location.Y + 40 * (_devicenumber - 1))
         Me.ShowInTaskbar = True

@@ -472,7 +472,8 @@ End Class
 ' After this error ORION ends, so it runs in a program (test host) of its own.
 Public Class PcLinkFORMNoHeadTests
 
-    ' A meter without its head: the window reports the error and closes; its only meter gone, ORION ends.
+    ' A meter without its head: the window reports the error and closes, its message loop ends; its
+    ' only meter gone, ORION ends.
     <Fact>
     Public Sub NoHeadClosesTheWindow()
         Dim meter = Plug("PC-Link", "FTPL02", "PL10D20U", "246810", "1")
@@ -484,6 +485,7 @@ Public Class PcLinkFORMNoHeadTests
             Connect(start, 1)
             Assert.Contains("Critical Error in communication with sensor", box.Result)
             Assert.True(Until(Function() start.IsDisposed))
+            Assert.True(WindowLoopEnded(start))
         Finally
             Quit(start)
             meter.Stop()

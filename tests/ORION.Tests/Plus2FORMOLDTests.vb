@@ -572,7 +572,8 @@ Public Class Plus2FORMOLDOpenCloseTests
         End Try
     End Sub
 
-    ' A meter whose head is out at CONNECT: the window tells and closes, its panel is free again.
+    ' A meter whose head is out at CONNECT: the window tells and closes, its message loop ends (no
+    ' exception ends it), its panel is free again.
     <Fact>
     Public Sub AMeterThatFailsTheOpeningIsReported()
         Dim meter = Plug("Plus2", "FTOLD6", "PM10D20U", "510006", "03")
@@ -585,6 +586,7 @@ Public Class Plus2FORMOLDOpenCloseTests
             Dim failure = Answer("COM ERROR!", "OK", seconds:=60)
             Tick(start, "FTOLD6")
             Assert.Contains("Critical Error in communication", failure.Result)
+            Assert.True(WindowLoopEnded(start))
             Assert.True(Until(Function() OnForm(start, Function() Label(start, "Connect" & n & "CHBX").Enabled AndAlso Not Label(start, "Connected" & n & "LBL").Visible)))
         Finally
             Shutdown(start, meter, other)

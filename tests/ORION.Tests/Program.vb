@@ -17,7 +17,19 @@ Public Module Program
                                                         Application.Exit()
                                                     End If
                                                 End Sub
+        AddHandler Application.ThreadExit, Sub() LoopsEnded.Add(Thread.CurrentThread)
     End Sub
+
+    ' The threads whose message loop has ended as a loop ends (Application.ThreadExit, raised on
+    ' the thread). A loop that an exception ended is not among them: that exception ends ORION.exe,
+    ' while the test host (its legacy unhandled-exception policy) lets the thread die silently.
+    Private ReadOnly LoopsEnded As New Concurrent.ConcurrentBag(Of Thread)
+
+    ' True once the message loop of the device window StartForm launched last has ended so.
+    Public Function WindowLoopEnded(start As StartForm) As Boolean
+        Dim loopThread = CType(GetType(StartForm).GetField("NewFormThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(start), Thread)
+        Return Until(Function() LoopsEnded.Contains(loopThread))
+    End Function
 
     ' Starts StartForm as My.Application does (its default instance run as the main form) and
     ' returns it once shown.
