@@ -110,8 +110,10 @@ Partial Public Class CalorimetroForm
         DeviceDisconnectedFlag = True
         RaiseEvent Device_Disconnected(_deviceserial)
         Thread.Sleep(500)
-        Me.Close()
+        ' DoEvents before Close: after it, Mono's DoEvents takes the quit message that ends the
+        ' window's message loop, and the window's thread would run on with no window.
         Application.DoEvents()
+        Me.Close()
 
     End Sub
 

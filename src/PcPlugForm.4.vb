@@ -574,8 +574,10 @@ Partial Public Class PcPlugForm
         DeviceDisconnectedFlag = True
         RaiseEvent Device_Disconnected(_deviceserial)
         Sleep(500)
-        Me.Close()
+        ' DoEvents before Close: after it, Mono's DoEvents takes the quit message that ends the
+        ' window's message loop, and the window's thread would run on with no window.
         Application.DoEvents()
+        Me.Close()
     End Sub
 
     ''' <summary>

@@ -19,7 +19,9 @@ Public Class CalorimetroWindow
         Assert.True(Until(Function() OnForm(Start, Function() Start.ConnectBTN.Enabled)))
         Connect(Start, 1)
         Form = Window(Of CalorimetroForm)()
-        Assert.True(Until(Function() OnForm(Form, Function() Form.MainTabCTRL.Enabled)), "tabs never enabled")
+        ' Its first update, before the meter's status is read, shows the cover notice and disables the
+        ' tabs: what the tests click waits for the first reading, shown with the tabs enabled.
+        Assert.True(Until(Function() OnForm(Form, Function() Form.MainTabCTRL.Enabled AndAlso Val(Field(Of DisplayNumber)(Form, "Number").NumericValueLBL.Text) > 0)), "no reading shown")
         If Not settle Then Return
         ' What the tests take for granted, whatever an earlier run saved: scale factor 1, the number.
         OnForm(Form, Sub() Form.MainTabCTRL.SelectedTab = Form.AdvancedTab)
@@ -519,6 +521,7 @@ Public Class CalorimetroFormClosingTests
             w.Meter.Stop()
             Assert.Contains("Communication with device lost", lost.Result)
             Assert.True(Until(Function() w.Form.IsDisposed))
+            Assert.True(WindowLoopEnded(w.Start))
             Assert.True(Until(Function() w.Start.IsDisposed OrElse Not OnForm(w.Start, Function() Panel(w).Visible)))
         Finally
             w.Dispose()

@@ -461,6 +461,7 @@ Public Class PcLinkFORMClosingTests
             p.Meter.Stop()
             Assert.Contains("Communication with device lost", lost.Result)
             Assert.True(Until(Function() p.W.IsDisposed))
+            Assert.True(WindowLoopEnded(p.Start))
             Assert.True(Until(Function() OnForm(p.Start, Function() Not p.Start.Device1Panel.Visible)))
         Finally
             p.Dispose()

@@ -448,6 +448,7 @@ Public Class PcPlugFormClosingTests
             p.Meter.Stop()
             Assert.Contains("Communication with device lost", lost.Result)
             Assert.True(Until(Function() p.W.IsDisposed))
+            Assert.True(WindowLoopEnded(p.Start))
             Assert.True(Until(Function() OnForm(p.Start, Function() Not p.DevicePanel("Device", p.Panel, "Panel").Visible)))
         Finally
             p.Dispose()
