@@ -187,6 +187,8 @@ Public Class AnalogCTRL
             g.DrawString(valor, oFont, brush, textPosition)
             cont += 1
         Next x
+        oFont.Dispose()
+        brush.Dispose()
     End Sub
 
     Private Sub PaintBar(ByVal g As Graphics, ByVal outerRect As RectangleF, ByVal innerRect As RectangleF, ByVal a As Double, ByVal width As Single, ByVal c As Color)
@@ -224,6 +226,7 @@ Public Class AnalogCTRL
         sf.FormatFlags = 0
         sf.Trimming = StringTrimming.None
         Dim sz As SizeF = g.MeasureString(text, f, maxwidth, sf)
+        sf.Dispose()
         Return sz
     End Function
 
