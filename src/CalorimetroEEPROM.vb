@@ -73,9 +73,9 @@ Public Class CalorimetroEEPROM
 
         Try
             ' Holds one write/read pair per caller at a time, so replies to commands from
-            ' different callers on the same handle do not mix. The wait for the lock is bounded at
-            ' 500 ms.
-            Threading.Monitor.TryEnter(SerialComLock, 500)
+            ' different callers on the same handle do not mix. A caller waits until the lock is
+            ' free.
+            Threading.Monitor.Enter(SerialComLock)
             Try
                 ' Aqui se transmite el comando y se lee la respuesta
                 Dim BytesWriten As Integer = 0
@@ -126,15 +126,15 @@ Public Class CalorimetroEEPROM
     End Property
     Public ReadOnly Property HEADN() As String
         Get
-            ' The cached _headn keeps the full reply, but a fresh read returns only its first 8
-            ' characters. The two branches can therefore return different strings for the same
-            ' head.
+            ' A fresh read stores and returns only the first 8 characters of the reply, so the
+            ' cached branch returns the same string.
             If _eepromread = False Then
                 _headn = AccessBlockCOM("*HEADN:", 7)
                 If String.IsNullOrEmpty(_headn) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
                 ' A reply shorter than 8 characters makes Substring throw. This happens even after
                 ' the error message box has been shown.
-                Return _headn.Substring(0, 8)
+                _headn = _headn.Substring(0, 8)
+                Return _headn
             Else
                 Return _headn
             End If
@@ -145,9 +145,10 @@ Public Class CalorimetroEEPROM
             If _eepromread = False Then
                 _sernu = AccessBlockCOM("*SERNU:", 7)
                 If String.IsNullOrEmpty(_sernu) Then MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
-                ' The cached branch returns the full reply, while this branch returns the first 6
-                ' characters. A reply shorter than 6 characters throws here.
-                Return _sernu.Substring(0, 6)
+                ' This branch stores and returns the first 6 characters, as the cached branch
+                ' does. A reply shorter than 6 characters throws here.
+                _sernu = _sernu.Substring(0, 6)
+                Return _sernu
             Else
                 Return _sernu
             End If
@@ -157,7 +158,10 @@ Public Class CalorimetroEEPROM
         Get
             If _eepromread = False Then
                 Dim answer As String = AccessBlockCOM("*KEFUN:", 7)
-                If String.IsNullOrEmpty(answer) Then MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                If String.IsNullOrEmpty(answer) Then
+                    MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                    Return _kefun
+                End If
                 ' Only the first character is used, and it must be a digit or Convert.ToInt16
                 ' throws FormatException.
                 answer = answer.Substring(0, 1)
@@ -173,8 +177,9 @@ Public Class CalorimetroEEPROM
             If _eepromread = False Then
                 _termi = AccessBlockCOM("*TERMI:", 7)
                 If String.IsNullOrEmpty(_termi) Then MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
-                ' Returns the first character only, while the cache keeps the whole reply.
-                Return _termi.Substring(0, 1)
+                ' Stores and returns the first character only, as the cache does.
+                _termi = _termi.Substring(0, 1)
+                Return _termi
             Else
                 Return _termi
             End If
