@@ -353,6 +353,7 @@ Partial Class CalorimetroForm
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
 
@@ -381,7 +382,7 @@ Partial Class CalorimetroForm
         FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
         ' CONTROLLO DELLE RISPOSTE
-        If String.IsNullOrWhiteSpace(strInput) Then
+        If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 3 Then
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -411,7 +412,7 @@ Partial Class CalorimetroForm
             FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
             ' CONTROLLO DELLE RISPOSTE
-            If String.IsNullOrWhiteSpace(strInput) Then
+            If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 8 Then
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -433,7 +434,7 @@ Partial Class CalorimetroForm
             FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
             ' CONTROLLO DELLE RISPOSTE
-            If String.IsNullOrWhiteSpace(strInput) Then
+            If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 6 Then
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
