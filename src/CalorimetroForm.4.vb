@@ -464,14 +464,14 @@ Partial Public Class CalorimetroForm
     End Sub
 
     ''' <summary>
-    ''' Column 2 collapses to zero width when Termi is False and is 75 wide otherwise.
+    ''' Column 3 collapses to zero width when Termi is False and is 75 wide otherwise.
     ''' </summary>
     Public Sub SetDisplayVisible()
 
         If Not Termi Then
-            TableLayoutPanel1.ColumnStyles(2).Width = 0
+            TableLayoutPanel1.ColumnStyles(3).Width = 0
         Else
-            TableLayoutPanel1.ColumnStyles(2).Width = 75
+            TableLayoutPanel1.ColumnStyles(3).Width = 75
         End If
 
         'Number
@@ -924,7 +924,10 @@ Partial Public Class CalorimetroForm
 
         If (BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then
 
-            r = Double.Parse(CDbl(BeamCircDiamTXT.Text) / 2, NumberStyles.Any, CultureInfo.CurrentCulture)
+            If Not Double.TryParse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, r) Then
+                Exit Sub
+            End If
+            r = r / 2
 
             ' The radius must lie within 0.01–99 mm, which is a diameter of 0.02–198 mm. Resetting
             ' the text to "2" re-enters this handler and gives 0.0314 cm².
@@ -953,8 +956,9 @@ Partial Public Class CalorimetroForm
 
         If (BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then
 
-            x = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-            y = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            If Not Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, x) OrElse Not Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, y) Then
+                Exit Sub
+            End If
 
             ' Each side must lie within 0.01–99 mm. Setting both to "2" re-enters this handler and
             ' ends with 2 × 2 mm = 0.0400 cm².
@@ -970,7 +974,7 @@ Partial Public Class CalorimetroForm
 
         End If
 
-        If (BeamRectCHBX.CheckState = CheckState.Checked And String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then
+        If (BeamRectCHBX.CheckState = CheckState.Checked And (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) Or String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text))) Then
             BeamAreaTXT.Clear()
         End If
 
