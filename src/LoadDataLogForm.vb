@@ -223,14 +223,13 @@ Public Class LoadDataLogForm
         End If
 
         ' This is the mean interval between samples in seconds. For example, 10 samples over 90 s
-        ' give 10 s. With a single sample this is 0 / 0, which is NaN for a Double.
-        acquisitionrate = (deltadatetime.TotalSeconds) / (SamplesList.Count - 1)
-        ' CInt rounds to the nearest value with ties to even rather than truncating. For example,
-        ' 5400 s gives 1.5 and then 2. acqrateS holds the whole rate in seconds, not the remainder
-        ' after hours and minutes.
-        Dim acqrateH As Integer = CInt(acquisitionrate / 3600)
-        Dim acqrateM As Integer = CInt((acquisitionrate - acqrateH * 3600) / 60)
-        Dim acqrateS As Single = CSng(acquisitionrate)
+        ' give 10 s. With a single sample the rate is taken as 0.
+        acquisitionrate = If(SamplesList.Count > 1, (deltadatetime.TotalSeconds) / (SamplesList.Count - 1), 0)
+        ' The rate is split into whole hours, whole minutes and the remaining seconds. For example,
+        ' 5400 s gives 1 h, 30 min and 0 s.
+        Dim acqrateH As Integer = CInt(Math.Floor(acquisitionrate / 3600))
+        Dim acqrateM As Integer = CInt(Math.Floor((acquisitionrate - acqrateH * 3600) / 60))
+        Dim acqrateS As Single = CSng(acquisitionrate - acqrateH * 3600 - acqrateM * 60)
         If acqrateH = 0 Then
             If acqrateM = 0 Then
                 SampleRateLBL.Text = " " & acqrateS.ToString("#0.00") & "s"
@@ -403,9 +402,8 @@ Public Class LoadDataLogForm
         End If
 
 
-        ' IndexOf matches only an exact DateTime, so it returns -1 when the snapped time is not a
-        ' logged timestamp.
-        indexstart = AcquisitionDate.IndexOf(StartDateTimeIntercept)
+        ' The first logged sample at or after the snapped time.
+        indexstart = AcquisitionDate.FindIndex(Function(d) d >= StartDateTimeIntercept)
 
         Dim SelectionEndDateTime As DateTime = DateTime.FromOADate(SelectionEndpoint)
         Dim OriginTimeSpanEnd As TimeSpan = SelectionEndDateTime.Subtract(OriginTime)
@@ -428,7 +426,7 @@ Public Class LoadDataLogForm
             CursorEndPosLBL.Text = SelectionEndDateTime.ToString("T")
         End If
 
-        indexend = AcquisitionDate.IndexOf(EndDateTimeIntercept)
+        indexend = AcquisitionDate.FindIndex(Function(d) d >= EndDateTimeIntercept)
 
         'Insert excess data point check
         If indexend = -1 Then
@@ -584,11 +582,11 @@ Public Class LoadDataLogForm
 
     Private Sub SetNumber()
         If String.IsNullOrEmpty(Me.YMax_TXT.Text) = False And String.IsNullOrEmpty(Me.YMin_TXT.Text) = False Then
-            Dim ymaxvalue As Double = Double.Parse(Me.YMax_TXT.Text, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
-            Dim yminvalue As Double = Double.Parse(Me.YMin_TXT.Text, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
-            ' The axis is only changed when the maximum is above the minimum. Otherwise the typed
-            ' values stay in the boxes and the axis keeps its range.
-            If ymaxvalue > yminvalue Then
+            Dim ymaxvalue As Double
+            Dim yminvalue As Double
+            ' The axis is only changed when both boxes hold numbers and the maximum is above the
+            ' minimum. Otherwise the typed values stay in the boxes and the axis keeps its range.
+            If Double.TryParse(Me.YMax_TXT.Text, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture, ymaxvalue) AndAlso Double.TryParse(Me.YMin_TXT.Text, Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture, yminvalue) AndAlso ymaxvalue > yminvalue Then
                 Me.Chart1.ChartAreas(0).AxisY.Maximum = ymaxvalue
                 Me.Chart1.ChartAreas(0).AxisY.Minimum = yminvalue
                 SetLabels()
@@ -657,7 +655,7 @@ Public Class LoadDataLogForm
 
         If fdlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
             If fdlg.FileName <> "" Then
-                ScreenShotbmp.Save(fdlg.FileName)
+                ScreenShotbmp.Save(fdlg.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
             End If
         End If
 
@@ -681,10 +679,12 @@ Public Class LoadDataLogForm
         ' CopyFromScreen captures whatever is on screen within the form's bounds, so any window
         ' covering the form appears in the image.
         Dim bnd As Rectangle = Me.Bounds
+        If Me.ScreenShotbmp IsNot Nothing Then Me.ScreenShotbmp.Dispose()
         Me.ScreenShotbmp = New Bitmap(bnd.Width, bnd.Height)
         Dim grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
         grahp.CopyFromScreen(New System.Drawing.Point(bnd.Left, bnd.Top), New System.Drawing.Point(0, 0), bnd.Size)
         grahp.Flush()
+        grahp.Dispose()
         Me.Label6.Visible = True
         Me.DateLBL.Visible = True
         Me.Label2.Visible = True
