@@ -253,7 +253,7 @@ Partial Public Class MainForm
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 74.0!))
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 89.0!))
-        Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel21, 4, 0)
+        Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel21, 5, 0)
         Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel6, 0, 0)
         Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel17, 7, 0)
         Me.TableLayoutPanel2.Controls.Add(Me.CustomPanel16, 6, 0)
