@@ -344,6 +344,8 @@ Public Class NeedleGraph
             g.DrawString(text, fon, br, textPos)
             j = j + 1
         Next i
+        br.Dispose()
+        fon.Dispose()
 
 
     End Sub
@@ -385,6 +387,7 @@ Public Class NeedleGraph
         fmt.Trimming = StringTrimming.None
 
         Dim sz As SizeF = g.MeasureString(text, f, maxwidth, fmt)
+        fmt.Dispose()
 
         Return sz
     End Function
