@@ -222,12 +222,12 @@ Partial Public Class PLUS2_64_Form
 
             Dim IndexOfLastPoint As Integer
 
-            IndexOfLastPoint = Number.LastIndexOf(".")
+            IndexOfLastPoint = Number.LastIndexOfAny(New Char() {".", ","})
 
-            ' A point at index 2 means two integer digits, so four decimals would exceed five
-            ' digits. The format drops to three.
-            If IndexOfLastPoint = 2 Then
-                Decimals = "#0.000"
+            ' A separator at index 2 or more means two or more integer digits, so four decimals
+            ' would exceed five digits. The format drops so that the total stays at five.
+            If IndexOfLastPoint >= 2 Then
+                Decimals = "#0." & New String("0"c, Math.Max(0, 5 - IndexOfLastPoint))
             End If
         End If
     End Sub
@@ -435,7 +435,7 @@ Partial Public Class PLUS2_64_Form
                     ' Lambda >= InterpolationLambdaMin, which is row 0's lambda, so the first
                     ' match has i >= 1 and i - 1 is a valid row.
                     If LambdaCoeffArray(i, 1) <> 0 Or i < 13 Then
-                        If LambdaCoeffArray(i, 0) > Lambda Then
+                        If LambdaCoeffArray(i, 0) > Lambda OrElse (i > 0 AndAlso LambdaCoeffArray(i, 0) = Lambda) Then
                             ' here I know that I am between two values
                             ' I compute the correction coefficient
                             Dim LambdaCoeff As Double
