@@ -2269,7 +2269,7 @@ Partial Class PLUS2_64_Form
         'OpenLoggedDataDialog
         '
         Me.OpenLoggedDataDialog.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenLoggedDataDialog.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenLoggedDataDialog.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         Me.OpenLoggedDataDialog.ReadOnlyChecked = True
         Me.OpenLoggedDataDialog.Title = "Open logged data file"
         '
@@ -2296,7 +2296,7 @@ Partial Class PLUS2_64_Form
         'OpenFileDialog1
         '
         Me.OpenFileDialog1.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenFileDialog1.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenFileDialog1.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         Me.OpenFileDialog1.ReadOnlyChecked = True
         Me.OpenFileDialog1.Title = "Open logged data file"
         '
