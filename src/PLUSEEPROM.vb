@@ -100,8 +100,8 @@ Public Class PLUSEEPROM
         '''' Ss trata de SynchronizationLockException
 
         Try
-            ' Waits for up to 500 ms, or until the lock gets released.
-            Monitor.TryEnter(SerialComLock, 500)
+            ' Waits until the lock gets released.
+            Monitor.Enter(SerialComLock)
             Try
                 Dim BytesWritten As Integer = 0
                 Dim USB_Read As String = ""
@@ -186,10 +186,13 @@ Public Class PLUSEEPROM
             If Not _eepromread Then
 
                 _headn = AccessBlockCOM("*HEADN:", 7)
-                If (String.IsNullOrEmpty(_headn)) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                If (String.IsNullOrEmpty(_headn) OrElse _headn.Length < 8) Then
+                    MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                    Return _headn
+                End If
 
-                ' The reply must be at least 8 characters or Substring throws, including after the
-                ' empty-reply message. The whole untrimmed reply is stored, so a cached read can
+                ' A reply shorter than 8 characters shows the message and is returned as is.
+                ' The whole untrimmed reply is stored, so a cached read can
                 ' return more than these 8 characters.
                 Return _headn.Substring(0, 8)
             Else
@@ -206,9 +209,10 @@ Public Class PLUSEEPROM
                 _sernu = AccessBlockCOM("*SERNU:", 7)
                 If (String.IsNullOrEmpty(_sernu)) Then MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
 
-                ' Needs at least 6 characters in the reply. The field keeps the untrimmed reply
+                ' Needs at least 6 characters in the reply. The field keeps the same 6 characters
                 ' for cached reads.
-                Return _sernu.Substring(0, 6)
+                _sernu = _sernu.Substring(0, 6)
+                Return _sernu
             Else
                 Return _sernu
             End If
@@ -221,7 +225,10 @@ Public Class PLUSEEPROM
             If Not _eepromread Then
                 Dim Value As String
                 Value = AccessBlockCOM("*KEFUN:", 7)
-                If (String.IsNullOrEmpty(Value)) Then MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                If (String.IsNullOrEmpty(Value)) Then
+                    MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                    Return _kefun
+                End If
                 ' Only the first character is parsed, so the type is one digit 0 to 9. A non-digit
                 ' throws FormatException.
                 Value = Value.Substring(0, 1)
@@ -241,9 +248,10 @@ Public Class PLUSEEPROM
                 _termi = AccessBlockCOM("*TERMI:", 7)
                 If (String.IsNullOrEmpty(_termi)) Then MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
 
-                ' Only the first character is returned here. Cached reads return the whole stored
-                ' reply.
-                Return _termi.Substring(0, 1)
+                ' Only the first character is stored and returned, so cached reads return the
+                ' same character.
+                _termi = _termi.Substring(0, 1)
+                Return _termi
             Else
                 Return _termi
             End If
