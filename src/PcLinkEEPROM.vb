@@ -59,7 +59,7 @@ Public Class PcLinkEEPROM
     Public Function AccessBlockCOM(Command As String, Spaces As Int32) As String
 
         Try
-            Monitor.TryEnter(SerialComLock, 500)
+            Monitor.Enter(SerialComLock)
             Try
 
 
@@ -118,10 +118,11 @@ Public Class PcLinkEEPROM
             If (_eepromread = False) Then 'Verifying if the eeprom has been already read or not 
                 _headn = AccessBlockCOM("*HEADN:", 7) 'File HEADN from the eeprom
                 If (String.IsNullOrEmpty(_headn)) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
-                ' The stored field keeps the whole reply; only this returned value is cut to 8
-                ' characters. A reply shorter than 8 characters throws here, even after the error
+                ' The stored field and the returned value are both cut to 8 characters. A reply
+                ' shorter than 8 characters throws here, even after the error
                 ' box is shown.
-                Return _headn.Substring(0, 8) 'Return HEADN
+                _headn = _headn.Substring(0, 8)
+                Return _headn 'Return HEADN
             Else
                 Return _headn 'Return HEADN
             End If
@@ -133,7 +134,8 @@ Public Class PcLinkEEPROM
             If (_eepromread = False) Then 'Verifying if the eeprom has been already read or not 
                 _sernu = AccessBlockCOM("*SERNU:", 7)
                 If (String.IsNullOrEmpty(_sernu)) Then MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
-                Return _sernu.Substring(0, 6)
+                _sernu = _sernu.Substring(0, 6)
+                Return _sernu
             Else
                 Return _sernu
             End If
@@ -162,7 +164,8 @@ Public Class PcLinkEEPROM
             If (_eepromread = False) Then 'Verifying if the eeprom has been already read or not 
                 _termi = AccessBlockCOM("*TERMI:", 7)
                 If (String.IsNullOrEmpty(_termi)) Then MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
-                Return _termi.Substring(0, 1)
+                _termi = _termi.Substring(0, 1)
+                Return _termi
             Else
                 Return _termi
             End If
