@@ -223,8 +223,8 @@ Partial Public Class PcLinkFORM
         plus2formSettings.StatMin = StatMinTXT.Text
         plus2formSettings.StatSec = StatSecTXT.Text
         ' Total seconds from the three boxes. For example, 1 h, 2 min and 30 s give 3600 + 120 +
-        ' 30 = 3750. Each box must hold text that CDbl can convert.
-        plus2formSettings.StatDuration = CInt(CDbl(plus2formSettings.StatHours) * 3600 + CDbl(plus2formSettings.StatMin) * 60 + CDbl(plus2formSettings.StatSec))
+        ' 30 = 3750. A box that is empty or not numeric counts as 0.
+        plus2formSettings.StatDuration = CInt(StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec))
         plus2formSettings.DirectoryFileStat = Me.SaveStatDir
 
         'SALVO LE MODALITà NELLE RISPETTIVE VARIABILI PER LA POTENZA E L'ENERGIA
@@ -274,6 +274,11 @@ Partial Public Class PcLinkFORM
         ' Persists only under the key set at the top of this method.
         Settings.Save()
     End Sub
+
+    Private Shared Function StatPartToDouble(ByVal text As String) As Double
+        If IsNumeric(text) Then Return CDbl(text)
+        Return 0
+    End Function
 
     ''' <summary>
     ''' Restores the values saved by SaveSettingsPlus2Form for the head in HeadSerial, so HeadSerial
