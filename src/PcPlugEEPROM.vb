@@ -74,9 +74,9 @@ Public Class PcPlugEEPROM
 
     Public Function AccessBlockCOM(ByVal Command As String, ByVal Spaces As Integer) As String
         Try
-            ' The 500 ms TryEnter bounds how long a caller waits for another exchange on the same
-            ' handle. Its result is not checked, so the exchange below runs either way.
-            System.Threading.Monitor.TryEnter(Me.SerialComLock, 500)
+            ' A caller waits until any other exchange on the same handle has finished, so the
+            ' exchange below always runs with the lock held.
+            System.Threading.Monitor.Enter(Me.SerialComLock)
 
             Try
                 Dim BytesWritten As Integer = 0
@@ -143,15 +143,16 @@ Public Class PcPlugEEPROM
     Public ReadOnly Property HEADN() As String
         Get
             If Not _eepromread Then
-                ' The stored field keeps the whole reply, but only the first 8 characters are
-                ' returned here. Once EEPROMRead is True, the untrimmed string comes back.
+                ' The stored field keeps at most the first 8 characters of the reply, the same
+                ' value that is returned once EEPROMRead is True.
                 _headn = AccessBlockCOM("*HEADN:", 7)
                 If String.IsNullOrEmpty(_headn) Then
                     MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
                 End If
                 ' The dialog above does not stop execution. A reply shorter than 8 characters
-                ' throws ArgumentOutOfRangeException.
-                Return _headn.Substring(0, 8)
+                ' is kept whole.
+                _headn = _headn.Substring(0, Math.Min(8, _headn.Length))
+                Return _headn
             Else
                 Return _headn
             End If
@@ -165,9 +166,9 @@ Public Class PcPlugEEPROM
                 If String.IsNullOrEmpty(_sernu) Then
                     MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
                 End If
-                ' This needs at least 6 characters. As with HEADN, the cached value is the full
-                ' reply.
-                Return _sernu.Substring(0, 6)
+                ' This needs at least 6 characters. The cached value is the same 6 characters.
+                _sernu = _sernu.Substring(0, 6)
+                Return _sernu
             Else
                 Return _sernu
             End If
@@ -201,8 +202,9 @@ Public Class PcPlugEEPROM
                 If String.IsNullOrEmpty(_termi) Then
                     MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
                 End If
-                ' This returns one character while fresh, but the full reply once cached.
-                Return _termi.Substring(0, 1)
+                ' This returns one character, both while fresh and once cached.
+                _termi = _termi.Substring(0, 1)
+                Return _termi
             Else
                 Return _termi
             End If
