@@ -129,8 +129,8 @@ Partial Public Class PcPlugForm
         ElseIf Asc(e.KeyChar) = Keys.Enter Then
             If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) Then
                 Dim temp As Double = Double.Parse(LogSecondsTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
-                ' The 0.25 s floor is enforced only here; other paths to CalcSampling accept
-                ' smaller values.
+                ' The 0.25 s floor is enforced here and on Save; Enter in the other sampling
+                ' fields accepts smaller values.
                 If temp < 0.25 Then
                     MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     LogSecondsTXT.Clear()
@@ -141,7 +141,11 @@ Partial Public Class PcPlugForm
         End If
     End Sub
 
+    Private LogSamplingValid As Boolean
+    Private LogTimedDurationValid As Boolean
+
     Private Sub CalcSampling()
+        LogSamplingValid = False
         If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) And Not String.IsNullOrWhiteSpace(LogMinutesTXT.Text) And Not String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
             Dim TempInt16 As Double = Double.Parse(LogSecondsTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
             Dim TempSeconds As Integer = Math.Truncate(TempInt16)
@@ -177,6 +181,7 @@ Partial Public Class PcPlugForm
                 LogSecondsTXT.Text = "10"
             Else
                 LogSamplingRate = (TempHours * 3600 + TempMin * 60 + TempSeconds) * 1000 + TempMilliSec 'convert to ms
+                LogSamplingValid = True
             End If
         Else
             MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -187,11 +192,17 @@ Partial Public Class PcPlugForm
         ' The button caption is the start/stop state. StartLogging and StopLogging set it, so any
         ' caption change must keep "SAVE..." in step here.
         If String.Compare(sender.text, "SAVE...") = 0 Then
+            CalcSampling() ' calculate sampling rate from input data in GUI
+            If Not LogSamplingValid Then Exit Sub
+            If LogSamplingRate < 250 Then
+                MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
             If LogTimedCHBX.CheckState = CheckState.Checked Then
                 CalcLogTimedDuration()  'calculate the time window for logging according to hours mintues and seconds
+                If Not LogTimedDurationValid Then Exit Sub
                 ' LogSamplingRate is in ms and LogTimedDuration in seconds, hence the /1000. The
-                ' rate used here comes from the previous CalcSampling call, because the fields are
-                ' re-read on the next lines only after this check.
+                ' rate used here comes from the CalcSampling call above.
                 If LogSamplingRate / 1000 > LogTimedDuration Then   ' if logging timewindow less then sampling rate
                     MessageBox.Show("ERROR! Time window for logging is smaller then sampling rate!", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
@@ -200,7 +211,6 @@ Partial Public Class PcPlugForm
                 ' Zero duration marks an untimed log.
                 LogTimedDuration = 0
             End If
-            CalcSampling() ' calculate sampling rate from input data in GUI
             StartLogging(LogSamplingRate, LogTimedDuration)
         Else
             StopLogging()
@@ -244,9 +254,14 @@ Partial Public Class PcPlugForm
     ''' 0 s becomes 01:30:00 and 5400 s. A rejected value leaves LogTimedDuration unchanged.
     ''' </summary>
     Private Sub CalcLogTimedDuration()
-        Dim TempSeconds As Integer = Convert.ToInt16(TDLogSecondsTXT.Text)
-        Dim TempMin As Integer = Convert.ToInt16(TDLogMinutesTXT.Text)
-        Dim TempHours As Integer = Convert.ToInt16(TDLogHoursTXT.Text)
+        LogTimedDurationValid = False
+        Dim TempSeconds As Integer
+        Dim TempMin As Integer
+        Dim TempHours As Integer
+        If Not Integer.TryParse(TDLogSecondsTXT.Text, TempSeconds) OrElse Not Integer.TryParse(TDLogMinutesTXT.Text, TempMin) OrElse Not Integer.TryParse(TDLogHoursTXT.Text, TempHours) Then
+            MessageBox.Show("Please complete all timed logging fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         If TempSeconds > 60 Then
             TempMin = TempMin + Int(TempSeconds / 60)
             TempSeconds = TempSeconds Mod 60
@@ -267,6 +282,7 @@ Partial Public Class PcPlugForm
             TDLogSecondsTXT.Text = "10"
         Else
             LogTimedDuration = (TempHours * 3600 + TempMin * 60 + TempSeconds) ' convert to seconds
+            LogTimedDurationValid = True
         End If
     End Sub
 
@@ -443,9 +459,13 @@ Partial Public Class PcPlugForm
     End Sub
 
     Private Sub CalcStatDuration()
-        Dim TempSeconds As Integer = Convert.ToInt16(StatSecTXT.Text)
-        Dim TempMin As Integer = Convert.ToInt16(StatMinTXT.Text)
-        Dim TempHours As Integer = Convert.ToInt16(StatHoursTXT.Text)
+        Dim TempSeconds As Integer
+        Dim TempMin As Integer
+        Dim TempHours As Integer
+        If Not Integer.TryParse(StatSecTXT.Text, TempSeconds) OrElse Not Integer.TryParse(StatMinTXT.Text, TempMin) OrElse Not Integer.TryParse(StatHoursTXT.Text, TempHours) Then
+            MessageBox.Show("Please complete all statistics duration fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         If TempSeconds > 60 Then
             TempMin = TempMin + Int(TempSeconds / 60)
             TempSeconds = TempSeconds Mod 60
@@ -634,7 +654,7 @@ Partial Public Class PcPlugForm
 
     Private Sub LambdaSelected(ByVal Lambda As String)
         ' IndexOf needs an exact, case-sensitive match. An unknown name turns the panel red and
-        ' sends no command, yet the label and the stored setting still take the name. Indexes
+        ' leaves the command, the label and the stored setting untouched. Indexes
         ' above 4 also send nothing.
         Dim Index As Integer = Array.IndexOf(LambdaNamesArray, Lambda)
         If Index < 0 Then
@@ -642,6 +662,7 @@ Partial Public Class PcPlugForm
             CustomPanel4.BackColor2 = Color.Red
             LambdaTXT.BackColor = Color.Red
             CustomPanel4.Invalidate()
+            Exit Sub
         Else
             CustomPanel4.BackColor = Color.LightSteelBlue
             CustomPanel4.BackColor2 = Color.LightSteelBlue
