@@ -382,7 +382,7 @@ Public Class PcPlugSAMPLES
         Try
 
             'LOCK COM SEQUENCE
-            Monitor.TryEnter(SerialComLock, 500)
+            If Not Monitor.TryEnter(SerialComLock, 500) Then Return Nothing
             Try
 
                 Dim ReadWriteValue As Integer = 0
@@ -443,8 +443,8 @@ Public Class PcPlugSAMPLES
                 Monitor.Exit(SerialComLock)
             End Try
         Catch e As SynchronizationLockException
-            ' Monitor.Exit throws this exception when the lock is not held, for example after
-            ' TryEnter times out at 500 ms. The function then returns Nothing.
+            ' Monitor.Exit throws this exception when the lock is not held. The function then
+            ' returns Nothing.
             Console.WriteLine("A SynchronizationLockException occurred. Message:")
             Console.WriteLine(e.Message)
         End Try
