@@ -130,13 +130,15 @@ Public Class PcPlugV2EEPROM
 
         Try
             ' Enter the critical section of code
-            Monitor.TryEnter(SerialComLock, 500)
+            Monitor.Enter(SerialComLock)
 
             Try
                 Dim bytesWritten As Integer = 0
                 Dim myreadstring As String = ""
                 Dim txbytes As Integer = 0, rxbytes As Integer = 0, eventstatus As Integer = 0
 
+                ' Bytes left over from an earlier reply are dropped before the command is sent.
+                D2XX_Unit_NET.FT_Purge(COMHDL, FT_PURGE_RX)
                 FT_Status = D2XX_Unit_NET.FT_Write_String(COMHDL, Command, Command.Length, bytesWritten)
                 ' Gives the head time to answer. Bytes that arrive after this pause are not part
                 ' of this reply.
@@ -201,7 +203,8 @@ Public Class PcPlugV2EEPROM
                     ' Nothing, makes the Substring below throw to the caller.
                     MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
                 End If
-                Return _headn.Substring(2, 8)
+                _headn = _headn.Substring(2, 8)
+                Return _headn
             Else
                 Return _headn
             End If
