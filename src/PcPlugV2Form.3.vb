@@ -69,7 +69,7 @@ Partial Class PcPlugV2Form
 
             Else
 
-                OffsetRange100 = (((PcPlugV2Samples1.Sample) / _area * MultiplyFactor) * SampleMultiplyFactor) / 1000
+                OffsetRange100 = (((PcPlugV2Samples1.Sample) / _area * MultiplyFactor) * SampleMultiplyFactor) * 1000
                 OffsetRange = ((PcPlugV2Samples1.Sample) / _area * MultiplyFactor) * SampleMultiplyFactor
 
             End If
@@ -258,10 +258,10 @@ Partial Class PcPlugV2Form
 
     Private Sub CalcStatDuration()
 
-        ' Convert.ToInt16 throws on an empty or non-numeric field, or on a value beyond 32767.
-        Dim seconds As Integer = Convert.ToInt16(StatSecTXT.Text)
-        Dim minutes As Integer = Convert.ToInt16(StatMinTXT.Text)
-        Dim hours As Integer = Convert.ToInt16(StatHoursTXT.Text)
+        ' An empty field counts as 0. Convert.ToInt16 throws on a non-numeric field, or on a value beyond 32767.
+        Dim seconds As Integer = If(StatSecTXT.Text.Trim() = "", 0, Convert.ToInt16(StatSecTXT.Text))
+        Dim minutes As Integer = If(StatMinTXT.Text.Trim() = "", 0, Convert.ToInt16(StatMinTXT.Text))
+        Dim hours As Integer = If(StatHoursTXT.Text.Trim() = "", 0, Convert.ToInt16(StatHoursTXT.Text))
 
         ' Normalization runs only above 60, so exactly 60 is kept as entered. The total is still
         ' right. Example: 1 h 2 min 5 s gives 3725 s.
@@ -867,10 +867,10 @@ jump:
 
 
                     ' Rows 0 to 12 are always tested; from row 13 on, only rows with a nonzero
-                    ' coefficient. The first row whose wavelength exceeds Lambda is paired with
-                    ' the row before it.
+                    ' coefficient. The first row after row 0 whose wavelength reaches Lambda is
+                    ' paired with the row before it.
                     If Not LambdaCoeffArray(i, 1) = 0 Or i < 13 Then
-                        If LambdaCoeffArray(i, 0) > Lambda Then
+                        If i > 0 And LambdaCoeffArray(i, 0) >= Lambda Then
 
                             Dim x As Double
                             Dim x0 As Double
