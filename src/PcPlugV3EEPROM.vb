@@ -20,14 +20,14 @@ Public Class PcPlugV3EEPROM
 
     ''' <summary>
     ''' Sends one command to the head and returns the reply bytes queued in the receive buffer
-    ''' shortly afterwards. Every device query in this class goes through here. It waits up to 500
-    ''' ms for SerialComLock so that two callers do not interleave their commands and replies on the
+    ''' shortly afterwards. Every device query in this class goes through here. It waits for
+    ''' SerialComLock so that two callers do not interleave their commands and replies on the
     ''' same handle.
     ''' </summary>
     Public Function AccessBlockCOM(ByVal Command As String, ByVal Spaces As Integer) As String
 
         Try
-            Threading.Monitor.TryEnter(SerialComLock, 500)
+            Threading.Monitor.Enter(SerialComLock)
 
             Try
 
@@ -118,7 +118,7 @@ Public Class PcPlugV3EEPROM
                 _sn = AccessBlockCOM("*SN:", 4)
                 Return _sn.Substring(2, 6)
             Else
-                Return _sn
+                Return _sn.Substring(2, 6)
             End If
 
         End Get
@@ -135,7 +135,7 @@ Public Class PcPlugV3EEPROM
                 If String.IsNullOrEmpty(_headn) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
                 Return _headn.Substring(2, 8)
             Else
-                Return _headn
+                Return _headn.Substring(2, 8)
             End If
         End Get
 
