@@ -194,8 +194,8 @@ Partial Public Class PcPlugV3Form
         plus2formSettings.StatMin = StatMinTXT.Text
         plus2formSettings.StatSec = StatSecTXT.Text
         ' The duration is in seconds. For example, 1 h, 2 min and 3 s gives 3600 + 120 + 3 = 3723.
-        ' Fractions are allowed, so 0.5 min adds 30. Blank or non-numeric text makes CDbl throw.
-        plus2formSettings.StatDuration = CInt(CDbl(plus2formSettings.StatHours) * 3600 + CDbl(plus2formSettings.StatMin) * 60 + CDbl(plus2formSettings.StatSec))
+        ' Fractions are allowed, so 0.5 min adds 30. Blank or non-numeric text counts as 0.
+        plus2formSettings.StatDuration = CInt(StatTextToDouble(plus2formSettings.StatHours) * 3600 + StatTextToDouble(plus2formSettings.StatMin) * 60 + StatTextToDouble(plus2formSettings.StatSec))
 
         plus2formSettings.DirectoryFileStat = SaveStatDir
 
@@ -249,6 +249,14 @@ Partial Public Class PcPlugV3Form
         Settings.Save()
 
     End Sub
+
+    Private Function StatTextToDouble(ByVal text As String) As Double
+        Dim result As Double
+        If Double.TryParse(text, result) Then
+            Return result
+        End If
+        Return 0
+    End Function
 
     Private Sub ApplySettingsPlus2Form()
 
@@ -311,6 +319,7 @@ Partial Public Class PcPlugV3Form
     Private Sub OpenCommunicationPcPlugV3(ByVal LP_dev_serialnumber As String)
 
         TableInit()
+        Dim deviceOpened As Boolean = False
         Try
             ' Any status other than FT_OK goes to the Catch, which reports the error and closes
             ' the form.
@@ -318,6 +327,7 @@ Partial Public Class PcPlugV3Form
             If FT_Status <> FT_OK Then
                 Throw New Exception
             Else
+                deviceOpened = True
                 FT_Status = FT_SetBaudRate(COMHandle, 38400)
                 FT_Status = FT_SetDataCharacteristics(COMHandle, FT_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
                 FT_Status = FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
@@ -383,6 +393,9 @@ Partial Public Class PcPlugV3Form
                 End If
             End If
         Catch ex As Exception
+            If deviceOpened Then
+                FT_Close(COMHandle)
+            End If
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' With this flag set, FormClosing skips stopping the logging, stopping the reading,
             ' saving the settings and calling FT_Close.
