@@ -471,7 +471,7 @@ Partial Class PcPlugV3Form
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 74.0!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 213.0!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 4, 0)
+        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 5, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel6, 0, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel17, 7, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel16, 6, 0)
@@ -963,7 +963,7 @@ Partial Class PcPlugV3Form
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 385.0!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 124.0!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 5, 0)
+        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 4, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel15, 2, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel3, 0, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel7, 1, 0)
@@ -2574,7 +2574,7 @@ Partial Class PcPlugV3Form
         'OpenLoggedDataDialog
         '
         Me.OpenLoggedDataDialog.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenLoggedDataDialog.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenLoggedDataDialog.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         Me.OpenLoggedDataDialog.ReadOnlyChecked = True
         Me.OpenLoggedDataDialog.Title = "Open logged data file"
         '
