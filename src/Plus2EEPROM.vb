@@ -114,7 +114,7 @@ Public Class Plus2EEPROM
     ''' </summary>
     Public Function AccessBlockCOM(Command As String, Spaces As Integer) As String
         Try
-            System.Threading.Monitor.TryEnter(SerialComLock, 500)
+            System.Threading.Monitor.Enter(SerialComLock)
             Try
                 Dim n1 As Integer = 0
                 Dim sResult_1 As String = ""
@@ -228,15 +228,16 @@ Public Class Plus2EEPROM
     Public ReadOnly Property SERNU As String
         Get
             If _eepromread = False Then
-                ' The raw reply is what gets cached. Both branches cut the same 6 characters from
-                ' offset 2, so cached and fresh reads return the same text.
+                ' The 6 characters from offset 2 are what gets cached, so cached and fresh reads
+                ' return the same text.
                 _sernu = AccessBlockCOM("*SERNU:", 7)
                 If String.IsNullOrEmpty(_sernu) Then
                     MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
                 End If
-                Return _sernu.Substring(2, 6)
+                _sernu = _sernu.Substring(2, 6)
+                Return _sernu
             Else
-                Return _sernu.Substring(2, 6)
+                Return _sernu
             End If
         End Get
     End Property
@@ -258,15 +259,16 @@ Public Class Plus2EEPROM
     Public ReadOnly Property TERMI As String
         Get
             If _eepromread = False Then
-                ' Only the single character at offset 2 is returned. The full reply is kept, so
-                ' both branches extract it the same way.
+                ' Only the single character at offset 2 is returned. That character is what gets
+                ' cached, so both branches return the same text.
                 _termi = AccessBlockCOM("*TERMI:", 7)
                 If String.IsNullOrEmpty(_termi) Then
                     MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
                 End If
-                Return _termi.Substring(2, 1)
+                _termi = _termi.Substring(2, 1)
+                Return _termi
             Else
-                Return _termi.Substring(2, 1)
+                Return _termi
             End If
         End Get
     End Property
@@ -1289,7 +1291,7 @@ Public Class Plus2EEPROM
                 LambdaCoeffsPD(index, 1) = _pdsxxx
                 Return _pdsxxx
             Else
-                Return _pdsxxx
+                Return LambdaCoeffsPD(index, 1)
             End If
         End Get
     End Property
