@@ -72,10 +72,8 @@ Public Class Plus2EEPROMOLD
     End Sub
     Public Function AccessBlockCOM(Command As String, Spaces As Integer) As String
         Try
-            ' The wait is capped at 500 ms. A SynchronizationLockException raised by Exit is only
-            ' written to the console, and the function then returns Nothing, which the property
-            ' getters go on to slice.
-            Monitor.TryEnter(SerialComLock, 500)
+            ' The call waits until the lock is free.
+            Monitor.Enter(SerialComLock)
             Try
                 Dim COMY As Integer = Nothing
                 Dim COMX As String = ""
@@ -143,7 +141,7 @@ Public Class Plus2EEPROMOLD
                 If String.IsNullOrEmpty(_headn) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
                 Return _headn.Substring(2, 8)
             Else
-                Return _headn
+                Return _headn.Substring(2, 8)
             End If
         End Get
     End Property
