@@ -63,7 +63,8 @@ Partial Public Class Plus2FORMOLD
         D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Read_String(COMHandle, RXStr, RXCount, BytesRead)
 
         ' Takes the five characters starting at index 2 of the reply as a decimal number. If fewer
-        ' than seven characters were queued, Substring throws and no flag is updated.
+        ' than seven characters were read, no flag is updated.
+        If BytesRead < 7 Or RXStr.Length < 7 Then Exit Sub
         readed = Convert.ToInt16(RXStr.Substring(2, 5))
         ' Padding to 16 digits makes index 15 bit 0 and index 0 bit 15. Example: 5 gives
         ' "...0101", which sets TestaPresente and CalFatta.
@@ -153,9 +154,9 @@ Partial Public Class Plus2FORMOLD
         If Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
                 Try
-                    ' The decimal separator follows the current culture, so "0,5" and "0.5" parse
-                    ' differently depending on the system settings.
-                    AverageVal = Double.Parse(AverageTXT.Text, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture)
+                    ' Either a point or a comma is accepted as the decimal separator, so "0,5" and
+                    ' "0.5" parse the same on any system.
+                    AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture)
                     ' Runs before the range check, so an out-of-range entry still restarts
                     ' averaging. A parse failure skips it and leaves AvgNumOfPoints unchanged.
                     Plus2Samples1OLD.ResetAvg()
