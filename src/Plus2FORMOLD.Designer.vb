@@ -491,7 +491,7 @@ Partial Class Plus2FORMOLD
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 74.0!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 213.0!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 4, 0)
+        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 5, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel6, 0, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel17, 7, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel16, 6, 0)
@@ -2101,7 +2101,7 @@ Partial Class Plus2FORMOLD
         'OpenLoggedDataDialog
         '
         Me.OpenLoggedDataDialog.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenLoggedDataDialog.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenLoggedDataDialog.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         Me.OpenLoggedDataDialog.ReadOnlyChecked = True
         Me.OpenLoggedDataDialog.Title = "Open logged data file"
         '
