@@ -462,8 +462,9 @@ Public Class Plus2SAMPLESOLD
             ' Bytes before ";" are reply text to "*DATA:". The byte right after ";" is also read
             ' and dropped before framing starts.
             FT_Status = FT_Read_Bytes(COMHDL, sending_byte, 1, numofread)
-            If FT_Status <> FT_OK Then
+            If FT_Status <> FT_OK Or numofread = 0 Then
                 ExitOnError()
+                Exit Sub
             End If
         Loop
         'Read the first buffer byte and discard it
@@ -648,11 +649,14 @@ GETANOTHER2END:
                 FT_Status = FT_Read_Bytes(COMHDL, ByteData, 1, numofread)
                 If FT_Status <> FT_OK Then
                     ExitOnError()
+                    ReadDataThreadflag = False
+                    Exit Do
                 End If
-                ' ExitOnError does not end either loop. Reading continues after the message box is
-                ' closed.
+                ' After ExitOnError both loops end once the message box is closed.
                 If numofread = 0 Then
                     ExitOnError()
+                    ReadDataThreadflag = False
+                    Exit Do
                 End If
             Loop
 
@@ -1013,9 +1017,11 @@ GETANOTHER2END:
         If FITTimerWaitFlag = False And FITTimerMeasuringFlag = False Then
             'Avvio il timer di inibizione della nuova misura      
             If FITTImerInibition.Enabled = False Then FITTImerInibition.Enabled = True
-            ' Recomputed on each sample until inhibition ends. At least one sample is always
-            ' present, because the collecting branch adds one as it starts the timer.
-            Sample = FITSamplesList.Average()
+            ' Recomputed on each sample until inhibition ends. The collecting branch adds one
+            ' sample as it starts the timer; the list is empty only once inhibition has ended.
+            SyncLock FITSamplesList
+                If FITSamplesList.Count > 0 Then Sample = FITSamplesList.Average()
+            End SyncLock
             If UpdateStats = True Then
                 StatCTRL.StatLastSample = Sample
                 UpdateStats = False
@@ -1042,7 +1048,9 @@ GETANOTHER2END:
     ''' </summary>
     Private Sub FITInibitionElapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
         FITTImerInibition.Enabled = False
-        FITSamplesList.Clear()
+        SyncLock FITSamplesList
+            FITSamplesList.Clear()
+        End SyncLock
         FITTimerWaitFlag = True
         FITTimerMeasuringFlag = True
     End Sub
