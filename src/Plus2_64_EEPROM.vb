@@ -108,7 +108,7 @@ Public Class PLUS2_64_EEPROM
             'exclusivamente por un hilo en cada instante, la captura de
             'las interrupciones viene serializada y gestionada desde aquí
             'para evitar problemas de concurrencia
-            Monitor.TryEnter(SerialComLock, 500)
+            Monitor.Enter(SerialComLock)
 
             Try
 
@@ -175,31 +175,37 @@ Public Class PLUS2_64_EEPROM
         End Set
     End Property
     ''' <summary>
-    ''' _sn keeps the whole reply. Only the live branch returns the six characters from position 2;
-    ''' the cached branch returns the stored reply as it is.
+    ''' _sn keeps the six characters from position 2 of the reply, and both branches return them.
     ''' </summary>
     Public ReadOnly Property SN As String
         Get
             If _eepromread = False Then
                 _sn = AccessBlockCOM("*SN:", 4)
-                Return _sn.Substring(2, 6)
+                _sn = _sn.Substring(2, 6)
+                Return _sn
             Else
                 Return _sn
             End If
         End Get
     End Property
     ''' <summary>
-    ''' _headn keeps the whole reply. Only the live branch returns the eight characters from
-    ''' position 2, so the reply must be at least 10 characters long.
+    ''' _headn keeps the eight characters from position 2 of the reply, and both branches return
+    ''' them. A reply that is not empty must be at least 10 characters long.
     ''' </summary>
     Public ReadOnly Property HEADN As String
         Get
             If _eepromread = False Then
                 _headn = AccessBlockCOM("*HEADN:", 7)
-                ' This and the similar checks below only report an empty reply. Execution
-                ' continues, and Substring then throws ArgumentOutOfRangeException.
-                If String.IsNullOrEmpty(_headn) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
-                Return _headn.Substring(2, 8)
+                ' This check reports an empty reply and returns an empty string. The similar
+                ' checks below only report it; execution continues, and Substring then throws
+                ' ArgumentOutOfRangeException.
+                If String.IsNullOrEmpty(_headn) Then
+                    MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                    _headn = String.Empty
+                    Return _headn
+                End If
+                _headn = _headn.Substring(2, 8)
+                Return _headn
             Else
                 Return _headn
             End If
@@ -1237,7 +1243,7 @@ Public Class PLUS2_64_EEPROM
     End Property
     ''' <summary>
     ''' The per-index values are kept in LambdaCoefficientsPD. _pdsxxx holds only the one read last,
-    ''' and with EEPROMRead set every index returns that same number.
+    ''' and with EEPROMRead set each index returns its own value from that table.
     ''' </summary>
     Public Default ReadOnly Property PDSXXX(index As Integer) As Integer
         Get
@@ -1259,7 +1265,7 @@ Public Class PLUS2_64_EEPROM
                 LambdaCoeffsPD(index, 1) = _pdsxxx
                 Return _pdsxxx
             Else
-                Return _pdsxxx
+                Return LambdaCoeffsPD(index, 1)
             End If
         End Get
     End Property
