@@ -289,7 +289,9 @@ Public Class PLUSSAMPLES
     Function AccessBlockCOM(ByVal Command As String, ByVal Spaces As Integer) As String
         Try
 
-            Monitor.TryEnter(SerialComLock, 500)
+            If Not Monitor.TryEnter(SerialComLock, 500) Then
+                Exit Function
+            End If
             Try
                 ' Variable for D2XX Access
                 Dim BytesWritten As Integer = 0
