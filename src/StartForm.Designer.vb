@@ -724,7 +724,7 @@ Partial Class StartForm
         'OpenLoggedDataDialog
         '
         Me.OpenLoggedDataDialog.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenLoggedDataDialog.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenLoggedDataDialog.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         Me.OpenLoggedDataDialog.ReadOnlyChecked = True
         Me.OpenLoggedDataDialog.Title = "Open logged data file"
         '
