@@ -60,6 +60,33 @@ Public Class LoadDataLogFormTests
                   End Sub)
     End Sub
 
+    ' The sample rate is the mean interval, split into whole minutes and the seconds left; a log
+    ' stopped after its first sample has no interval.
+    <Fact>
+    Public Sub SampleRateOfALongIntervalAndOfASingleSample()
+        Dim file = Path.Combine(Path.GetTempPath(), "orion-rate-" & Process.GetCurrentProcess().Id & ".txt")
+        Dim header = "ORION - Data Logging" & vbCrLf & "PM10D20U" & vbTab & "123456" & vbTab & "1064nm" & vbCrLf & "Date" & vbTab & "Time" & vbTab & "Power (W)" & vbCrLf
+        Dim row = Function(time As String) "2015-10-31" & vbTab & time & vbTab & "1.230" & vbCrLf
+        Try
+            IO.File.WriteAllText(file, header & row("15:29:30") & row("15:31:00") & row("15:32:30"))
+            Dim log = OpenLog(file)
+            Try
+                Assert.Equal("01min : 30.00sec 3", Shown(log.Viewer, "SampleRateLBL", "NumSamplesLBL"))
+            Finally
+                Quit(log.Start)
+            End Try
+            IO.File.WriteAllText(file, header & row("15:29:30"))
+            log = OpenLog(file)
+            Try
+                Assert.Equal(" 0.00s 1", Shown(log.Viewer, "SampleRateLBL", "NumSamplesLBL"))
+            Finally
+                Quit(log.Start)
+            End Try
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SelectingAStretchGivesItsStatisticsAndTimes()
         Dim log = OpenLog(Path.Combine(Data, "sample_power_W.txt"))
@@ -140,6 +167,7 @@ Public Class LoadDataLogFormTests
                                       Return bmp.Size = size
                                   End Using
                               End Function))
+            Assert.Equal("BM", Text.Encoding.ASCII.GetString(File.ReadAllBytes(image), 0, 2))
             save = Answer("Save", "Save", pdf)
             Dim saved = Answer("Information", "OK")
             log.Viewer.BeginInvoke(Sub() log.Viewer.PrintPDF.PerformClick())
