@@ -146,7 +146,10 @@ Public Class PcLinkEEPROM
         Get
             If (_eepromread = False) Then 'Verifying if the eeprom has been already read or not 
                 Dim tempo As String = AccessBlockCOM("*KEFUN:", 7)
-                If (String.IsNullOrEmpty(tempo)) Then MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                If (String.IsNullOrEmpty(tempo)) Then
+                    MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                    Return _kefun
+                End If
                 tempo = tempo.Substring(0, 1)
                 ' Only one character is parsed, so the probe value must be a single digit from 0
                 ' to 9. Any other character throws FormatException.

@@ -181,6 +181,7 @@ Public Class PcPlugEEPROM
                 Dim AUX As String = AccessBlockCOM("*KEFUN:", 7)
                 If String.IsNullOrEmpty(AUX) Then
                     MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                    Return _kefun
                 End If
 
                 ' Only the first character is used, e.g. a reply starting with "3" gives 3. A

@@ -254,6 +254,7 @@ Public Class PcPlugV2EEPROM
                 temputfstring = AccessBlockCOM("*KEFUN:", 7)
                 If String.IsNullOrEmpty(temputfstring) Then
                     MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                    Return _kefun
                 End If
                 temputfstring = temputfstring.Substring(2, 2)
                 _kefun = Convert.ToInt16(temputfstring)

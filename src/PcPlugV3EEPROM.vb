@@ -178,7 +178,10 @@ Public Class PcPlugV3EEPROM
         Get
             If Not _eepromread Then
                 Dim datos As String = AccessBlockCOM("*KEFUN:", 7)
-                If String.IsNullOrEmpty(datos) Then MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                If String.IsNullOrEmpty(datos) Then
+                    MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                    Return _kefun
+                End If
                 datos = datos.Substring(2, 2)
                 _kefun = Convert.ToInt16(datos)
                 Return _kefun

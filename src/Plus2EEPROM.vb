@@ -181,7 +181,8 @@ Public Class Plus2EEPROM
         Get
             ' The empty-reply message box does not stop the getter. An empty or short reply then
             ' makes Substring throw ArgumentOutOfRangeException, and Nothing makes it throw
-            ' NullReferenceException. The same applies to every getter below.
+            ' NullReferenceException. The same applies to every getter below except KEFUN, which
+            ' returns after the message box.
             If _eepromread = False Then
                 _sn = AccessBlockCOM("*SN:", 4)
                 ' The reply must be at least 8 characters long: 6 characters are taken starting at
@@ -247,6 +248,7 @@ Public Class Plus2EEPROM
                 Dim str_kefun As String = AccessBlockCOM("*KEFUN:", 7)
                 If String.IsNullOrEmpty(str_kefun) Then
                     MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                    Return _kefun
                 End If
                 str_kefun = str_kefun.Substring(2, 2)
                 _kefun = Convert.ToInt16(str_kefun)

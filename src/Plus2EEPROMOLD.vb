@@ -162,7 +162,10 @@ Public Class Plus2EEPROMOLD
         Get
             If _eepromread = False Then
                 Dim STRTEMP As String = AccessBlockCOM("*KEFUN:", 7)
-                If String.IsNullOrEmpty(STRTEMP) Then MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                If String.IsNullOrEmpty(STRTEMP) Then
+                    MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                    Return _kefun
+                End If
                 STRTEMP = STRTEMP.Substring(2, 2)
                 ' Convert.ToInt16 accepts leading or trailing white space and a sign, so a
                 ' one-digit value padded to two characters still parses. Letters throw

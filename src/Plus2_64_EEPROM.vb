@@ -196,9 +196,9 @@ Public Class PLUS2_64_EEPROM
         Get
             If _eepromread = False Then
                 _headn = AccessBlockCOM("*HEADN:", 7)
-                ' This check reports an empty reply and returns an empty string. The similar
-                ' checks below only report it; execution continues, and Substring then throws
-                ' ArgumentOutOfRangeException.
+                ' This check reports an empty reply and returns an empty string. KEFUN's check
+                ' returns too. The other similar checks below only report it; execution
+                ' continues, and Substring then throws ArgumentOutOfRangeException.
                 If String.IsNullOrEmpty(_headn) Then
                     MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
                     _headn = String.Empty
@@ -246,7 +246,10 @@ Public Class PLUS2_64_EEPROM
             If _eepromread = False Then
                 Dim tmp As String
                 tmp = AccessBlockCOM("*KEFUN:", 7)
-                If String.IsNullOrEmpty(tmp) Then MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                If String.IsNullOrEmpty(tmp) Then
+                    MessageBox.Show("ERROR KEFUN", "ERROR", MessageBoxButtons.OK)
+                    Return _kefun
+                End If
                 tmp = tmp.Substring(2, 2)
                 _kefun = Convert.ToInt16(tmp)
                 Return _kefun
