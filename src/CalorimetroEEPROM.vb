@@ -130,9 +130,12 @@ Public Class CalorimetroEEPROM
             ' cached branch returns the same string.
             If _eepromread = False Then
                 _headn = AccessBlockCOM("*HEADN:", 7)
-                If String.IsNullOrEmpty(_headn) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
-                ' A reply shorter than 8 characters makes Substring throw. This happens even after
-                ' the error message box has been shown.
+                If String.IsNullOrEmpty(_headn) Then
+                    MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                    _headn = String.Empty
+                    Return _headn
+                End If
+                ' A reply shorter than 8 characters, but not empty, makes Substring throw.
                 _headn = _headn.Substring(0, 8)
                 Return _headn
             Else
@@ -144,7 +147,11 @@ Public Class CalorimetroEEPROM
         Get
             If _eepromread = False Then
                 _sernu = AccessBlockCOM("*SERNU:", 7)
-                If String.IsNullOrEmpty(_sernu) Then MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                If String.IsNullOrEmpty(_sernu) Then
+                    MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                    _sernu = String.Empty
+                    Return _sernu
+                End If
                 ' This branch stores and returns the first 6 characters, as the cached branch
                 ' does. A reply shorter than 6 characters throws here.
                 _sernu = _sernu.Substring(0, 6)
@@ -176,7 +183,11 @@ Public Class CalorimetroEEPROM
         Get
             If _eepromread = False Then
                 _termi = AccessBlockCOM("*TERMI:", 7)
-                If String.IsNullOrEmpty(_termi) Then MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                If String.IsNullOrEmpty(_termi) Then
+                    MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                    _termi = String.Empty
+                    Return _termi
+                End If
                 ' Stores and returns the first character only, as the cache does.
                 _termi = _termi.Substring(0, 1)
                 Return _termi

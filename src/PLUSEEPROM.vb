@@ -207,7 +207,11 @@ Public Class PLUSEEPROM
             If Not _eepromread Then
 
                 _sernu = AccessBlockCOM("*SERNU:", 7)
-                If (String.IsNullOrEmpty(_sernu)) Then MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                If (String.IsNullOrEmpty(_sernu)) Then
+                    MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                    _sernu = String.Empty
+                    Return _sernu
+                End If
 
                 ' Needs at least 6 characters in the reply. The field keeps the same 6 characters
                 ' for cached reads.
@@ -246,7 +250,11 @@ Public Class PLUSEEPROM
             If Not _eepromread Then
 
                 _termi = AccessBlockCOM("*TERMI:", 7)
-                If (String.IsNullOrEmpty(_termi)) Then MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                If (String.IsNullOrEmpty(_termi)) Then
+                    MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                    _termi = String.Empty
+                    Return _termi
+                End If
 
                 ' Only the first character is stored and returned, so cached reads return the
                 ' same character.

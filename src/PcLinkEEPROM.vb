@@ -117,10 +117,13 @@ Public Class PcLinkEEPROM
         Get
             If (_eepromread = False) Then 'Verifying if the eeprom has been already read or not 
                 _headn = AccessBlockCOM("*HEADN:", 7) 'File HEADN from the eeprom
-                If (String.IsNullOrEmpty(_headn)) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                If (String.IsNullOrEmpty(_headn)) Then
+                    MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                    _headn = String.Empty
+                    Return _headn
+                End If
                 ' The stored field and the returned value are both cut to 8 characters. A reply
-                ' shorter than 8 characters throws here, even after the error
-                ' box is shown.
+                ' shorter than 8 characters, but not empty, throws here.
                 _headn = _headn.Substring(0, 8)
                 Return _headn 'Return HEADN
             Else
@@ -133,7 +136,11 @@ Public Class PcLinkEEPROM
         Get
             If (_eepromread = False) Then 'Verifying if the eeprom has been already read or not 
                 _sernu = AccessBlockCOM("*SERNU:", 7)
-                If (String.IsNullOrEmpty(_sernu)) Then MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                If (String.IsNullOrEmpty(_sernu)) Then
+                    MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                    _sernu = String.Empty
+                    Return _sernu
+                End If
                 _sernu = _sernu.Substring(0, 6)
                 Return _sernu
             Else
@@ -166,7 +173,11 @@ Public Class PcLinkEEPROM
         Get
             If (_eepromread = False) Then 'Verifying if the eeprom has been already read or not 
                 _termi = AccessBlockCOM("*TERMI:", 7)
-                If (String.IsNullOrEmpty(_termi)) Then MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                If (String.IsNullOrEmpty(_termi)) Then
+                    MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                    _termi = String.Empty
+                    Return _termi
+                End If
                 _termi = _termi.Substring(0, 1)
                 Return _termi
             Else

@@ -165,6 +165,8 @@ Public Class PcPlugEEPROM
                 _sernu = AccessBlockCOM("*SERNU:", 7)
                 If String.IsNullOrEmpty(_sernu) Then
                     MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                    _sernu = String.Empty
+                    Return _sernu
                 End If
                 ' This needs at least 6 characters. The cached value is the same 6 characters.
                 _sernu = _sernu.Substring(0, 6)
@@ -202,6 +204,8 @@ Public Class PcPlugEEPROM
                 _termi = AccessBlockCOM("*TERMI:", 7)
                 If String.IsNullOrEmpty(_termi) Then
                     MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                    _termi = String.Empty
+                    Return _termi
                 End If
                 ' This returns one character, both while fresh and once cached.
                 _termi = _termi.Substring(0, 1)

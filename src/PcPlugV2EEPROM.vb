@@ -199,9 +199,11 @@ Public Class PcPlugV2EEPROM
             If Not _eepromread Then
                 _headn = AccessBlockCOM("*HEADN:", 7)
                 If String.IsNullOrEmpty(_headn) Then
-                    ' Execution continues after the message. A reply that is too short, or
-                    ' Nothing, makes the Substring below throw to the caller.
+                    ' An empty reply, or Nothing, returns an empty string after the message. A
+                    ' reply that is too short makes the Substring below throw to the caller.
                     MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                    _headn = String.Empty
+                    Return _headn
                 End If
                 _headn = _headn.Substring(2, 8)
                 Return _headn
@@ -237,12 +239,15 @@ Public Class PcPlugV2EEPROM
                 _sernu = AccessBlockCOM("*SERNU:", 7)
                 If String.IsNullOrEmpty(_sernu) Then
                     MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                    _sernu = String.Empty
+                    Return _sernu
                 End If
-                ' _sernu keeps the raw reply, so the six characters from index 2 are cut out on
-                ' every get, cached or not.
-                Return _sernu.Substring(2, 6)
+                ' _sernu keeps the six characters from index 2, so cached gets return the same
+                ' text.
+                _sernu = _sernu.Substring(2, 6)
+                Return _sernu
             Else
-                Return _sernu.Substring(2, 6)
+                Return _sernu
             End If
         End Get
     End Property
@@ -271,12 +276,15 @@ Public Class PcPlugV2EEPROM
                 _termi = AccessBlockCOM("*TERMI:", 7)
                 If String.IsNullOrEmpty(_termi) Then
                     MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                    _termi = String.Empty
+                    Return _termi
                 End If
-                ' _termi keeps the raw reply, and only the single character at index 2 is
-                ' returned.
-                Return _termi.Substring(2, 1)
+                ' _termi keeps only the single character at index 2, which is returned, cached
+                ' or not.
+                _termi = _termi.Substring(2, 1)
+                Return _termi
             Else
-                Return _termi.Substring(2, 1)
+                Return _termi
             End If
         End Get
     End Property

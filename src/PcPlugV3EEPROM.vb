@@ -130,12 +130,16 @@ Public Class PcPlugV3EEPROM
         Get
             If Not _eepromread Then
                 _headn = AccessBlockCOM("*HEADN:", 7)
-                ' Execution continues after the message, so an empty reply still ends in an
-                ' exception from Substring.
-                If String.IsNullOrEmpty(_headn) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
-                Return _headn.Substring(2, 8)
+                ' An empty reply returns an empty string after the message.
+                If String.IsNullOrEmpty(_headn) Then
+                    MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                    _headn = String.Empty
+                    Return _headn
+                End If
+                _headn = _headn.Substring(2, 8)
+                Return _headn
             Else
-                Return _headn.Substring(2, 8)
+                Return _headn
             End If
         End Get
 
@@ -162,12 +166,16 @@ Public Class PcPlugV3EEPROM
         Get
             If Not _eepromread Then
                 _sernu = AccessBlockCOM("*SERNU:", 7)
-                If String.IsNullOrEmpty(_sernu) Then MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
-                Return _sernu.Substring(2, 6)
+                If String.IsNullOrEmpty(_sernu) Then
+                    MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                    _sernu = String.Empty
+                    Return _sernu
+                End If
+                _sernu = _sernu.Substring(2, 6)
+                Return _sernu
             Else
-                ' _sernu keeps the whole reply, so the cached branch cuts out the same six
-                ' characters again.
-                Return _sernu.Substring(2, 6)
+                ' _sernu keeps the six characters cut out by the fresh read.
+                Return _sernu
             End If
 
         End Get
@@ -198,12 +206,16 @@ Public Class PcPlugV3EEPROM
         Get
             If Not _eepromread Then
                 _termi = AccessBlockCOM("*TERMI:", 7)
-                If String.IsNullOrEmpty(_termi) Then MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
-                Return _termi.Substring(2, 1)
+                If String.IsNullOrEmpty(_termi) Then
+                    MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                    _termi = String.Empty
+                    Return _termi
+                End If
+                _termi = _termi.Substring(2, 1)
+                Return _termi
             Else
-                ' _termi keeps the whole reply, so the cached branch cuts out the same single
-                ' character again.
-                Return _termi.Substring(2, 1)
+                ' _termi keeps the single character cut out by the fresh read.
+                Return _termi
             End If
         End Get
 

@@ -181,8 +181,8 @@ Public Class Plus2EEPROM
         Get
             ' The empty-reply message box does not stop the getter. An empty or short reply then
             ' makes Substring throw ArgumentOutOfRangeException, and Nothing makes it throw
-            ' NullReferenceException. The same applies to every getter below except KEFUN, which
-            ' returns after the message box.
+            ' NullReferenceException. The same applies to every getter below except KEFUN, HEADN,
+            ' SERNU and TERMI, which return after the message box.
             If _eepromread = False Then
                 _sn = AccessBlockCOM("*SN:", 4)
                 ' The reply must be at least 8 characters long: 6 characters are taken starting at
@@ -199,12 +199,15 @@ Public Class Plus2EEPROM
                 _headn = AccessBlockCOM("*HEADN:", 7)
                 If String.IsNullOrEmpty(_headn) Then
                     MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                    _headn = String.Empty
+                    Return _headn
                 End If
                 ' The reply must be at least 10 characters long: 8 characters are taken from
                 ' offset 2.
-                Return _headn.Substring(2, 8)
+                _headn = _headn.Substring(2, 8)
+                Return _headn
             Else
-                Return _headn.Substring(2, 8)
+                Return _headn
             End If
         End Get
     End Property
@@ -234,6 +237,8 @@ Public Class Plus2EEPROM
                 _sernu = AccessBlockCOM("*SERNU:", 7)
                 If String.IsNullOrEmpty(_sernu) Then
                     MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                    _sernu = String.Empty
+                    Return _sernu
                 End If
                 _sernu = _sernu.Substring(2, 6)
                 Return _sernu
@@ -266,6 +271,8 @@ Public Class Plus2EEPROM
                 _termi = AccessBlockCOM("*TERMI:", 7)
                 If String.IsNullOrEmpty(_termi) Then
                     MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                    _termi = String.Empty
+                    Return _termi
                 End If
                 _termi = _termi.Substring(2, 1)
                 Return _termi

@@ -119,8 +119,8 @@ Public Class Plus2EEPROMOLD
     ''' <summary>
     ''' Cache switch. While False, every getter below queries the head and stores the result. While
     ''' True, getters return the stored value without using the link. Read each needed value once
-    ''' with this False before setting it True. Otherwise getters return field defaults (0 or 0.0),
-    ''' and SERNU and TERMI throw when slicing an empty string.
+    ''' with this False before setting it True. Otherwise getters return field defaults (0, 0.0 or
+    ''' an empty string).
     ''' </summary>
     Public Property EEPROMRead() As Boolean
         Get
@@ -135,13 +135,17 @@ Public Class Plus2EEPROMOLD
             If _eepromread = False Then
                 _headn = AccessBlockCOM("*HEADN:", 7)
 
-                ' The message box does not stop the getter. On an empty reply Substring(2, 8)
-                ' throws ArgumentOutOfRangeException, and on Nothing it throws
-                ' NullReferenceException.
-                If String.IsNullOrEmpty(_headn) Then MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
-                Return _headn.Substring(2, 8)
+                ' On an empty reply, or Nothing, the getter returns an empty string after the
+                ' message box.
+                If String.IsNullOrEmpty(_headn) Then
+                    MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
+                    _headn = String.Empty
+                    Return _headn
+                End If
+                _headn = _headn.Substring(2, 8)
+                Return _headn
             Else
-                Return _headn.Substring(2, 8)
+                Return _headn
             End If
         End Get
     End Property
@@ -150,11 +154,16 @@ Public Class Plus2EEPROMOLD
             If _eepromread = False Then
                 _sernu = AccessBlockCOM("*SERNU:", 7)
 
-                If String.IsNullOrEmpty(_sernu) Then MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
-                Return _sernu.Substring(2, 6)
+                If String.IsNullOrEmpty(_sernu) Then
+                    MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                    _sernu = String.Empty
+                    Return _sernu
+                End If
+                _sernu = _sernu.Substring(2, 6)
+                Return _sernu
             Else
-                ' The stored value is the full reply, so the cached branch slices it again.
-                Return _sernu.Substring(2, 6)
+                ' The stored value is the six characters sliced by the fresh read.
+                Return _sernu
             End If
         End Get
     End Property
@@ -181,10 +190,15 @@ Public Class Plus2EEPROMOLD
         Get
             If _eepromread = False Then
                 _termi = AccessBlockCOM("*TERMI:", 7)
-                If String.IsNullOrEmpty(_termi) Then MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
-                Return _termi.Substring(2, 1)
+                If String.IsNullOrEmpty(_termi) Then
+                    MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                    _termi = String.Empty
+                    Return _termi
+                End If
+                _termi = _termi.Substring(2, 1)
+                Return _termi
             Else
-                Return _termi.Substring(2, 1)
+                Return _termi
             End If
         End Get
     End Property

@@ -163,8 +163,7 @@ Public Class PLUS2_64_EEPROM
     End Function
     ''' <summary>
     ''' Callers read every property once with this False, then set it True. Setting it True first
-    ''' makes the getters return the initial defaults, and SERNU and TERMI then throw, because they
-    ''' cut a substring from an empty string.
+    ''' makes the getters return the initial defaults.
     ''' </summary>
     Public Property EEPROMRead As Boolean
         Get
@@ -196,9 +195,9 @@ Public Class PLUS2_64_EEPROM
         Get
             If _eepromread = False Then
                 _headn = AccessBlockCOM("*HEADN:", 7)
-                ' This check reports an empty reply and returns an empty string. KEFUN's check
-                ' returns too. The other similar checks below only report it; execution
-                ' continues, and Substring then throws ArgumentOutOfRangeException.
+                ' This check reports an empty reply and returns an empty string. The checks of
+                ' SERNU, KEFUN and TERMI return too. The other similar checks below only report
+                ' it; execution continues, and Substring then throws ArgumentOutOfRangeException.
                 If String.IsNullOrEmpty(_headn) Then
                     MessageBox.Show("ERROR HEADN", "ERROR", MessageBoxButtons.OK)
                     _headn = String.Empty
@@ -228,16 +227,21 @@ Public Class PLUS2_64_EEPROM
         End Get
     End Property
     ''' <summary>
-    ''' _sernu keeps the whole reply, so both branches cut the same six characters from position 2.
+    ''' _sernu keeps the six characters from position 2 of the reply, and both branches return them.
     ''' </summary>
     Public ReadOnly Property SERNU As String
         Get
             If _eepromread = False Then
                 _sernu = AccessBlockCOM("*SERNU:", 7)
-                If String.IsNullOrEmpty(_sernu) Then MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
-                Return _sernu.Substring(2, 6)
+                If String.IsNullOrEmpty(_sernu) Then
+                    MessageBox.Show("ERROR SERNU", "ERROR", MessageBoxButtons.OK)
+                    _sernu = String.Empty
+                    Return _sernu
+                End If
+                _sernu = _sernu.Substring(2, 6)
+                Return _sernu
             Else
-                Return _sernu.Substring(2, 6)
+                Return _sernu
             End If
         End Get
     End Property
@@ -259,16 +263,21 @@ Public Class PLUS2_64_EEPROM
         End Get
     End Property
     ''' <summary>
-    ''' _termi keeps the whole reply, so both branches return the single character at position 2.
+    ''' _termi keeps the single character at position 2 of the reply, and both branches return it.
     ''' </summary>
     Public ReadOnly Property TERMI As String
         Get
             If _eepromread = False Then
                 _termi = AccessBlockCOM("*TERMI:", 7)
-                If String.IsNullOrEmpty(_termi) Then MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
-                Return _termi.Substring(2, 1)
+                If String.IsNullOrEmpty(_termi) Then
+                    MessageBox.Show("ERROR TERMI", "ERROR", MessageBoxButtons.OK)
+                    _termi = String.Empty
+                    Return _termi
+                End If
+                _termi = _termi.Substring(2, 1)
+                Return _termi
             Else
-                Return _termi.Substring(2, 1)
+                Return _termi
             End If
         End Get
     End Property
