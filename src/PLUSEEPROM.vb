@@ -192,9 +192,10 @@ Public Class PLUSEEPROM
                 End If
 
                 ' A reply shorter than 8 characters shows the message and is returned as is.
-                ' The whole untrimmed reply is stored, so a cached read can
-                ' return more than these 8 characters.
-                Return _headn.Substring(0, 8)
+                ' Only these 8 characters are stored, so a cached read returns the same
+                ' string.
+                _headn = _headn.Substring(0, 8)
+                Return _headn
             Else
                 Return _headn
             End If

@@ -1247,11 +1247,11 @@ Public Class PcPlugV2EEPROM
                 ' stores 550.
                 LambdaCoeffsPD(index, 0) = _pdlin + (_pdlst * index)
                 LambdaCoeffsPD(index, 1) = _pdsxxx
-                ' _pdsxxx holds only the last index read. With EEPROMRead True, every index
-                ' returns that same value.
+                ' _pdsxxx holds only the last index read. With EEPROMRead True, each index
+                ' returns its own value from LambdaCoeffsPD.
                 Return _pdsxxx
             Else
-                Return _pdsxxx
+                Return LambdaCoeffsPD(index, 1)
             End If
         End Get
     End Property

@@ -1239,7 +1239,7 @@ Public Class PcPlugV3EEPROM
 
                 Return _pdsxxx
             Else
-                Return _pdsxxx
+                Return LambdaCoeffsPD(index, 1)
             End If
         End Get
     End Property
