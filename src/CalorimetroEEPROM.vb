@@ -83,6 +83,8 @@ Public Class CalorimetroEEPROM
                 Dim Num_Bytes As Integer = 0
                 Dim BytesRead As Integer = 0
                 Dim BytesWriten_1 As Integer = 0
+                ' Bytes left over from an earlier reply are dropped before the command is sent.
+                FT_Purge(COMHDL, FT_PURGE_RX)
                 ' enviamos el comando de bloqueo
                 FT_Status = FT_Write_String(COMHDL, Command, Command.Length, BytesWriten)
                 ' The head gets 50 ms to answer. Only bytes already in the receive queue after

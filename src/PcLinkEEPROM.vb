@@ -69,6 +69,8 @@ Public Class PcLinkEEPROM
                 Dim BR As Int32 = 0
                 Dim test As Integer = 0
 
+                ' Bytes left over from an earlier reply are dropped before the command is sent.
+                FT_Purge(COMHDL, FT_PURGE_RX)
                 FT_Status = FT_Write_String(COMHDL, Command, Command.Length, BW)
                 ' The probe needs time to answer. The queue is read only once after this pause, so
                 ' a reply that arrives later stays in the receive buffer.

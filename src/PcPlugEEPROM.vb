@@ -85,6 +85,8 @@ Public Class PcPlugEEPROM
                 Dim BytesRead As Integer = 0
                 Dim Timeout As Integer = 0
 
+                ' Bytes left over from an earlier reply are dropped before the command is sent.
+                D2XX_Unit_NET.FT_Purge(COMHDL, FT_PURGE_RX)
                 D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Write_String(COMHDL, Command, Command.Length, BytesWritten)
                 ' The 50 ms pause gives the probe time to answer before the queue is measured.
                 ' Only bytes already queued are read, so a slower reply arrives cut short.

@@ -37,12 +37,14 @@ Public Class PcPlugV3EEPROM
                 Dim bytesread As Integer = 0
                 Dim intentos As Integer = 0
 
+                ' Bytes left over from an earlier reply are dropped before the command is sent.
+                FT_Purge(COMHDL, FT_PURGE_RX)
                 FT_Status = FT_Write_String(COMHDL, Command, Command.Length, bytesWritten)
 
 
                 ' The head has 50 ms to answer. Only the bytes queued at that moment are read, and
                 ' the buffer is sized from FT_GetQueueStatus. Bytes that arrive later stay in the
-                ' receive buffer and are picked up by the next command.
+                ' receive buffer until the next command purges them.
                 Threading.Thread.Sleep(50)
                 'Espera de 50ms para que se actualice el buffer de entrada//
                 'La respuesta es mayor, por si el informe contiene mucho texto.//

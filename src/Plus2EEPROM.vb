@@ -122,6 +122,8 @@ Public Class Plus2EEPROM
                 Dim numberOfBytesRead As Integer = 0
                 Dim bytes_available As Integer = 0
 
+                ' Bytes left over from an earlier reply are dropped before the command is sent.
+                FT_Purge(COMHDL, FT_PURGE_RX)
                 FT_Status = FT_Write_String(COMHDL, Command, Command.Length, n1)
                 ' After this fixed 50 ms wait, only bytes already queued are read. Any part of a
                 ' reply that arrives later stays in the receive queue.

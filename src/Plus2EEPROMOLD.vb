@@ -81,6 +81,8 @@ Public Class Plus2EEPROMOLD
                 Dim BytesRead As Integer = Nothing
                 Dim COMQue As Integer = Nothing
 
+                ' Bytes left over from an earlier reply are dropped before the command is sent.
+                D2XX_Unit_NET.FT_Purge(COMHDL, D2XX_Unit_NET.FT_PURGE_RX)
                 ' The command is written as given, e.g. "*WSENS:", with no terminator added here.
                 D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Write_String(COMHDL, Command, Command.Length, COMY)
 

@@ -119,10 +119,12 @@ Public Class PLUS2_64_EEPROM
                 Dim modelstringifblank As Integer = 0
 
 
+                ' Bytes left over from an earlier reply are dropped before the command is sent.
+                D2XX_Unit_NET.FT_Purge(COMHDL, D2XX_Unit_NET.FT_PURGE_RX)
                 D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Write_String(COMHDL, Command, Command.Length, Bytes_Written)
                 ' The reply is read once, after this fixed pause, so the head must have queued its
-                ' whole answer within 50 ms. Bytes that arrive later stay in the receive queue and
-                ' are read at the start of the next command's reply.
+                ' whole answer within 50 ms. Bytes that arrive later stay in the receive queue
+                ' until the next command purges them.
                 Thread.Sleep(50)
                 raw_Results = Space(Spaces)
                 ' The read length is whatever is queued at this moment. A reply cut short by the
