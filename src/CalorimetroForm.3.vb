@@ -237,8 +237,8 @@ Partial Class CalorimetroForm
         plus2formSettings.StatMin = StatMinTXT.Text
         plus2formSettings.StatSec = StatSecTXT.Text
         ' Duration in seconds. For example, 1 h, 2 min and 3 s give 3600 + 120 + 3 = 3723. Text
-        ' that is not numeric makes CDbl throw, so the settings are not saved.
-        plus2formSettings.StatDuration = CInt(CDbl(plus2formSettings.StatHours) * 3600 + CDbl(plus2formSettings.StatMin) * 60 + CDbl(plus2formSettings.StatSec))
+        ' that is empty or not numeric counts as 0.
+        plus2formSettings.StatDuration = CInt(StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec))
         plus2formSettings.DirectoryFileStat = SaveStatDir
 
         ' The selected stat mode is stored per measure mode. Modes 1 and 3 share PowerFitStatMode,

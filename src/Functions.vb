@@ -12,4 +12,12 @@ Module Functions
     Public Function onlyNumbers2(ByVal KeyChar As Char) As Boolean
         Return "0123456789.,".IndexOf(KeyChar) = -1 And Asc(KeyChar) <> 8 And Asc(KeyChar) <> 13
     End Function
+
+    ''' <summary>
+    ''' One statistics-duration box as a number; a box that is empty or not numeric counts as 0.
+    ''' </summary>
+    Public Function StatPartToDouble(ByVal text As String) As Double
+        If IsNumeric(text) Then Return CDbl(text)
+        Return 0
+    End Function
 End Module

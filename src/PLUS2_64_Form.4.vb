@@ -236,7 +236,7 @@ Partial Public Class PLUS2_64_Form
         plus2formSettings.StatSec = Me.StatSecTXT.Text
         ' The duration is kept in seconds; for example, 1 h 2 min 3 s gives 1*3600 + 2*60 + 3 =
         ' 3723.
-        plus2formSettings.StatDuration = plus2formSettings.StatHours * 3600 + plus2formSettings.StatMin * 60 + plus2formSettings.StatSec
+        plus2formSettings.StatDuration = StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec)
         plus2formSettings.DirectoryFileStat = Me.SaveStatDir
 
         If (Me.StatModeCMB.SelectedIndex >= 0) Then

@@ -275,11 +275,6 @@ Partial Public Class PcLinkFORM
         Settings.Save()
     End Sub
 
-    Private Shared Function StatPartToDouble(ByVal text As String) As Double
-        If IsNumeric(text) Then Return CDbl(text)
-        Return 0
-    End Function
-
     ''' <summary>
     ''' Restores the values saved by SaveSettingsPlus2Form for the head in HeadSerial, so HeadSerial
     ''' must be set before calling.

@@ -286,7 +286,7 @@ Partial Public Class PcPlugForm
         plus2formSettings.StatMin = StatMinTXT.Text
         plus2formSettings.StatSec = StatSecTXT.Text
         ' The total is in seconds. For example, 1 h, 2 min and 3 s give 3600 + 120 + 3 = 3723.
-        plus2formSettings.StatDuration = plus2formSettings.StatHours * 3600 + plus2formSettings.StatMin * 60 + plus2formSettings.StatSec
+        plus2formSettings.StatDuration = StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec)
         plus2formSettings.DirectoryFileStat = SaveStatDir
 
         If StatModeCMB.SelectedIndex >= 0 Then

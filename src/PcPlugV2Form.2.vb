@@ -240,7 +240,7 @@ Partial Public Class PcPlugV2Form
         plus2formSettings.StatSec = StatSecTXT.Text
         ' Duration is stored in seconds. For example, "1", "30", "15" gives 3600 + 1800 + 15 =
         ' 5415. Empty or non-numeric text counts as 0.
-        plus2formSettings.StatDuration = CInt(ParseStatPart(plus2formSettings.StatHours) * 3600 + ParseStatPart(plus2formSettings.StatMin) * 60 + ParseStatPart(plus2formSettings.StatSec))
+        plus2formSettings.StatDuration = CInt(StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec))
         plus2formSettings.DirectoryFileStat = SaveStatDir
         ' An index of -1 means nothing is selected, and then no stat mode is stored.
         If StatModeCMB.SelectedIndex >= 0 Then
@@ -285,11 +285,6 @@ Partial Public Class PcPlugV2Form
         Settings.Save()
 
     End Sub
-    Private Function ParseStatPart(ByVal text As String) As Double
-        Dim result As Double
-        If Double.TryParse(text, result) Then Return result
-        Return 0
-    End Function
     Private Sub ApplySettingsPlus2Form()
 
         ' The key must be switched before Reload so the values are read for this head and not left

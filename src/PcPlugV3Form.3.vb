@@ -195,7 +195,7 @@ Partial Public Class PcPlugV3Form
         plus2formSettings.StatSec = StatSecTXT.Text
         ' The duration is in seconds. For example, 1 h, 2 min and 3 s gives 3600 + 120 + 3 = 3723.
         ' Fractions are allowed, so 0.5 min adds 30. Blank or non-numeric text counts as 0.
-        plus2formSettings.StatDuration = CInt(StatTextToDouble(plus2formSettings.StatHours) * 3600 + StatTextToDouble(plus2formSettings.StatMin) * 60 + StatTextToDouble(plus2formSettings.StatSec))
+        plus2formSettings.StatDuration = CInt(StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec))
 
         plus2formSettings.DirectoryFileStat = SaveStatDir
 
@@ -249,14 +249,6 @@ Partial Public Class PcPlugV3Form
         Settings.Save()
 
     End Sub
-
-    Private Function StatTextToDouble(ByVal text As String) As Double
-        Dim result As Double
-        If Double.TryParse(text, result) Then
-            Return result
-        End If
-        Return 0
-    End Function
 
     Private Sub ApplySettingsPlus2Form()
 

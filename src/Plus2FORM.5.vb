@@ -190,7 +190,7 @@ Partial Public Class Plus2FORM
         plus2formSettings.StatHours = Me.StatHoursTXT.Text
         plus2formSettings.StatMin = Me.StatMinTXT.Text
         plus2formSettings.StatSec = Me.StatSecTXT.Text
-        plus2formSettings.StatDuration = plus2formSettings.StatHours * 3600 + plus2formSettings.StatMin * 60 + plus2formSettings.StatSec
+        plus2formSettings.StatDuration = StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec)
         plus2formSettings.DirectoryFileStat = Me.SaveStatDir
 
         If (Me.StatModeCMB.SelectedIndex >= 0) Then

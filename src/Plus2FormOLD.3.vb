@@ -216,9 +216,8 @@ Partial Public Class Plus2FORMOLD
         plus2formSettings.StatMin = StatMinTXT.Text
         plus2formSettings.StatSec = StatSecTXT.Text
         ' Total statistics time in seconds, e.g. 1 h, 2 min, 3 s gives 3600 + 120 + 3 = 3723;
-        ' non-numeric text in these boxes makes the conversion throw, and Save is then never
-        ' reached.
-        plus2formSettings.StatDuration = plus2formSettings.StatHours * 3600 + plus2formSettings.StatMin * 60 + plus2formSettings.StatSec
+        ' text in these boxes that is empty or not numeric counts as 0.
+        plus2formSettings.StatDuration = StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec)
         plus2formSettings.DirectoryFileStat = SaveStatDir
 
         ' Each measure mode has its own stat-mode slot: modes 1 and 3 share the power slot, mode 2
