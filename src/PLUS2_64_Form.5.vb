@@ -647,9 +647,9 @@ Partial Public Class PLUS2_64_Form
     End Sub
     Private Sub CalcStatDuration()
         Dim tmpSec, tmpMin, tmpHur As Int32
-        tmpSec = Convert.ToInt16(StatSecTXT.Text)
-        tmpMin = Convert.ToInt16(StatMinTXT.Text)
-        tmpHur = Convert.ToInt16(StatHoursTXT.Text)
+        tmpSec = If(StatSecTXT.Text.Trim() = "", 0, Convert.ToInt16(StatSecTXT.Text))
+        tmpMin = If(StatMinTXT.Text.Trim() = "", 0, Convert.ToInt16(StatMinTXT.Text))
+        tmpHur = If(StatHoursTXT.Text.Trim() = "", 0, Convert.ToInt16(StatHoursTXT.Text))
         If tmpSec > 60 Then
             tmpMin = tmpMin + Int(tmpSec / 60)
             tmpSec = tmpSec Mod 60

@@ -462,8 +462,8 @@ Partial Public Class PcPlugForm
         Dim TempSeconds As Integer
         Dim TempMin As Integer
         Dim TempHours As Integer
-        If Not Integer.TryParse(StatSecTXT.Text, TempSeconds) OrElse Not Integer.TryParse(StatMinTXT.Text, TempMin) OrElse Not Integer.TryParse(StatHoursTXT.Text, TempHours) Then
-            MessageBox.Show("Please complete all statistics duration fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        If Not Integer.TryParse(If(StatSecTXT.Text.Trim() = "", "0", StatSecTXT.Text), TempSeconds) OrElse Not Integer.TryParse(If(StatMinTXT.Text.Trim() = "", "0", StatMinTXT.Text), TempMin) OrElse Not Integer.TryParse(If(StatHoursTXT.Text.Trim() = "", "0", StatHoursTXT.Text), TempHours) Then
+            MessageBox.Show("Please fill the statistics duration fields with whole numbers", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
         If TempSeconds > 60 Then
