@@ -175,6 +175,7 @@ Partial Public Class CalorimetroForm
 
             If LogTimedCHBX.CheckState = CheckState.Checked Then 'Timed data logging selected
                 CalcLogTimedDuration() 'calculate time window for logging (in seconds)
+                If Not LogTimedDurationValid Then Exit Sub
                 ' LogSamplingRate is in milliseconds and LogTimedDuration is in seconds, so the
                 ' rate is divided by 1000. The rate used here comes from the last CalcSampling
                 ' call, because CalcSampling runs again only after this check.
@@ -227,12 +228,16 @@ Partial Public Class CalorimetroForm
         End If
     End Sub
 
+    Private LogTimedDurationValid As Boolean
+
     Private Sub CalcLogTimedDuration()
-        ' All three fields must hold integers within the Int16 range, or Convert throws a
-        ' FormatException or an OverflowException. An empty field also throws.
-        Dim LogTimedSeconds As Integer = System.Convert.ToInt16(TDLogSecondsTXT.Text)
-        Dim LogTimedMinutes As Integer = System.Convert.ToInt16(TDLogMinutesTXT.Text)
-        Dim LogTimedHours As Integer = System.Convert.ToInt16(TDLogHoursTXT.Text)
+        LogTimedDurationValid = False
+        ' All three fields must hold whole numbers; an empty or other field shows an error.
+        Dim LogTimedSeconds, LogTimedMinutes, LogTimedHours As Integer
+        If Not Integer.TryParse(TDLogSecondsTXT.Text, LogTimedSeconds) OrElse Not Integer.TryParse(TDLogMinutesTXT.Text, LogTimedMinutes) OrElse Not Integer.TryParse(TDLogHoursTXT.Text, LogTimedHours) Then
+            MessageBox.Show("Please complete all timed logging fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
 
         If LogTimedSeconds > 60 Then
             LogTimedMinutes += Int(LogTimedSeconds / 60)
@@ -259,6 +264,7 @@ Partial Public Class CalorimetroForm
             ' LogTimedDuration is in seconds. For example, 1 h 30 min 15 s gives 3600 + 1800 + 15
             ' = 5415.
             LogTimedDuration = (LogTimedHours * 3600 + LogTimedMinutes * 60 + LogTimedSeconds)
+            LogTimedDurationValid = True
 
 
         End If

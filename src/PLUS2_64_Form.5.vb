@@ -351,6 +351,7 @@ Partial Public Class PLUS2_64_Form
         If (String.Compare(sender.text, "SAVE...") = 0) Then
             If (LogTimedCHBX.CheckState = CheckState.Checked) Then
                 Call CalcLogTimedDuration()
+                If Not LogTimedDurationValid Then Exit Sub
                 ' The sampling rate is in ms and the timed duration is in seconds, hence the
                 ' divide by 1000.
                 If LogSamplingRate / 1000 > LogTimedDuration Then
@@ -394,11 +395,14 @@ Partial Public Class PLUS2_64_Form
         End If
     End Sub
 
+    Private LogTimedDurationValid As Boolean
     Private Sub CalcLogTimedDuration()
+        LogTimedDurationValid = False
         Dim tmpSec, tmpMin, tmpHur As Int32
-        tmpSec = Convert.ToInt16(TDLogSecondsTXT.Text)
-        tmpMin = Convert.ToInt16(TDLogMinutesTXT.Text)
-        tmpHur = Convert.ToInt16(TDLogHoursTXT.Text)
+        If Not Integer.TryParse(TDLogSecondsTXT.Text, tmpSec) OrElse Not Integer.TryParse(TDLogMinutesTXT.Text, tmpMin) OrElse Not Integer.TryParse(TDLogHoursTXT.Text, tmpHur) Then
+            MessageBox.Show("Please complete all timed logging fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         If tmpSec > 60 Then
             tmpMin = tmpMin + Int(tmpSec / 60)
             tmpSec = tmpSec Mod 60
@@ -422,6 +426,7 @@ Partial Public Class PLUS2_64_Form
         Else
             ' The duration is in seconds: 1 h, 2 min, 3 s gives 3723.
             LogTimedDuration = ((tmpHur * 3600) + (tmpMin * 60) + tmpSec)
+            LogTimedDurationValid = True
         End If
     End Sub
 

@@ -420,6 +420,7 @@ Partial Public Class PcLinkFORM
 
             If LogTimedCHBX.CheckState = CheckState.Checked Then
                 Call CalcLogTimedDuration()
+                If Not LogTimedDurationValid Then Exit Sub
 
                 ' LogSamplingRate is in ms and LogTimedDuration in s. The rate is divided by 1000
                 ' so both are compared in seconds.
@@ -480,7 +481,10 @@ Partial Public Class PcLinkFORM
         End If
     End Sub
 
+    Private LogTimedDurationValid As Boolean
+
     Private Sub CalcLogTimedDuration()
+        LogTimedDurationValid = False
         Dim seconds As Integer
         Dim minutes As Integer
         Dim hours As Integer
@@ -488,9 +492,10 @@ Partial Public Class PcLinkFORM
 
         ' The duration is in whole seconds, and 0 is used elsewhere to mean continuous logging.
         ' For example, 1 h 30 min 0 s gives 5400.
-        seconds = Convert.ToInt16(TDLogSecondsTXT.Text)
-        minutes = Convert.ToInt16(TDLogMinutesTXT.Text)
-        hours = Convert.ToInt16(TDLogHoursTXT.Text)
+        If Not Integer.TryParse(TDLogSecondsTXT.Text, seconds) OrElse Not Integer.TryParse(TDLogMinutesTXT.Text, minutes) OrElse Not Integer.TryParse(TDLogHoursTXT.Text, hours) Then
+            MessageBox.Show("Please complete all timed logging fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         If (seconds > 60) Then
             minutes = minutes + Int(seconds / 60)
             seconds = seconds Mod 60
@@ -515,6 +520,7 @@ Partial Public Class PcLinkFORM
         End If
 
         LogTimedDuration = ((hours * 3600) + (minutes * 60) + seconds)
+        LogTimedDurationValid = True
     End Sub
 
     Public Sub StartLogging(LoggingSampleRate As Integer, TimedLogDuration As Integer)

@@ -411,6 +411,7 @@ Partial Public Class PcPlugV3Form
         End If
         If LogTimedCHBX.Checked Then
             CalcLogTimedDuration()
+            If Not LogTimedDurationValid Then Exit Sub
             If LogSamplingRate / 1000 > LogTimedDuration Then
                 MessageBox.Show("ERROR! Time window for logging is smaller then sampling rate!", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
@@ -436,14 +437,19 @@ Partial Public Class PcPlugV3Form
         End If
     End Sub
 
+    Private LogTimedDurationValid As Boolean
+
     ''' <summary>
     ''' The timed duration in s, carried as the sampling rate; over 600 hours its fields go back to
     ''' 10 s and the duration is kept.
     ''' </summary>
     Private Sub CalcLogTimedDuration()
-        Dim tmpSec As Integer = Convert.ToInt16(TDLogSecondsTXT.Text)
-        Dim tmpMin As Integer = Convert.ToInt16(TDLogMinutesTXT.Text)
-        Dim tmpHur As Integer = Convert.ToInt16(TDLogHoursTXT.Text)
+        LogTimedDurationValid = False
+        Dim tmpSec, tmpMin, tmpHur As Integer
+        If Not Integer.TryParse(TDLogSecondsTXT.Text, tmpSec) OrElse Not Integer.TryParse(TDLogMinutesTXT.Text, tmpMin) OrElse Not Integer.TryParse(TDLogHoursTXT.Text, tmpHur) Then
+            MessageBox.Show("Please complete all timed logging fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         If tmpSec > 60 Then
             tmpMin += tmpSec \ 60
             tmpSec = tmpSec Mod 60
@@ -462,6 +468,7 @@ Partial Public Class PcPlugV3Form
             TDLogSecondsTXT.Text = "10"
         Else
             LogTimedDuration = tmpHur * 3600 + tmpMin * 60 + tmpSec
+            LogTimedDurationValid = True
         End If
     End Sub
 

@@ -271,6 +271,7 @@ Partial Public Class Plus2FORM
         If String.Compare(sender.text, "SAVE...") = 0 Then
             If Me.LogTimedCHBX.CheckState = CheckState.Checked Then
                 CalcLogTimedDuration()
+                If Not LogTimedDurationValid Then Exit Sub
                 ' LogSamplingRate is in milliseconds and LogTimedDuration in seconds. A 1500 ms
                 ' rate is rejected with a 1 s window and accepted with 2 s.
                 If (LogSamplingRate / 1000) > LogTimedDuration Then
@@ -320,6 +321,8 @@ Partial Public Class Plus2FORM
 
     End Sub
 
+    Private LogTimedDurationValid As Boolean
+
     ''' <summary>
     ''' The duration is in seconds, not milliseconds: 1 h 30 min 0 s gives 5400. It uses the same
     ''' carry rule as CalcSampling, with a 600 h cap.
@@ -327,9 +330,12 @@ Partial Public Class Plus2FORM
     Private Sub CalcLogTimedDuration()
 
 
-        Dim TempS As Integer = Convert.ToInt16(Me.TDLogSecondsTXT.Text)
-        Dim TempMin As Integer = Convert.ToInt16(Me.TDLogMinutesTXT.Text)
-        Dim TempH As Integer = Convert.ToInt16(Me.TDLogHoursTXT.Text)
+        LogTimedDurationValid = False
+        Dim TempS, TempMin, TempH As Integer
+        If Not Integer.TryParse(Me.TDLogSecondsTXT.Text, TempS) OrElse Not Integer.TryParse(Me.TDLogMinutesTXT.Text, TempMin) OrElse Not Integer.TryParse(Me.TDLogHoursTXT.Text, TempH) Then
+            MessageBox.Show("Please complete all timed logging fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
 
         If TempS > 60 Then
             TempMin = TempMin + Int(TempS / 60)
@@ -353,6 +359,7 @@ Partial Public Class Plus2FORM
             TDLogSecondsTXT.Text = "10"
         Else
             LogTimedDuration = (((TempH * 60 * 60 + TempMin * 60 + TempS)))
+            LogTimedDurationValid = True
         End If
 
     End Sub

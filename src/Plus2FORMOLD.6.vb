@@ -469,6 +469,7 @@ Partial Public Class Plus2FORMOLD
         CalcSampling()
         If LogTimedCHBX.Checked Then
             CalcLogTimedDuration()
+            If Not LogTimedDurationValid Then Exit Sub
             If LogSamplingRate / 1000 > LogTimedDuration Then
                 MessageBox.Show("ERROR! Time window for logging is smaller then sampling rate!", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
@@ -496,13 +497,18 @@ Partial Public Class Plus2FORMOLD
         End If
     End Sub
 
+    Private LogTimedDurationValid As Boolean
+
     ''' <summary>
     ''' The timed log's duration in s, at most 600 hours.
     ''' </summary>
     Private Sub CalcLogTimedDuration()
-        Dim tmpSec As Int32 = Convert.ToInt16(TDLogSecondsTXT.Text)
-        Dim tmpMin As Int32 = Convert.ToInt16(TDLogMinutesTXT.Text)
-        Dim tmpHur As Int32 = Convert.ToInt16(TDLogHoursTXT.Text)
+        LogTimedDurationValid = False
+        Dim tmpSec, tmpMin, tmpHur As Int32
+        If Not Integer.TryParse(TDLogSecondsTXT.Text, tmpSec) OrElse Not Integer.TryParse(TDLogMinutesTXT.Text, tmpMin) OrElse Not Integer.TryParse(TDLogHoursTXT.Text, tmpHur) Then
+            MessageBox.Show("Please complete all timed logging fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         If tmpSec > 60 Then
             tmpMin += tmpSec \ 60
             tmpSec = tmpSec Mod 60
@@ -522,6 +528,7 @@ Partial Public Class Plus2FORMOLD
             TDLogSecondsTXT.Text = "10"
         Else
             LogTimedDuration = tmpHur * 3600 + tmpMin * 60 + tmpSec
+            LogTimedDurationValid = True
         End If
     End Sub
 
