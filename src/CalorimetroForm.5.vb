@@ -98,8 +98,9 @@ Partial Public Class CalorimetroForm
             If Asc(e.KeyChar) = 13 Then 'the user have pressed "INVIO"
                 If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) Then
                     Dim LogSeconds As Double = Double.Parse(LogSecondsTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
-                    ' The 0.25 s minimum is checked only when Enter is pressed in the seconds
-                    ' field. Too small a value clears the field and the rate is not recalculated.
+                    ' The 0.25 s minimum is checked here and on Save; Enter in the other sampling
+                    ' fields accepts smaller values. Too small a value here clears the field and
+                    ' the rate is not recalculated.
                     If LogSeconds < 0.25 Then 'minimum sampling rate: 0.25 sec
                         MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         LogSecondsTXT.Clear()
@@ -116,7 +117,10 @@ Partial Public Class CalorimetroForm
 
     End Sub
 
+    Private LogSamplingValid As Boolean
+
     Private Sub CalcSampling()
+        LogSamplingValid = False
 
         If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) And Not String.IsNullOrWhiteSpace(LogMinutesTXT.Text) And Not String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
             Dim LogSeconds As Double = Double.Parse(LogSecondsTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
@@ -157,6 +161,7 @@ Partial Public Class CalorimetroForm
                 ' LogSamplingRate is in milliseconds. For example, 0 h, 1 min and 2.5 s gives
                 ' SecondsINT 2 and MillispActive 500, so (0 + 60 + 2) * 1000 + 500 = 62500.
                 LogSamplingRate = ((Hours * 3600 + Minutes * 60 + SecondsINT) * 1000) + MillispActive
+                LogSamplingValid = True
 
             End If
         Else
@@ -172,13 +177,19 @@ Partial Public Class CalorimetroForm
         ' comparison.
         If String.Compare(sender.text, "SAVE...") = 0 Then
 
+            CalcSampling()
+            If Not LogSamplingValid Then Exit Sub
+            If LogSamplingRate < 250 Then
+                MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
 
             If LogTimedCHBX.CheckState = CheckState.Checked Then 'Timed data logging selected
                 CalcLogTimedDuration() 'calculate time window for logging (in seconds)
                 If Not LogTimedDurationValid Then Exit Sub
                 ' LogSamplingRate is in milliseconds and LogTimedDuration is in seconds, so the
-                ' rate is divided by 1000. The rate used here comes from the last CalcSampling
-                ' call, because CalcSampling runs again only after this check.
+                ' rate is divided by 1000. The rate used here comes from the CalcSampling call
+                ' above.
                 If LogSamplingRate / 1000 > LogTimedDuration Then
                     MessageBox.Show("ERROR! Time window for logging is smaller then sampling rate!", "ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
@@ -188,7 +199,6 @@ Partial Public Class CalorimetroForm
                 ' the box is unchecked.
                 LogTimedDuration = 0
             End If
-            CalcSampling()
             StartLogging(LogSamplingRate, LogTimedDuration)
         Else
 

@@ -358,7 +358,10 @@ Partial Public Class PcLinkFORM
         End If
     End Sub
 
+    Private LogSamplingValid As Boolean
+
     Private Sub CalcSampling()
+        LogSamplingValid = False
         If Not String.IsNullOrWhiteSpace(LogSecondsTXT.Text) And Not String.IsNullOrWhiteSpace(LogMinutesTXT.Text) And Not String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
             Dim TimeSec As Double
             Dim seconds As Integer
@@ -404,6 +407,7 @@ Partial Public Class PcLinkFORM
             ' The rate is stored in ms. For example, 0 h 1 min 2.25 s gives (60 + 2) * 1000 + 250
             ' = 62250.
             LogSamplingRate = (((hours * 3600) + (minutes * 60) + seconds) * 1000) + milliseconds
+            LogSamplingValid = True
         Else
             MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
@@ -415,6 +419,13 @@ Partial Public Class PcLinkFORM
         ' The button caption holds the logging state. "SAVE..." starts a log and any other text
         ' stops it, so the captions set in StartLogging and StopLogging must stay as they are.
         If String.Compare(sender.text, "SAVE...") = 0 Then
+
+            Call CalcSampling()
+            If Not LogSamplingValid Then Exit Sub
+            If LogSamplingRate < 250 Then
+                MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
 
             'check which save mode is selected (Manual or definite Time, and calculates the time length accordingly
 
@@ -432,8 +443,6 @@ Partial Public Class PcLinkFORM
             Else
                 LogTimedDuration = 0
             End If
-
-            Call CalcSampling()
 
             'call the function that actually starts saving, sampling rate in msec, duration in seconds (0 for continuous saving)
             StartLogging(LogSamplingRate, LogTimedDuration)

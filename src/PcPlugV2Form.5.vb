@@ -290,7 +290,9 @@ Partial Public Class PcPlugV2Form
             End If
         End If
     End Sub
+    Private LogSamplingValid As Boolean
     Private Sub CalcSampling()
+        LogSamplingValid = False
         ' All three fields are checked non-blank before the Int16 conversions.
         If Not (String.IsNullOrWhiteSpace(LogSecondsTXT.Text)) And Not (String.IsNullOrWhiteSpace(LogMinutesTXT.Text)) And Not (String.IsNullOrWhiteSpace(LogHoursTXT.Text)) Then
             Dim tempSample As Double = Double.Parse(LogSecondsTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
@@ -326,6 +328,7 @@ Partial Public Class PcPlugV2Form
                 ' The rate is in milliseconds: 0 h, 1 min, 2.5 s gives (60 + 2) * 1000 + 500 =
                 ' 62500.
                 LogSamplingRate = ((((sampleHours * 3600) + (sampleMins * 60) + sampleSecs)) * 1000) + sampleMs
+                LogSamplingValid = True
             End If
         Else
             MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -339,6 +342,11 @@ Partial Public Class PcPlugV2Form
             ' The rate is re-read first, so fields edited without pressing Enter apply, also to the
             ' check of the timed duration.
             Call CalcSampling()
+            If Not LogSamplingValid Then Exit Sub
+            If LogSamplingRate < 250 Then
+                MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
             If (LogTimedCHBX.CheckState = CheckState.Checked) Then
                 Call CalcLogTimedDuration()
                 If Not LogTimedDurationValid Then Exit Sub

@@ -366,11 +366,14 @@ Partial Public Class PcPlugV3Form
         End If
     End Sub
 
+    Private LogSamplingValid As Boolean
+
     ''' <summary>
     ''' As PLUS2_64_Form: the sampling rate in ms from the three fields (seconds may have a
     ''' fraction); over 2 hours the fields go back to 10 s and the rate is kept.
     ''' </summary>
     Private Sub CalcSampling()
+        LogSamplingValid = False
         If String.IsNullOrWhiteSpace(LogSecondsTXT.Text) Or String.IsNullOrWhiteSpace(LogMinutesTXT.Text) Or String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
             MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
@@ -400,6 +403,7 @@ Partial Public Class PcPlugV3Form
             LogSecondsTXT.Text = "10"
         Else
             LogSamplingRate = (sampleHours * 3600 + sampleMins * 60 + sampleSecs) * 1000 + sampleMs
+            LogSamplingValid = True
         End If
     End Sub
 
@@ -407,6 +411,13 @@ Partial Public Class PcPlugV3Form
         ' The caption is the logging state: "SAVE..." idle, "STOP" while logging.
         If SaveLogBTN.Text <> "SAVE..." Then
             StopLogging()
+            Exit Sub
+        End If
+        ' Fields edited without Enter count too.
+        CalcSampling()
+        If Not LogSamplingValid Then Exit Sub
+        If LogSamplingRate < 250 Then
+            MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
         If LogTimedCHBX.Checked Then
@@ -419,8 +430,6 @@ Partial Public Class PcPlugV3Form
         Else
             LogTimedDuration = 0
         End If
-        ' Fields edited without Enter count too.
-        CalcSampling()
         StartLogging(LogSamplingRate, LogTimedDuration)
     End Sub
 

@@ -208,7 +208,10 @@ Partial Public Class Plus2FORM
 
     End Sub
 
+    Private LogSamplingValid As Boolean
+
     Private Sub CalcSampling()
+        LogSamplingValid = False
         ' All three fields must be filled. An empty one only shows a message and leaves
         ' LogSamplingRate unchanged.
         If Not String.IsNullOrWhiteSpace(Me.LogSecondsTXT.Text) And Not String.IsNullOrWhiteSpace(Me.LogMinutesTXT.Text) And Not String.IsNullOrWhiteSpace(Me.LogHoursTXT.Text) Then
@@ -256,6 +259,7 @@ Partial Public Class Plus2FORM
                 ' The result is in milliseconds: 0 h 1 min 1.5 s gives (60 + 1) * 1000 + 500 =
                 ' 61500.
                 LogSamplingRate = ((TempH * 60 * 60 + TempMin * 60 + TempS) * 1000) + TempSDec
+                LogSamplingValid = True
             End If
         Else
             MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -269,6 +273,12 @@ Partial Public Class Plus2FORM
         ' StartLogging and StopLogging switch the text, so the literal must match in all three
         ' places.
         If String.Compare(sender.text, "SAVE...") = 0 Then
+            CalcSampling()
+            If Not LogSamplingValid Then Exit Sub
+            If LogSamplingRate < 250 Then
+                MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
             If Me.LogTimedCHBX.CheckState = CheckState.Checked Then
                 CalcLogTimedDuration()
                 If Not LogTimedDurationValid Then Exit Sub
@@ -282,7 +292,6 @@ Partial Public Class Plus2FORM
                 ' A duration of zero means an untimed log.
                 LogTimedDuration = 0
             End If
-            CalcSampling()
             StartLogging(Me.LogSamplingRate, Me.LogTimedDuration)
         Else
             StopLogging()

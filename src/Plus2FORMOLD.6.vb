@@ -426,10 +426,13 @@ Partial Public Class Plus2FORMOLD
         End If
     End Sub
 
+    Private LogSamplingValid As Boolean
+
     ''' <summary>
     ''' The sampling rate in ms from the three fields (seconds may have decimals), at most 2 hours.
     ''' </summary>
     Private Sub CalcSampling()
+        LogSamplingValid = False
         If String.IsNullOrWhiteSpace(LogSecondsTXT.Text) Or String.IsNullOrWhiteSpace(LogMinutesTXT.Text) Or String.IsNullOrWhiteSpace(LogHoursTXT.Text) Then
             MessageBox.Show("Please complete all sampling rate fields", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
@@ -458,6 +461,7 @@ Partial Public Class Plus2FORMOLD
             LogSecondsTXT.Text = "10"
         Else
             LogSamplingRate = (sampleHours * 3600 + sampleMins * 60 + sampleSecs) * 1000 + sampleMs
+            LogSamplingValid = True
         End If
     End Sub
 
@@ -467,6 +471,11 @@ Partial Public Class Plus2FORMOLD
             Exit Sub
         End If
         CalcSampling()
+        If Not LogSamplingValid Then Exit Sub
+        If LogSamplingRate < 250 Then
+            MessageBox.Show("Minimum logging time is 0.25 s ", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         If LogTimedCHBX.Checked Then
             CalcLogTimedDuration()
             If Not LogTimedDurationValid Then Exit Sub
