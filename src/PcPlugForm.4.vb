@@ -601,7 +601,6 @@ Partial Public Class PcPlugForm
             AccStatusLBL.BackColor = Color.LightSteelBlue
         End If
 
-        LambdaLBL.Text = plus2formSettings.SelectedLambda
         LambdaSelected(plus2formSettings.SelectedLambda)
         SetGainRanges()
         SetCTRLSMaxRanges()
