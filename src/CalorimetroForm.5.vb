@@ -387,11 +387,14 @@ Partial Public Class CalorimetroForm
         ' CopyFromScreen captures whatever is on screen within the window's bounds.
         Dim bnd As Rectangle = Me.Bounds
         Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
-        Graphics.FromImage(ScreenShotbmp).CopyFromScreen(bnd.Location, New Point(0, 0), bnd.Size)
+        Using grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
+            grahp.CopyFromScreen(bnd.Location, New Point(0, 0), bnd.Size)
+        End Using
         SaveScreenShotDialog = New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True}
         If SaveScreenShotDialog.ShowDialog() = DialogResult.OK AndAlso SaveScreenShotDialog.FileName <> "" Then
-            ScreenShotbmp.Save(SaveScreenShotDialog.FileName)
+            ScreenShotbmp.Save(SaveScreenShotDialog.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
         End If
+        ScreenShotbmp.Dispose()
     End Sub
 
     Private Sub AverageTXT_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles AverageTXT.KeyPress

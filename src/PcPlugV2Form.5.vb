@@ -630,9 +630,12 @@ Partial Public Class PcPlugV2Form
     Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ScreenShotBTN.Click
         Dim bnd As Rectangle = Me.Bounds
         Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
-        Graphics.FromImage(ScreenShotbmp).CopyFromScreen(bnd.Location, Point.Empty, bnd.Size)
+        Using grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
+            grahp.CopyFromScreen(bnd.Location, Point.Empty, bnd.Size)
+        End Using
         Dim fdlg As New SaveFileDialog() With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True, .InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments}
-        If fdlg.ShowDialog() = DialogResult.OK AndAlso fdlg.FileName <> "" Then ScreenShotbmp.Save(fdlg.FileName)
+        If fdlg.ShowDialog() = DialogResult.OK AndAlso fdlg.FileName <> "" Then ScreenShotbmp.Save(fdlg.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
+        ScreenShotbmp.Dispose()
     End Sub
 
     Private Sub CalDueCHBX_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CalDueCHBX.CheckedChanged

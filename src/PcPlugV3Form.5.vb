@@ -720,7 +720,8 @@ Partial Public Class PcPlugV3Form
             Grahp.CopyFromScreen(Bounds.Location, New Point(0, 0), Bounds.Size)
         End Using
         Dim fdlg As New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True}
-        If fdlg.ShowDialog() = DialogResult.OK AndAlso fdlg.FileName <> "" Then Shot.Save(fdlg.FileName)
+        If fdlg.ShowDialog() = DialogResult.OK AndAlso fdlg.FileName <> "" Then Shot.Save(fdlg.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
+        Shot.Dispose()
     End Sub
 
     ''' <summary>

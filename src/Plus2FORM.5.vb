@@ -1088,8 +1088,9 @@ Partial Public Class Plus2FORM
         fdlg.OverwritePrompt = True
         fdlg.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         If fdlg.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso fdlg.FileName <> "" Then
-            ScreenShotbmp.Save(fdlg.FileName)
+            ScreenShotbmp.Save(fdlg.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
         End If
+        ScreenShotbmp.Dispose()
     End Sub
 
     Private Sub EEPROMBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EEPROMBTN.Click

@@ -752,7 +752,8 @@ Partial Public Class Plus2FORMOLD
             Shot.CopyFromScreen(Me.Bounds.Location, Point.Empty, Me.Bounds.Size)
         End Using
         SaveScreenShotDialog = New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True, .InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments}
-        If SaveScreenShotDialog.ShowDialog() = DialogResult.OK AndAlso SaveScreenShotDialog.FileName <> "" Then ScreenShotbmp.Save(SaveScreenShotDialog.FileName)
+        If SaveScreenShotDialog.ShowDialog() = DialogResult.OK AndAlso SaveScreenShotDialog.FileName <> "" Then ScreenShotbmp.Save(SaveScreenShotDialog.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
+        ScreenShotbmp.Dispose()
     End Sub
 #End Region
 
