@@ -402,7 +402,7 @@ Partial Public Class CalorimetroForm
         ' The value is applied only when Enter is pressed, not on every keystroke.
         If Asc(e.KeyChar) = 13 AndAlso Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
             Try
-                AverageVal = Double.Parse(AverageTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+                AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture)
                 AverageList.Clear()
                 If AverageVal = 0 Then
                     AverageLBL.Visible = False

@@ -1012,7 +1012,7 @@ Partial Public Class PcLinkFORM
         If Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
                 Try
-                    AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture)
                     AverageList.Clear()
                     If AverageVal = 0 Then
                         AverageLBL.Visible = False

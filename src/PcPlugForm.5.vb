@@ -929,7 +929,7 @@ Partial Public Class PcPlugForm
         If Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
                 Try
-                    AverageVal = Double.Parse(AverageTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+                    AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture)
                     AverageList.Clear()
                     If AverageVal = 0 Then
                         AverageLBL.Visible = False

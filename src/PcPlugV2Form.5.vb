@@ -592,7 +592,7 @@ Partial Public Class PcPlugV2Form
         e.Handled = onlyNumbers2(e.KeyChar)
         If Asc(e.KeyChar) = 13 And Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
             Try
-                AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture)
                 AverageList.Clear()
                 If AverageVal = 0 Then
                     AverageLBL.Visible = False

@@ -602,7 +602,7 @@ Partial Public Class PcPlugV3Form
     Private Sub AverageTXT_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles AverageTXT.KeyPress
         e.Handled = onlyNumbers2(e.KeyChar)
         If Asc(e.KeyChar) <> 13 Or String.IsNullOrWhiteSpace(AverageTXT.Text) Then Exit Sub
-        If Not Double.TryParse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, AverageVal) Then
+        If Not Double.TryParse(AverageTXT.Text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture, AverageVal) Then
             MessageBox.Show("Not a number")
             AverageTXT.Text = "0"
             AverageVal = 0

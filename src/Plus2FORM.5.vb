@@ -924,7 +924,7 @@ Partial Public Class Plus2FORM
         If Asc(e.KeyChar) = 13 Then
             If Not String.IsNullOrWhiteSpace(AverageTXT.Text) Then
                 Try
-                    AverageVal = Double.Parse(AverageTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+                    AverageVal = Double.Parse(AverageTXT.Text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture)
                     Plus2Samples1.ResetAvg()
                     AverageList.Clear()
                     If AverageVal = 0 Then
