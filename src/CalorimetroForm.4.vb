@@ -844,8 +844,9 @@ Partial Public Class CalorimetroForm
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
 
-            If Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
-                Dim r As Double = Double.Parse(CDbl(BeamCircDiamTXT.Text) / 2, NumberStyles.Any, CultureInfo.CurrentCulture)
+            Dim r As Double
+            If Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) AndAlso Double.TryParse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, r) Then
+                r = r / 2
                 ' The diameter is in mm and the area in cm², so dividing r by 10 converts it to
                 ' cm. A 20 mm diameter gives r = 1 cm and 3.1416 cm².
                 Dim areaval As Double = Math.PI * (r / 10) * (r / 10)
@@ -883,9 +884,8 @@ Partial Public Class CalorimetroForm
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
 
-            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
-                Dim x As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-                Dim y As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            Dim x, y As Double
+            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) AndAlso Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, x) AndAlso Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, y) Then
                 Dim areaval As Double = (x / 10) * (y / 10)
                 BeamAreaTXT.Text = areaval.ToString("#0.0000")
             End If

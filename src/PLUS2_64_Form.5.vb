@@ -26,9 +26,9 @@ Partial Public Class PLUS2_64_Form
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then ' converting mm to cm and radius 
-                Dim rad As Double
-                rad = Double.Parse((CDbl(BeamCircDiamTXT.Text) / 2), NumberStyles.Any, CultureInfo.CurrentCulture)
+            Dim rad As Double
+            If Not (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) AndAlso Double.TryParse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, rad) Then ' converting mm to cm and radius 
+                rad = rad / 2
                 ' Dividing by 10 converts mm to cm. A 4 mm diameter gives radius 2 mm = 0.2 cm, so
                 ' the area is π * 0.04 = 0.1257 cm².
                 Dim aera As Double = Math.PI * (rad / 10) * (rad / 10)
@@ -59,10 +59,8 @@ Partial Public Class PLUS2_64_Form
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text)) Or Not (String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then ' converting mm to cm 
-                Dim width, length, Area As Double
-                width = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-                length = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            Dim width, length, Area As Double
+            If (Not (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text)) Or Not (String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text))) AndAlso Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, width) AndAlso Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, length) Then ' converting mm to cm 
                 ' For example, width 5 mm by length 2 mm gives 0.5 cm * 0.2 cm = 0.1000 cm².
                 Area = (width / 10) * (length / 10)
                 BeamAreaTXT.Text = Area.ToString("#0.0000")
@@ -92,7 +90,10 @@ Partial Public Class PLUS2_64_Form
     Private Sub BeamCircDiamTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamCircDiamTXT.TextChanged
         If (BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then
             Dim rad As Double
-            rad = Double.Parse((CDbl(BeamCircDiamTXT.Text) / 2), NumberStyles.Any, CultureInfo.CurrentCulture)
+            If Not Double.TryParse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, rad) Then
+                Exit Sub
+            End If
+            rad = rad / 2
             ' A radius range of 0.01 to 99 mm matches the 0.02 to 198 mm diameter range in the
             ' message. Writing "2" re-enters this handler with a valid value, which recomputes the
             ' area.
@@ -112,8 +113,9 @@ Partial Public Class PLUS2_64_Form
     Private Sub BeamRectLengthTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
         If (BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then
             Dim width, length, Area As Double
-            width = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-            length = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            If Not Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, width) OrElse Not Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, length) Then
+                Exit Sub
+            End If
             If (width < 0.01) Or (width > 99) Or (length < 0.01) Or (length > 99) Then
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' Each assignment re-enters this handler.

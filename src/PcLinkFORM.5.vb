@@ -28,11 +28,11 @@ Partial Public Class PcLinkFORM
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then
+            If Not (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) AndAlso Double.TryParse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, BeamDiam_mm) Then
                 ' The value stored is half the typed diameter, so it is the radius in mm. For
                 ' example, 10 mm typed gives 5 mm, which is 0.5 cm, for an area of PI * 0.25 =
                 ' 0.7854 cm2.
-                BeamDiam_mm = Double.Parse(BeamCircDiamTXT.Text / 2, NumberStyles.Any, CultureInfo.CurrentCulture)
+                BeamDiam_mm = BeamDiam_mm / 2
                 BeamArea_cm2 = PI * (BeamDiam_mm / 10) * (BeamDiam_mm / 10)
                 BeamAreaTXT.Text = BeamArea_cm2.ToString("#0.0000")
             End If
@@ -66,9 +66,7 @@ Partial Public Class PcLinkFORM
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text)) And Not (String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then
-                BeamWidth_mm = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-                BeamLenght_mm = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            If Not (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text)) And Not (String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) AndAlso Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, BeamWidth_mm) AndAlso Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, BeamLenght_mm) Then
                 BeamArea_cm2 = (BeamWidth_mm / 10) * (BeamLenght_mm / 10)
                 BeamAreaTXT.Text = BeamArea_cm2.ToString("#0.0000")
             End If
@@ -101,7 +99,10 @@ Partial Public Class PcLinkFORM
 
         If ((BeamCircularCHBX.CheckState = CheckState.Checked) And Not (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text))) Then
 
-            BeamDiam_mm = Double.Parse(BeamCircDiamTXT.Text / 2, NumberStyles.Any, CultureInfo.CurrentCulture)
+            If Not Double.TryParse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, BeamDiam_mm) Then
+                Exit Sub
+            End If
+            BeamDiam_mm = BeamDiam_mm / 2
             ' The check is on the radius, so 0.01 to 99 mm of radius is the 0.02 to 198 mm of
             ' diameter in the message.
             If ((BeamDiam_mm < 0.01) Or (BeamDiam_mm > 99)) Then
@@ -127,8 +128,9 @@ Partial Public Class PcLinkFORM
 
         If ((BeamRectCHBX.CheckState = CheckState.Checked) And (Not (String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text)) And Not (String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)))) Then
 
-            BeamWidth_mm = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-            BeamLenght_mm = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            If Not Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, BeamWidth_mm) OrElse Not Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, BeamLenght_mm) Then
+                Exit Sub
+            End If
             ' Each side is limited to 0.01 to 99 mm on its own. For example, 5 mm by 4 mm is 0.5
             ' cm * 0.4 cm = 0.2 cm2.
             If ((BeamWidth_mm < 0.01) Or (BeamWidth_mm > 99) Or (BeamLenght_mm < 0.01) Or (BeamLenght_mm > 99)) Then

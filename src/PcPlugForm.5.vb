@@ -776,9 +776,10 @@ Partial Public Class PcPlugForm
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
+            Dim r As Double
+            If Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) AndAlso Double.TryParse(BeamCircDiamTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, r) Then
                 ' The diameter is in mm and the area in cm2: 20 mm gives 3.1416 cm2.
-                Dim r As Double = Double.Parse(BeamCircDiamTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture) / 2
+                r = r / 2
                 BeamAreaTXT.Text = (Math.PI * (r / 10) * (r / 10)).ToString("#0.0000")
             End If
             AreaDensity(True)
@@ -805,9 +806,8 @@ Partial Public Class PcPlugForm
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
-                Dim x As Double = Double.Parse(BeamRectWidthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
-                Dim y As Double = Double.Parse(BeamRectLengthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+            Dim x, y As Double
+            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) AndAlso Double.TryParse(BeamRectWidthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, x) AndAlso Double.TryParse(BeamRectLengthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, y) Then
                 BeamAreaTXT.Text = ((x / 10) * (y / 10)).ToString("#0.0000")
             End If
             AreaDensity(True)
@@ -831,7 +831,9 @@ Partial Public Class PcPlugForm
 
     Private Sub BeamCircDiamTXT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamCircDiamTXT.TextChanged
         If BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text) Then
-            Dim r As Double = Double.Parse(BeamCircDiamTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture) / 2
+            Dim r As Double
+            If Not Double.TryParse(BeamCircDiamTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, r) Then Exit Sub
+            r = r / 2
             ' A radius outside 0.01-99 mm is refused; the reset re-enters this handler.
             If r < 0.01 Or r > 99 Then
                 MessageBox.Show("Diameter value must be between 0.02mm and 198mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -845,8 +847,8 @@ Partial Public Class PcPlugForm
 
     Private Sub BeamRectLengthTXT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
         If BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
-            Dim x As Double = Double.Parse(BeamRectWidthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
-            Dim y As Double = Double.Parse(BeamRectLengthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture)
+            Dim x, y As Double
+            If Not Double.TryParse(BeamRectWidthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, x) OrElse Not Double.TryParse(BeamRectLengthTXT.Text, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, y) Then Exit Sub
             If x < 0.01 Or x > 99 Or y < 0.01 Or y > 99 Then
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 BeamRectWidthTXT.Text = "2"

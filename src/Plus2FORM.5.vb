@@ -968,9 +968,10 @@ Partial Public Class Plus2FORM
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then
+            Dim rad As Double
+            If Not (String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) AndAlso Double.TryParse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, rad) Then
                 ' mm to cm: a 4 mm diameter gives 0.1257 cm2.
-                Dim rad As Double = Double.Parse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture) / 2
+                rad = rad / 2
                 BeamAreaTXT.Text = (Math.PI * (rad / 10) * (rad / 10)).ToString("#0.0000")
             End If
             AreaDensity(True)
@@ -998,9 +999,8 @@ Partial Public Class Plus2FORM
             BeamAreaTXT.Enabled = True
             AreaLBL.Enabled = True
             cm2LBL.Enabled = True
-            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) Then
-                Dim width As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-                Dim length As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            Dim width, length As Double
+            If Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text) AndAlso Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, width) AndAlso Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, length) Then
                 BeamAreaTXT.Text = ((width / 10) * (length / 10)).ToString("#0.0000")
             End If
             AreaDensity(True)
@@ -1026,7 +1026,11 @@ Partial Public Class Plus2FORM
 
     Private Sub BeamCircDiamTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamCircDiamTXT.TextChanged
         If (BeamCircularCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamCircDiamTXT.Text)) Then
-            Dim rad As Double = Double.Parse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture) / 2
+            Dim rad As Double
+            If Not Double.TryParse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, rad) Then
+                Exit Sub
+            End If
+            rad = rad / 2
             If (rad < 0.01) Or (rad > 99) Then
                 MessageBox.Show("Diameter value must be between 0.02mm and 198mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 BeamCircDiamTXT.Text = "2"
@@ -1039,8 +1043,10 @@ Partial Public Class Plus2FORM
 
     Private Sub BeamRectLengthTXT_TextChanged(sender As Object, e As EventArgs) Handles BeamRectWidthTXT.TextChanged, BeamRectLengthTXT.TextChanged
         If (BeamRectCHBX.CheckState = CheckState.Checked And Not String.IsNullOrWhiteSpace(BeamRectLengthTXT.Text) And Not String.IsNullOrWhiteSpace(BeamRectWidthTXT.Text)) Then
-            Dim width As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-            Dim length As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+            Dim width, length As Double
+            If Not Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, width) OrElse Not Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, length) Then
+                Exit Sub
+            End If
             If (width < 0.01) Or (width > 99) Or (length < 0.01) Or (length > 99) Then
                 MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 BeamRectWidthTXT.Text = "2"

@@ -688,7 +688,9 @@ Partial Public Class Plus2FORMOLD
             BeamAreaTXT.Clear()
             Exit Sub
         End If
-        Dim rad As Double = Double.Parse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture) / 2
+        Dim rad As Double
+        If Not Double.TryParse(BeamCircDiamTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, rad) Then Exit Sub
+        rad = rad / 2
         If rad < 0.01 Or rad > 99 Then
             MessageBox.Show("Diameter value must be between 0.02mm and 198mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             BeamCircDiamTXT.Text = "2"
@@ -706,8 +708,8 @@ Partial Public Class Plus2FORMOLD
             BeamAreaTXT.Clear()
             Exit Sub
         End If
-        Dim width As Double = Double.Parse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
-        Dim length As Double = Double.Parse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture)
+        Dim width, length As Double
+        If Not Double.TryParse(BeamRectWidthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, width) OrElse Not Double.TryParse(BeamRectLengthTXT.Text, NumberStyles.Any, CultureInfo.CurrentCulture, length) Then Exit Sub
         If width < 0.01 Or width > 99 Or length < 0.01 Or length > 99 Then
             MessageBox.Show("Width and Length values must be between 0.01mm and 99mm", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             BeamRectWidthTXT.Text = "2"
