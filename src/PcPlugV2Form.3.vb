@@ -587,13 +587,13 @@ Partial Class PcPlugV2Form
 
             Dim integrypart As Integer
 
-            integrypart = value.LastIndexOf(".")
+            integrypart = value.LastIndexOfAny(New Char() {".", ","})
 
-            ' A point at index 2 means two integer digits, so four decimals are cut to three to
-            ' keep five digits.
-            If integrypart = 2 Then
+            ' A separator at index 2 or more means two or more integer digits, so four decimals
+            ' are cut so that the total stays at five digits.
+            If integrypart >= 2 Then
 
-                Decimals = "#0.000"
+                Decimals = "#0." & New String("0"c, Math.Max(0, 5 - integrypart))
 
             End If
 

@@ -589,10 +589,12 @@ Partial Public Class PcPlugV3Form
     End Sub
 
     ''' <summary>
-    ''' Four decimals with two integer digits would exceed five digits: three are kept.
+    ''' Four decimals with two or more integer digits would exceed five digits: the decimals are
+    ''' cut so that the total stays at five.
     ''' </summary>
     Private Sub CheckDecimals()
-        If Decimals = "#0.0000" AndAlso Number.NumericValueLBL.Text.TrimStart("-"c).LastIndexOf(".") = 2 Then Decimals = "#0.000"
+        Dim SeparatorIndex As Integer = Number.NumericValueLBL.Text.TrimStart("-"c).LastIndexOfAny({"."c, ","c})
+        If Decimals = "#0.0000" AndAlso SeparatorIndex >= 2 Then Decimals = "#0." & New String("0"c, Math.Max(0, 5 - SeparatorIndex))
     End Sub
 
     ''' <summary>

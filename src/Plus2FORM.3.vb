@@ -889,12 +889,12 @@ Partial Public Class Plus2FORM
             Else : Number = Me.Number.NumericValueLBL.Text
             End If
 
-            Dim point As Integer = Number.LastIndexOf(".")
+            Dim point As Integer = Number.LastIndexOfAny(New Char() {".", ","})
 
-            ' Four decimals with two integer digits would make six digits, so the format drops to
-            ' three: "12.3456" gives "#0.000".
-            If point = 2 Then
-                Decimals = "#0.000"
+            ' Four decimals with two or more integer digits would exceed five digits, so the
+            ' format drops so that the total stays at five: "12.3456" gives "#0.000".
+            If point >= 2 Then
+                Decimals = "#0." & New String("0"c, Math.Max(0, 5 - point))
             End If
         End If
     End Sub
