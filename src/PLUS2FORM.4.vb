@@ -233,7 +233,7 @@ Partial Public Class Plus2FORM
 
                 For j = 0 To 16
                     If LambdaCoeffArray(j, 1) <> Nothing Or j < 13 Then
-                        If LambdaCoeffArray(j, 0) > Lambda Then
+                        If LambdaCoeffArray(j, 0) > Lambda OrElse (j > 0 AndAlso LambdaCoeffArray(j, 0) = Lambda) Then
                             Lambda1 = Lambda
                             Lambda2 = LambdaCoeffArray(j - 1, 0)
                             K1 = LambdaCoeffArray(j, 0)
@@ -271,10 +271,10 @@ Partial Public Class Plus2FORM
 
             For j = 0 To howmanyPDlambdas - 1
                 If LambdaCoeffArrayPD(j, 1) <> Nothing Or j < howmanyPDlambdas Then
-                    If LambdaCoeffArrayPD(j, 0) > Lambda Then
+                    If LambdaCoeffArrayPD(j, 0) >= Lambda Then
                         ' A wavelength below the first PD row is extrapolated from rows 0 and 1,
-                        ' which requires howmanyPDlambdas >= 2. A wavelength at or above the last
-                        ' row matches no row, so SpectralCoeff keeps its previous value.
+                        ' which requires howmanyPDlambdas >= 2. A wavelength above the last row
+                        ' matches no row, so SpectralCoeff keeps its previous value.
                         If j = 0 Then
                             Lambda1 = Lambda
                             Lambda2 = LambdaCoeffArrayPD(0, 0)

@@ -482,10 +482,10 @@ Partial Public Class PLUS2_64_Form
 
             For i As Integer = 0 To howmanyPDlambdas - 1
                 ' The i < howmanyPDlambdas test is always true inside this loop, so every PD row
-                ' is considered. If Lambda is at or above the last PD lambda, no row matches and
+                ' is considered. If Lambda is above the last PD lambda, no row matches and
                 ' SpectralCoeff keeps its previous value.
                 If LambdaCoeffArrayPD(i, 1) <> 0 Or i < howmanyPDlambdas Then
-                    If LambdaCoeffArrayPD(i, 0) > Lambda Then
+                    If LambdaCoeffArrayPD(i, 0) >= Lambda Then
                         ' here I know that I am between two values
                         ' I compute the correction coefficient
                         If i = 0 Then

@@ -917,12 +917,12 @@ jump:
         Else
 
 
-            ' Every row up to howmanyPDlambdas is considered. If no row wavelength exceeds Lambda,
+            ' Every row up to howmanyPDlambdas is considered. If no row wavelength reaches Lambda,
             ' SpectralCoeff is left unchanged.
             For i As Integer = 0 To howmanyPDlambdas - 1
 
                 If LambdaCoeffArrayPD(i, 1) <> 0 Or i < howmanyPDlambdas Then
-                    If LambdaCoeffArrayPD(i, 0) > Lambda Then
+                    If LambdaCoeffArrayPD(i, 0) >= Lambda Then
 
                         Dim y As Double
                         Dim y0 As Double
