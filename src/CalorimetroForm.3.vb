@@ -350,6 +350,7 @@ Partial Class CalorimetroForm
         FT_Status = FT_Purge(COMHandle, 3)
 
         If FT_Status <> FT_OK Then 'CONNESSIONE NON RIUSCITA
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -383,6 +384,7 @@ Partial Class CalorimetroForm
 
         ' CONTROLLO DELLE RISPOSTE
         If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 3 Then
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -413,6 +415,7 @@ Partial Class CalorimetroForm
 
             ' CONTROLLO DELLE RISPOSTE
             If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 8 Then
+                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -435,6 +438,7 @@ Partial Class CalorimetroForm
 
             ' CONTROLLO DELLE RISPOSTE
             If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 6 Then
+                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -450,6 +454,7 @@ Partial Class CalorimetroForm
             Me.Text = "ORION      " & "Sensor Name: " & _headname & "  Sensor Serial Number: " & _headserial
 
         Else
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()

@@ -347,6 +347,7 @@ Partial Public Class PLUS2_64_Form
         ' mistaken for the reply to the first command.
         FT_Status = FT_Purge(COMHandle, 3)
         If (FT_Status <> FT_OK) Then
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -376,6 +377,7 @@ Partial Public Class PLUS2_64_Form
         BrutStringRead = Space(RXread)
         FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
         If String.IsNullOrWhiteSpace(BrutStringRead) Then
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -390,6 +392,7 @@ Partial Public Class PLUS2_64_Form
         BrutStringRead = Space(RXread)
         FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
         If String.IsNullOrWhiteSpace(BrutStringRead) Then
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -414,6 +417,7 @@ Partial Public Class PLUS2_64_Form
             BrutStringRead = Space(RXread)
             FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
             If String.IsNullOrWhiteSpace(BrutStringRead) Then
+                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -432,6 +436,7 @@ Partial Public Class PLUS2_64_Form
             FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
 
             If String.IsNullOrWhiteSpace(BrutStringRead) Then
+                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -446,6 +451,7 @@ Partial Public Class PLUS2_64_Form
             Me.Text = "ORION - 64 sample/second VERSION!!!!" & "      " & "Sensor Name: " & Me._headname & "  " & "Sensor Serial Number: " & Me._headserial
 
         Else
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()

@@ -108,6 +108,7 @@ Partial Public Class PcLinkFORM
         FT_Status = FT_Purge(COMHandle, 3)
 
         If FT_Status <> FT_OK Then
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -128,6 +129,7 @@ Partial Public Class PcLinkFORM
         FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
         If String.IsNullOrWhiteSpace(strInput) Then
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -147,6 +149,7 @@ Partial Public Class PcLinkFORM
             FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
             If String.IsNullOrWhiteSpace(strInput) Then
+                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -163,6 +166,7 @@ Partial Public Class PcLinkFORM
             FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
             If String.IsNullOrWhiteSpace(strInput) Then
+                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -174,6 +178,7 @@ Partial Public Class PcLinkFORM
             Me.Text = "ORION      " & "Sensor Name: " & _headname & "  Sensor Serial Number: " & _headserial
 
         Else
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()

@@ -420,6 +420,7 @@ Partial Public Class PcPlugForm
         FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
         ' Each setup call above overwrites FT_Status, so this check sees the purge result.
         If (FT_Status <> FT_OK) Then
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -447,6 +448,7 @@ Partial Public Class PcPlugForm
 
         FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
         If (String.IsNullOrWhiteSpace(RcvBuffer)) Then
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -472,6 +474,7 @@ Partial Public Class PcPlugForm
 
             FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
             If (String.IsNullOrWhiteSpace(RcvBuffer)) Then
+                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -490,6 +493,7 @@ Partial Public Class PcPlugForm
 
             FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
             If (String.IsNullOrWhiteSpace(RcvBuffer)) Then
+                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -503,6 +507,7 @@ Partial Public Class PcPlugForm
 
             Me.Text = "ORION      Sensor Name: " + HeadPN + "     Sensor Serial Number: " + _headserial
         Else
+            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()

@@ -14,6 +14,7 @@ Partial Public Class Plus2FORMOLD
     ''' </summary>
     Private Function OpenCommunicationPlus2(ByVal LP_dev_serialnumber As String) As Boolean
         FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, FT_OPEN_BY_SERIAL_NUMBER, COMHandle)
+        Dim deviceOpened As Boolean = FT_Status = FT_OK
         If FT_Status = FT_OK Then
             FT_SetBaudRate(COMHandle, 38400)
             FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
@@ -31,6 +32,7 @@ Partial Public Class Plus2FORMOLD
                 Return True
             End If
         End If
+        If deviceOpened Then FT_Close(COMHandle)
         MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
         GlobalErrorFlag = True
         Return False
