@@ -626,8 +626,11 @@ Partial Public Class PLUS2_64_Form
         Do Until Zeroing
             ' The reply's five characters from index 2 are read as a 16-bit status word and padded
             ' to 16 binary digits. Index 13 from the left is bit 2 (value 4): a status of 4 gives
-            ' "0000000000000100", and the loop ends.
-            Dim StatusDATA2 As UInt16 = Convert.ToInt16(SendSerialCommand("*STATUS:").Substring(2, 5))
+            ' "0000000000000100", and the loop ends. A reply shorter than seven characters is
+            ' skipped and the status is asked again.
+            Dim StatusReply As String = SendSerialCommand("*STATUS:")
+            If StatusReply.Length < 7 Then Continue Do
+            Dim StatusDATA2 As UInt16 = Convert.ToInt16(StatusReply.Substring(2, 5))
             Dim StatusDATA2s As String = Convert.ToString(CInt(StatusDATA2), 2).PadLeft(16, "0"c)
             If CStr(StatusDATA2s(13)) = "0" Then
                 Zeroing = False

@@ -153,8 +153,11 @@ Partial Public Class PcPlugV3Form
         ZeroingForm.Show()
         Application.DoEvents()
         SendSerialCommand("*ZERO:")
-        Do Until Convert.ToString(Convert.ToInt16(SendSerialCommand("*STATUS:").Substring(2, 5)), 2).PadLeft(16, "0"c)(13) = "1"
-        Loop
+        ' A reply shorter than seven characters is skipped and the status is asked again.
+        Dim StatusReply As String
+        Do
+            StatusReply = SendSerialCommand("*STATUS:")
+        Loop Until StatusReply.Length >= 7 AndAlso Convert.ToString(Convert.ToInt16(StatusReply.Substring(2, 5)), 2).PadLeft(16, "0"c)(13) = "1"
         StartReadingData(True)
         ZeroingForm.Label1.Visible = False
         ZeroingForm.Label2.Visible = True

@@ -600,8 +600,11 @@ Partial Public Class Plus2FORM
         ' The loop exits only once that bit reads 1. It runs on the UI thread.
         While ZeroReceived = False
             ' Five characters of the reply, starting at its third, are parsed as a decimal number.
-            ' Convert.ToInt16 throws if they are not digits.
-            Dim StatusbyteN As UShort = Convert.ToInt16(SendSerialCommand("*STATUS:").Substring(2, 5))
+            ' Convert.ToInt16 throws if they are not digits. A reply shorter than seven characters
+            ' is skipped and the status is asked again.
+            Dim StatusReply As String = SendSerialCommand("*STATUS:")
+            If StatusReply.Length < 7 Then Continue While
+            Dim StatusbyteN As UShort = Convert.ToInt16(StatusReply.Substring(2, 5))
             ' Padded to 16 characters with the most significant bit first, so string index 13 is
             ' bit 2 (value 4). A status of 4 gives "0000000000000100" and sets ZeroReceived.
             Dim StatusBits As String = Convert.ToString(StatusbyteN, 2).PadLeft(16, "0"c)
