@@ -391,7 +391,7 @@ Partial Public Class PLUS2_64_Form
         FT_Status = FT_GetQueueStatus(COMHandle, RXread)
         BrutStringRead = Space(RXread)
         FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
-        If String.IsNullOrWhiteSpace(BrutStringRead) Then
+        If String.IsNullOrWhiteSpace(BrutStringRead) OrElse BrutStringRead.Length < 7 Then
             FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
@@ -416,7 +416,7 @@ Partial Public Class PLUS2_64_Form
             FT_Status = FT_GetQueueStatus(COMHandle, RXread)
             BrutStringRead = Space(RXread)
             FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
-            If String.IsNullOrWhiteSpace(BrutStringRead) Then
+            If String.IsNullOrWhiteSpace(BrutStringRead) OrElse BrutStringRead.Length < 10 Then
                 FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
@@ -426,7 +426,7 @@ Partial Public Class PLUS2_64_Form
 
             System.Threading.Thread.Sleep(50)
             ' The first two characters of the reply are skipped and the next eight form the name,
-            ' so a reply shorter than ten characters makes Substring throw.
+            ' so a reply shorter than ten characters is refused above.
             HeadName = BrutStringRead.Substring(2, 8)
 
             FT_Status = FT_Write_String(COMHandle, "*SERNU:", 7, byteswrittenFT)
@@ -435,7 +435,7 @@ Partial Public Class PLUS2_64_Form
             BrutStringRead = Space(RXread)
             FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
 
-            If String.IsNullOrWhiteSpace(BrutStringRead) Then
+            If String.IsNullOrWhiteSpace(BrutStringRead) OrElse BrutStringRead.Length < 8 Then
                 FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True

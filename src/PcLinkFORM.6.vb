@@ -112,6 +112,7 @@ Partial Public Class PcLinkFORM
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
+            Exit Sub
         End If
 
         Dim dwBytesWritten As Integer = 0
@@ -128,7 +129,7 @@ Partial Public Class PcLinkFORM
         strInput = Space(dwBytesToWrite)
         FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
-        If String.IsNullOrWhiteSpace(strInput) Then
+        If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 3 Then
             FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
@@ -148,7 +149,7 @@ Partial Public Class PcLinkFORM
             strInput = Space(dwBytesToWrite)
             FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
-            If String.IsNullOrWhiteSpace(strInput) Then
+            If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 8 Then
                 FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
@@ -165,7 +166,7 @@ Partial Public Class PcLinkFORM
             strInput = Space(dwBytesToWrite)
             FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
-            If String.IsNullOrWhiteSpace(strInput) Then
+            If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 6 Then
                 FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True

@@ -447,7 +447,7 @@ Partial Public Class PcPlugForm
         RcvBuffer = Microsoft.VisualBasic.Space(BytesReaded)
 
         FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
-        If (String.IsNullOrWhiteSpace(RcvBuffer)) Then
+        If (String.IsNullOrWhiteSpace(RcvBuffer) OrElse RcvBuffer.Length < 3) Then
             FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
@@ -458,7 +458,7 @@ Partial Public Class PcPlugForm
         ' The reply starts with the status as three decimal digits, and the result is shown as
         ' binary padded to 8 places. For example, "004" gives 4, then "00000100", and binStatus(5)
         ' is "1". Index 5 is therefore the bit of value 4 while the status stays below 256. A
-        ' reply shorter than three characters, or one that is not numeric, throws here.
+        ' reply that is not numeric throws here.
         HeadStatusByte = Convert.ToInt16(RcvBuffer.Substring(0, 3))
         binStatus = Convert.ToString(HeadStatusByte, 2).PadLeft(8, "0"c)
 
@@ -473,7 +473,7 @@ Partial Public Class PcPlugForm
             RcvBuffer = Microsoft.VisualBasic.Space(BytesReaded)
 
             FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
-            If (String.IsNullOrWhiteSpace(RcvBuffer)) Then
+            If (String.IsNullOrWhiteSpace(RcvBuffer) OrElse RcvBuffer.Length < 8) Then
                 FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
@@ -492,7 +492,7 @@ Partial Public Class PcPlugForm
             RcvBuffer = Microsoft.VisualBasic.Space(BytesReaded)
 
             FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
-            If (String.IsNullOrWhiteSpace(RcvBuffer)) Then
+            If (String.IsNullOrWhiteSpace(RcvBuffer) OrElse RcvBuffer.Length < 6) Then
                 FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
