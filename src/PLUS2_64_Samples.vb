@@ -474,7 +474,7 @@ Public Class PLUS2_64_Samples
         ' packet parsing starts.
         While (RxChar_iter <> &H3B)
             D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Read_Bytes(COMHDL, RxChar_iter, 1, RxDWord)
-            If D2XX_Unit_NET.FT_Status <> D2XX_Unit_NET.FT_OK Then
+            If D2XX_Unit_NET.FT_Status <> D2XX_Unit_NET.FT_OK Or RxDWord = 0 Then
                 ExitOnError()
                 Return
             End If
@@ -794,9 +794,11 @@ finceckA:
                         If Not FITTImerInibition.Enabled Then
                             FITTImerInibition.Enabled = True
                         End If
-                        ' Average throws on an empty list, so at least one sample must arrive
-                        ' between the wait timer and the measuring timer elapsing.
-                        Sample = FITSamplesList.Average
+                        ' The collecting branch adds one sample as it starts the measuring timer;
+                        ' the list is empty only once inhibition has ended.
+                        SyncLock FITSamplesList
+                            If FITSamplesList.Count > 0 Then Sample = FITSamplesList.Average
+                        End SyncLock
                         If UpdateStats Then
                             StatCTRL.StatLastSample = Sample
                             ' Aggiorno statistiche solo una volta ( altrimenti vengono valutati piu volte i valori)
@@ -826,7 +828,9 @@ finceckA:
     Private Sub FITInibitionElapsed(ByVal source As Object, ByVal e As ElapsedEventArgs)
         FITTImerInibition.Enabled = False
         ' Clearing the samples and raising both flags returns FIT to idle for the next crossing.
-        FITSamplesList.Clear()
+        SyncLock FITSamplesList
+            FITSamplesList.Clear()
+        End SyncLock
         FITTimerWaitFlag = True
         FITTimerMeasuringFlag = True
     End Sub
