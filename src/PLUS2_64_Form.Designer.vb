@@ -277,7 +277,7 @@ Partial Class PLUS2_64_Form
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 74.0!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 213.0!))
         Me.TableLayoutPanel3.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 4, 0)
+        Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel21, 5, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel6, 0, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel17, 7, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.CustomPanel16, 6, 0)
