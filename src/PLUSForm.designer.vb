@@ -692,7 +692,7 @@ Partial Class PLUSForm
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 385.0!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 115.0!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 5, 0)
+        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 4, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel15, 2, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel3, 0, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel7, 1, 0)

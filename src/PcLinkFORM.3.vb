@@ -758,7 +758,7 @@ Partial Public Class PcLinkFORM
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 385.0!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 125.0!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 5, 0)
+        Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel22, 4, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel15, 2, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel3, 0, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.CustomPanel7, 1, 0)
