@@ -2585,7 +2585,7 @@ Partial Class PcPlugV3Form
         'OpenFileDialog1
         '
         Me.OpenFileDialog1.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenFileDialog1.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenFileDialog1.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         Me.OpenFileDialog1.ReadOnlyChecked = True
         Me.OpenFileDialog1.Title = "Open logged data file"
         '

@@ -2128,7 +2128,7 @@ Partial Class Plus2FORM
         'OpenFileDialog1
         '
         Me.OpenFileDialog1.Filter = "TXT Files (*.txt*)|*.txt"
-        Me.OpenFileDialog1.InitialDirectory = "My.Computer.FileSystem.SpecialDirectories.MyDocuments"
+        Me.OpenFileDialog1.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         Me.OpenFileDialog1.ReadOnlyChecked = True
         Me.OpenFileDialog1.Title = "Open logged data file"
         '
