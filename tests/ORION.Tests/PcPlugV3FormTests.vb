@@ -439,6 +439,7 @@ Public Class PcPlugV3FormClosingTests
             ' Expired: said in the status bar, unless "Don't remember me again" is ticked.
             Assert.True(OnForm(w, Function() w.CalDueExpiredLBL.Visible = Not w.CalDueCHBX.Checked AndAlso w.CalDueLBL.Text = "01/01/2020"))
             Type(w, w.StatHoursTXT, "11")
+            OnForm(w, Sub() w.StatMinTXT.Clear()) ' emptied with Backspace: counts as 0
             Dim closing = w
             w.Invoke(Sub() closing.Close())
             Dim saved = Function(head As String)
@@ -458,6 +459,7 @@ Public Class PcPlugV3FormClosingTests
             w = Window(Of PcPlugV3Form)()
             Dim opened = w
             Assert.True(Until(Function() OnForm(opened, Function() opened.StatHoursTXT.Text) = "11", 60))
+            Assert.True(Until(Function() OnForm(opened, Function() opened.MainTabCTRL.Enabled), 60))
         Finally
             Close(w, start, meter)
         End Try
