@@ -464,7 +464,7 @@ Partial Class CalorimetroForm
     End Sub
 
 
-    Private Sub PcPlugForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub CalorimetroForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 
         ' Raised on every activation, not only the first, so the start screen follows whichever
         ' device form has focus.

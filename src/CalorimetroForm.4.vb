@@ -16,7 +16,7 @@ Partial Public Class CalorimetroForm
     '*****************************************************************************************************************************
 
     'PLUS 2 LOAD---This subroutine is executed when the main form is created before it is displayed.
-    Private Sub PcPlugForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub CalorimetroForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The device is opened first because the EEPROM and sample readers below are built on
         ' COMHandle.
@@ -54,7 +54,7 @@ Partial Public Class CalorimetroForm
 
     End Sub
 
-    Private Sub Calorimetro_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub CalorimetroForm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
         ' A window closing on a communication error does not read the meter.
         If GlobalErrorFlag Then Exit Sub
@@ -71,7 +71,7 @@ Partial Public Class CalorimetroForm
 
     End Sub
 
-    Private Sub PcPlugForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub CalorimetroForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         ' Teardown runs only while the device is still reachable. Logging stops, then reading,
         ' then settings are saved, and the handle is closed last. After an error or disconnect
@@ -90,7 +90,7 @@ Partial Public Class CalorimetroForm
 
     End Sub
 
-    Private Sub PcPlugForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub CalorimetroForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
         ' The cover notice exists once the meter has opened.
         OpenCoverForm?.Close()

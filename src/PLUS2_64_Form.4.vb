@@ -13,7 +13,7 @@ Partial Public Class PLUS2_64_Form
     ''' <summary>
     ''' This event is raised on every activation, not only the first.
     ''' </summary>
-    Private Sub Plus2FORM_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub PLUS2_64_Form_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         'Handle for init position and highligting form in 1st start up
         RaiseEvent HighligthInStart(_deviceserial)
 
@@ -461,7 +461,7 @@ Partial Public Class PLUS2_64_Form
     End Sub
 #End Region
 
-    Private Sub Plus2Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub PLUS2_64_Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         OpenCommunicationPlus2(_deviceserial)
         If GlobalErrorFlag Then Exit Sub
 
@@ -512,7 +512,7 @@ Partial Public Class PLUS2_64_Form
     End Sub
 
 
-    Private Sub Plus2FORM_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub PLUS2_64_Form_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' Mono still shows a window closed in Load after a communication error.
         If GlobalErrorFlag Then Exit Sub
         ' Each additional device window is offset by 40 pixels diagonally; device 1 stays in place
@@ -530,7 +530,7 @@ Partial Public Class PLUS2_64_Form
     End Sub
 
 #Region "64 PLUS FORM CLOSING"
-    Private Sub Plus2Form_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub PLUS2_64_Form_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If GlobalErrorFlag = False Then
             ' Logging and reading stop before settings are saved, and *BLON: is sent before
             ' FT_Close because it still needs the open handle.
@@ -542,7 +542,7 @@ Partial Public Class PLUS2_64_Form
         End If
     End Sub
 
-    Private Sub PlusForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub PLUS2_64_Form_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' After a disconnection the disconnect handlers raise their own event, so MeClosed is
         ' raised only for an ordinary close.
         If Not DeviceDisconnectedFlag Then

@@ -692,7 +692,7 @@ Partial Public Class PcPlugForm
     ''' Raises the highlight event when the form is activated
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub Plus2FORM_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub PcPlugForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 
         ' The serial passed is the one stored through DeviceSerial.
         RaiseEvent HighligthInStart(_deviceserial)

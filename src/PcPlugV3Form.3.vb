@@ -300,7 +300,7 @@ Partial Public Class PcPlugV3Form
 
     End Sub
 
-    Private Sub Plus2FORM_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated
+    Private Sub PcPlugV3Form_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated
 
         ' This is raised on every activation and passes the USB device serial, not the sensor
         ' serial.
@@ -460,7 +460,7 @@ Partial Public Class PcPlugV3Form
 
     End Sub
 
-    Private Sub Plus2FORM_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
+    Private Sub PcPlugV3Form_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
 
         ' Windows cascade by device number. Device 1 stays in place, and device 3 moves 80 pixels
         ' right and 80 pixels down.
@@ -474,7 +474,7 @@ Partial Public Class PcPlugV3Form
 
     End Sub
 
-    Private Sub Plus2Form_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub PcPlugV3Form_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If GlobalErrorFlag = False Then
             ' Logging and reading stop before the handle is closed, and the settings are saved
@@ -487,7 +487,7 @@ Partial Public Class PcPlugV3Form
 
     End Sub
 
-    Private Sub PlusForm_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub PcPlugV3Form_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' After a disconnect the form has already raised its own event, so MeClosed signals only a
         ' plain close.

@@ -429,7 +429,7 @@ Partial Public Class Plus2FORM
         End If
     End Sub
 
-    Private Sub PlusForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub Plus2FORM_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' A lost head or meter has told StartForm already.
         If Not DeviceDisconnectedFlag Then
             RaiseEvent MeClosed(_deviceserial)
