@@ -206,7 +206,7 @@ Partial Class CalorimetroForm
 
     Private ReadOnly Property Settings As System.Configuration.ApplicationSettingsBase
         Get
-            ' One settings instance is created on first use and reused. plus2formSettings is the
+            ' One settings instance is created on first use and reused. formSettings is the
             ' same object seen as My.MySettings.
             If _settings Is Nothing Then _settings = New My.MySettings
             Return _settings
@@ -214,108 +214,108 @@ Partial Class CalorimetroForm
 
     End Property
 
-    Private Sub SaveSettingsPlus2Form()
+    Private Sub SaveSettings()
 
         ' SettingsKey must be the head serial before saving, so each head keeps its own values.
         ' HeadSerial is set in OpenCommunicationCalorimetro, which must run first.
         Settings.SettingsKey = HeadSerial 'SEMPRE IN USO COL SUO SERIALE
-        plus2formSettings = CType(Settings, My.MySettings)
+        formSettings = CType(Settings, My.MySettings)
 
         'Salvataggio Impostazione del form per il prossimo avvio
         If MainTabCTRL.SelectedIndex >= 0 Then
-            plus2formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
+            formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
         End If
 
-        plus2formSettings.NumberSelected = NumberCHKBX.Checked
-        plus2formSettings.TrendSelected = TrendCHKBX.Checked
-        plus2formSettings.NeedleSelected = NeedleCHKBX.Checked
-        plus2formSettings.BarsSelected = BarsCHKBX.Checked
+        formSettings.NumberSelected = NumberCHKBX.Checked
+        formSettings.TrendSelected = TrendCHKBX.Checked
+        formSettings.NeedleSelected = NeedleCHKBX.Checked
+        formSettings.BarsSelected = BarsCHKBX.Checked
 
-        plus2formSettings.DisplayMode = DisplayMode
+        formSettings.DisplayMode = DisplayMode
 
-        plus2formSettings.StatHours = StatHoursTXT.Text
-        plus2formSettings.StatMin = StatMinTXT.Text
-        plus2formSettings.StatSec = StatSecTXT.Text
+        formSettings.StatHours = StatHoursTXT.Text
+        formSettings.StatMin = StatMinTXT.Text
+        formSettings.StatSec = StatSecTXT.Text
         ' Duration in seconds. For example, 1 h, 2 min and 3 s give 3600 + 120 + 3 = 3723. Text
         ' that is empty or not numeric counts as 0.
-        plus2formSettings.StatDuration = CInt(StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec))
-        plus2formSettings.DirectoryFileStat = SaveStatDir
+        formSettings.StatDuration = CInt(StatPartToDouble(formSettings.StatHours) * 3600 + StatPartToDouble(formSettings.StatMin) * 60 + StatPartToDouble(formSettings.StatSec))
+        formSettings.DirectoryFileStat = SaveStatDir
 
         ' The selected stat mode is stored per measure mode. Modes 1 and 3 share PowerFitStatMode,
         ' mode 2 uses EnergyStatMode, and mode 0 stores nothing.
         If StatModeCMB.SelectedIndex >= 0 Then
             If MeasureMode = 1 Or MeasureMode = 3 Then 'POWER
-                plus2formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
+                formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
             End If
             If MeasureMode = 2 Then 'ENERGY
-                plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+                formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
             End If
         End If
 
-        plus2formSettings.AccAccSelected = AccAccCHBX.Checked
-        plus2formSettings.AccNatSelected = AccNaturalCHBX.Checked
+        formSettings.AccAccSelected = AccAccCHBX.Checked
+        formSettings.AccNatSelected = AccNaturalCHBX.Checked
 
         ' The guard skips the graph values when the control does not exist, so the remaining
         ' settings are still saved.
         If Not (TrendGraph Is Nothing) Then 'se i controlli sono stati inizializzati
-            plus2formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
-            plus2formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
-            plus2formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
-            plus2formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
-            plus2formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
-            plus2formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
-            plus2formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
-            plus2formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
-            plus2formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
-            plus2formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
+            formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
+            formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
+            formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
+            formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
+            formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
+            formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
+            formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
+            formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
+            formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
+            formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
         End If
 
         ' Same guard for the energy chart.
         If Not (EnergyFitChart Is Nothing) Then 'se i controlli sono stati inizializzati
-            plus2formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
-            plus2formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
-            plus2formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
+            formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
+            formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
+            formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
         End If
 
-        plus2formSettings.MultiplyFactor = MultiplyFactor
-        plus2formSettings.ProcessLimMax = LimitsMaxTXT.Text
-        plus2formSettings.ProcessLimMin = LimitsMINTXT.Text
+        formSettings.MultiplyFactor = MultiplyFactor
+        formSettings.ProcessLimMax = LimitsMaxTXT.Text
+        formSettings.ProcessLimMin = LimitsMINTXT.Text
 
         Settings.Save()
 
 
     End Sub
 
-    Private Sub ApplySettingsPlus2Form()
+    Private Sub ApplySettings()
 
         Settings.SettingsKey = HeadSerial 'SEMPRE IN USO COL SUO SERIALE
         ' Reload is needed after changing SettingsKey. Without it the values already cached from
         ' the previous key would be applied to this head.
         Settings.Reload()
-        plus2formSettings = CType(Settings, My.MySettings)
+        formSettings = CType(Settings, My.MySettings)
 
-        MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected 'seleziono l'ultimo tab selezionato
-        NumberCHKBX.Checked = plus2formSettings.NumberSelected
-        TrendCHKBX.Checked = plus2formSettings.TrendSelected
-        NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
-        BarsCHKBX.Checked = plus2formSettings.BarsSelected
-        DisplayMode = plus2formSettings.DisplayMode
-        AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
-        AccAccCHBX.Checked = plus2formSettings.AccAccSelected
-        StatHoursTXT.Text = plus2formSettings.StatHours
-        StatMinTXT.Text = plus2formSettings.StatMin
-        StatSecTXT.Text = plus2formSettings.StatSec
+        MainTabCTRL.SelectedIndex = formSettings.MainTabSelected 'seleziono l'ultimo tab selezionato
+        NumberCHKBX.Checked = formSettings.NumberSelected
+        TrendCHKBX.Checked = formSettings.TrendSelected
+        NeedleCHKBX.Checked = formSettings.NeedleSelected
+        BarsCHKBX.Checked = formSettings.BarsSelected
+        DisplayMode = formSettings.DisplayMode
+        AccNaturalCHBX.Checked = formSettings.AccNatSelected
+        AccAccCHBX.Checked = formSettings.AccAccSelected
+        StatHoursTXT.Text = formSettings.StatHours
+        StatMinTXT.Text = formSettings.StatMin
+        StatSecTXT.Text = formSettings.StatSec
         ' The combo and StatMode are always restored from PowerFitStatMode, whatever the measure
         ' mode. EnergyStatMode is written on save but not read here.
-        StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
-        StatDuration = plus2formSettings.StatDuration
-        StatMode = plus2formSettings.PowerFitStatMode
-        SaveStatDir = plus2formSettings.DirectoryFileStat
+        StatModeCMB.SelectedIndex = formSettings.PowerFitStatMode
+        StatDuration = formSettings.StatDuration
+        StatMode = formSettings.PowerFitStatMode
+        SaveStatDir = formSettings.DirectoryFileStat
 
-        MultiplyFactor = plus2formSettings.MultiplyFactor
+        MultiplyFactor = formSettings.MultiplyFactor
         MulFactorTXT.Text = MultiplyFactor.ToString
-        LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
-        LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+        LimitsMaxTXT.Text = formSettings.ProcessLimMax
+        LimitsMINTXT.Text = formSettings.ProcessLimMin
 
 
     End Sub

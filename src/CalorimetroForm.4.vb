@@ -82,7 +82,7 @@ Partial Public Class CalorimetroForm
 
             StopReadingData()
 
-            SaveSettingsPlus2Form()
+            SaveSettings()
 
             D2XX_Unit_NET.FT_Close(COMHandle)
 
@@ -123,7 +123,7 @@ Partial Public Class CalorimetroForm
     ''' </summary>
     Public Sub Run()
 
-        ApplySettingsPlus2Form()
+        ApplySettings()
 
         ReadEEPROM()
 
@@ -135,7 +135,7 @@ Partial Public Class CalorimetroForm
         ' This screen always starts in mode 1.
         MeasureMode = 1
 
-        If Plus2FormSettings.AccNatSelected = True Then
+        If formSettings.AccNatSelected = True Then
             SendSerialCommand("*SLOW:")
             AccStatusLBL.Text = "Response Time: NATURAL"
             AccStatusLBL.BackColor = Color.FromArgb(247, 156, 66)
@@ -145,8 +145,8 @@ Partial Public Class CalorimetroForm
             AccStatusLBL.BackColor = Color.LightSteelBlue
         End If
 
-        LambdaLBL.Text = Plus2FormSettings.SelectedLambda
-        LambdaSelected(Plus2FormSettings.SelectedLambda)
+        LambdaLBL.Text = formSettings.SelectedLambda
+        LambdaSelected(formSettings.SelectedLambda)
         SetGainRanges()
         SetCTRLSMaxRanges()
 
@@ -508,14 +508,14 @@ Partial Public Class CalorimetroForm
             TrendGraph.YMinRealD = 0
             TrendGraph.X_Min = 0
 
-            TrendGraph.AutosizeCHBX.Checked = Plus2FormSettings.GraphAutosizeCHBX
+            TrendGraph.AutosizeCHBX.Checked = formSettings.GraphAutosizeCHBX
 
             ' A negative saved index means no interval was stored, and index 4 is used instead.
-            If Plus2FormSettings.XCMBOXIndex < 0 Then
-                Plus2FormSettings.XCMBOXIndex = 4
+            If formSettings.XCMBOXIndex < 0 Then
+                formSettings.XCMBOXIndex = 4
             End If
 
-            TrendGraph.XXIntervalCMBOX.SelectedIndex = Plus2FormSettings.XCMBOXIndex
+            TrendGraph.XXIntervalCMBOX.SelectedIndex = formSettings.XCMBOXIndex
             TrendGraph.ResetGraphBTN.PerformClick()
 
             Graphnumber.BringToFront()
@@ -535,11 +535,11 @@ Partial Public Class CalorimetroForm
             Graphnumber.Visible = True
             NeedleGraph1.Visible = False
 
-            EnergyFitChart.AutosizeCHBX.Checked = Plus2FormSettings.EnergyGraphAutosizeCHBX
+            EnergyFitChart.AutosizeCHBX.Checked = formSettings.EnergyGraphAutosizeCHBX
 
             ' Saved values outside the Int16 range make Convert.ToInt16 throw OverflowException.
-            EnergyFitChart.X_Max = Convert.ToInt16(Plus2FormSettings.EnergyGraphXmax)
-            EnergyFitChart.X_Min = Convert.ToInt16(Plus2FormSettings.EnergyGraphXmin)
+            EnergyFitChart.X_Max = Convert.ToInt16(formSettings.EnergyGraphXmax)
+            EnergyFitChart.X_Min = Convert.ToInt16(formSettings.EnergyGraphXmin)
             EnergyFitChart.ResetGraphBTN.PerformClick()
 
             TableLayoutPanel1.SetCellPosition(StatisticsCTRL1, New TableLayoutPanelCellPosition(1, 0))

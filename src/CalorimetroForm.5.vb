@@ -850,7 +850,7 @@ Partial Public Class CalorimetroForm
 
         LambdaLBL.Text = Lambda
         LambdaTXT.Text = "Wavelength: " & Lambda
-        plus2formSettings.SelectedLambda = Lambda
+        formSettings.SelectedLambda = Lambda
 
         StartReadingData()
 

@@ -53,7 +53,7 @@ Partial Public Class CalorimetroForm
     Private x As Integer
     Private y As Integer
     Private oldpos As Integer
-    Private plus2formSettings As My.MySettings
+    Private formSettings As My.MySettings
     ''' <summary>
     ''' Without WithEvents, this dialog's events cannot be bound with Handles, and the field is
     ''' Nothing until a dialog is created and assigned.

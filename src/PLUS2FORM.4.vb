@@ -106,13 +106,13 @@ Partial Public Class Plus2FORM
                             FixedLambdaBTN_Array(k).Enabled = True
                             Select Case k
                                 Case 0
-                                    plus2formSettings.FixedLambda1 = LambdaCoeffArray(i, 0)
+                                    formSettings.FixedLambda1 = LambdaCoeffArray(i, 0)
                                 Case 1
-                                    plus2formSettings.FixedLambda2 = LambdaCoeffArray(i, 0)
+                                    formSettings.FixedLambda2 = LambdaCoeffArray(i, 0)
                                 Case 2
-                                    plus2formSettings.FixedLambda3 = LambdaCoeffArray(i, 0)
+                                    formSettings.FixedLambda3 = LambdaCoeffArray(i, 0)
                                 Case 3
-                                    plus2formSettings.FixedLambda4 = LambdaCoeffArray(i, 0)
+                                    formSettings.FixedLambda4 = LambdaCoeffArray(i, 0)
                             End Select
                             k += 1
                         End If
@@ -164,27 +164,27 @@ Partial Public Class Plus2FORM
 
     Private Sub UserLambda1Added(ByVal UserLambda As String)
 
-        plus2formSettings.UserLambda1 = UserLambda
+        formSettings.UserLambda1 = UserLambda
         Return
     End Sub
     Private Sub UserLambda2Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda2 = UserLambda
+        formSettings.UserLambda2 = UserLambda
         Return
     End Sub
     Private Sub UserLambda3Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda3 = UserLambda
+        formSettings.UserLambda3 = UserLambda
         Return
     End Sub
     Private Sub UserLambda4Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda4 = UserLambda
+        formSettings.UserLambda4 = UserLambda
         Return
     End Sub
     Private Sub UserLambda5Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda5 = UserLambda
+        formSettings.UserLambda5 = UserLambda
         Return
     End Sub
     Private Sub UserLambda6Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda6 = UserLambda
+        formSettings.UserLambda6 = UserLambda
         Return
     End Sub
 
@@ -220,7 +220,7 @@ Partial Public Class Plus2FORM
             CustomPanel4.Invalidate()
 
         End If
-        plus2formSettings.SelectedLambda = Lambda
+        formSettings.SelectedLambda = Lambda
         'HO
         If Plus2EEPROM1.KEFUN <> 9 Then
             'check if the selected wavelength is inside the interpolation range

@@ -244,14 +244,14 @@ Partial Public Class PLUS2_64_Form
         Graphnumber.Visible = Trend
         If DisplayMode = 1 Then Number.SetLines()
         If Trend And MeasureMode = 1 Then
-            TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
-            If plus2formSettings.XCMBOXIndex < 0 Then plus2formSettings.XCMBOXIndex = 4
-            TrendGraph.XXIntervalCMBOX.SelectedIndex = plus2formSettings.XCMBOXIndex
+            TrendGraph.AutosizeCHBX.Checked = formSettings.GraphAutosizeCHBX
+            If formSettings.XCMBOXIndex < 0 Then formSettings.XCMBOXIndex = 4
+            TrendGraph.XXIntervalCMBOX.SelectedIndex = formSettings.XCMBOXIndex
             TrendGraph.ResetGraphBTN.PerformClick()
         ElseIf Trend Then
-            EnergyFitChart.AutosizeCHBX.Checked = plus2formSettings.EnergyGraphAutosizeCHBX
-            EnergyFitChart.X_Max = Convert.ToInt16(plus2formSettings.EnergyGraphXmax)
-            EnergyFitChart.X_Min = Convert.ToInt16(plus2formSettings.EnergyGraphXmin)
+            EnergyFitChart.AutosizeCHBX.Checked = formSettings.EnergyGraphAutosizeCHBX
+            EnergyFitChart.X_Max = Convert.ToInt16(formSettings.EnergyGraphXmax)
+            EnergyFitChart.X_Min = Convert.ToInt16(formSettings.EnergyGraphXmin)
             EnergyFitChart.ResetGraphBTN.PerformClick()
         End If
     End Sub

@@ -216,108 +216,108 @@ Partial Public Class PLUS2_64_Form
         End Get
     End Property
 
-    Private Sub SaveSettingsPlus2Form()
+    Private Sub SaveSettings()
         ' Settings are stored under the head serial, so each sensor head keeps its own values.
         Settings.SettingsKey = Me.HeadSerial
-        plus2formSettings = CType(Settings, My.MySettings)
+        formSettings = CType(Settings, My.MySettings)
         ' SelectedIndex is -1 when no tab is selected; in that case the previously stored tab is
         ' kept.
         If (Me.MainTabCTRL.SelectedIndex >= 0) Then _
-       plus2formSettings.MainTabSelected = Me.MainTabCTRL.SelectedIndex
-        plus2formSettings.NumberSelected = Me.NumberCHKBX.Checked
-        plus2formSettings.TrendSelected = Me.TrendCHKBX.Checked
-        plus2formSettings.NeedleSelected = Me.NeedleCHKBX.Checked
-        plus2formSettings.BarsSelected = Me.BarsCHKBX.Checked
+       formSettings.MainTabSelected = Me.MainTabCTRL.SelectedIndex
+        formSettings.NumberSelected = Me.NumberCHKBX.Checked
+        formSettings.TrendSelected = Me.TrendCHKBX.Checked
+        formSettings.NeedleSelected = Me.NeedleCHKBX.Checked
+        formSettings.BarsSelected = Me.BarsCHKBX.Checked
 
-        plus2formSettings.DisplayMode = Me.DisplayMode
+        formSettings.DisplayMode = Me.DisplayMode
 
-        plus2formSettings.StatHours = Me.StatHoursTXT.Text
-        plus2formSettings.StatMin = Me.StatMinTXT.Text
-        plus2formSettings.StatSec = Me.StatSecTXT.Text
+        formSettings.StatHours = Me.StatHoursTXT.Text
+        formSettings.StatMin = Me.StatMinTXT.Text
+        formSettings.StatSec = Me.StatSecTXT.Text
         ' The duration is kept in seconds; for example, 1 h 2 min 3 s gives 1*3600 + 2*60 + 3 =
         ' 3723.
-        plus2formSettings.StatDuration = StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec)
-        plus2formSettings.DirectoryFileStat = Me.SaveStatDir
+        formSettings.StatDuration = StatPartToDouble(formSettings.StatHours) * 3600 + StatPartToDouble(formSettings.StatMin) * 60 + StatPartToDouble(formSettings.StatSec)
+        formSettings.DirectoryFileStat = Me.SaveStatDir
 
         If (Me.StatModeCMB.SelectedIndex >= 0) Then
             ' Power mode (1) and FIT mode (3) share PowerFitStatMode, while energy mode (2) has
             ' its own EnergyStatMode entry.
             If Me.MeasureMode = 1 Or Me.MeasureMode = 3 Then _
-        plus2formSettings.PowerFitStatMode = Me.StatModeCMB.SelectedIndex
+        formSettings.PowerFitStatMode = Me.StatModeCMB.SelectedIndex
             If Me.MeasureMode = 2 Then _
-        plus2formSettings.EnergyStatMode = Me.StatModeCMB.SelectedIndex
+        formSettings.EnergyStatMode = Me.StatModeCMB.SelectedIndex
         End If
 
 
-        plus2formSettings.AccAccSelected = Me.AccAccCHBX.Checked
-        plus2formSettings.AccNatSelected = Me.AccNaturalCHBX.Checked
+        formSettings.AccAccSelected = Me.AccAccCHBX.Checked
+        formSettings.AccNatSelected = Me.AccNaturalCHBX.Checked
 
 
         If Not (Me.TrendGraph Is Nothing) Then
-            plus2formSettings.GraphYMax = Me.TrendGraph.YMax_TXTBX.Text
-            plus2formSettings.GraphYMin = Me.TrendGraph.YMin_TXTBX.Text
-            plus2formSettings.GraphXMinHour = Me.TrendGraph.GraphXMinH_TXT.Text
-            plus2formSettings.GraphXMinMin = Me.TrendGraph.GraphXMinM_TXT.Text
-            plus2formSettings.GraphXMinSec = Me.TrendGraph.GraphXMinS_TXT.Text
-            plus2formSettings.GraphXMaxHour = Me.TrendGraph.GraphXMaxH_TXT.Text
-            plus2formSettings.GraphXMaxMin = Me.TrendGraph.GraphXMaxM_TXT.Text
-            plus2formSettings.GraphXMaxSec = Me.TrendGraph.GraphXMaxS_TXT.Text
-            plus2formSettings.GraphAutosizeCHBX = Me.TrendGraph.AutosizeCHBX.Checked
+            formSettings.GraphYMax = Me.TrendGraph.YMax_TXTBX.Text
+            formSettings.GraphYMin = Me.TrendGraph.YMin_TXTBX.Text
+            formSettings.GraphXMinHour = Me.TrendGraph.GraphXMinH_TXT.Text
+            formSettings.GraphXMinMin = Me.TrendGraph.GraphXMinM_TXT.Text
+            formSettings.GraphXMinSec = Me.TrendGraph.GraphXMinS_TXT.Text
+            formSettings.GraphXMaxHour = Me.TrendGraph.GraphXMaxH_TXT.Text
+            formSettings.GraphXMaxMin = Me.TrendGraph.GraphXMaxM_TXT.Text
+            formSettings.GraphXMaxSec = Me.TrendGraph.GraphXMaxS_TXT.Text
+            formSettings.GraphAutosizeCHBX = Me.TrendGraph.AutosizeCHBX.Checked
 
-            plus2formSettings.GraphFixedChecked = Me.TrendGraph.FIXED_CHBX.Checked
-            plus2formSettings.GraphScrollingChecked = Me.TrendGraph.SCROLLING_CHBX.Checked
-            plus2formSettings.GraphAutosizingChecked = Me.TrendGraph.AUTOSIZING_CHBX.Checked
-            plus2formSettings.XCMBOXIndex = Me.TrendGraph.XXIntervalCMBOX.SelectedIndex
+            formSettings.GraphFixedChecked = Me.TrendGraph.FIXED_CHBX.Checked
+            formSettings.GraphScrollingChecked = Me.TrendGraph.SCROLLING_CHBX.Checked
+            formSettings.GraphAutosizingChecked = Me.TrendGraph.AUTOSIZING_CHBX.Checked
+            formSettings.XCMBOXIndex = Me.TrendGraph.XXIntervalCMBOX.SelectedIndex
         End If
 
         If Not (Me.EnergyFitChart Is Nothing) Then
-            plus2formSettings.EnergyGraphAutosizeCHBX = Me.EnergyFitChart.AutosizeCHBX.Checked
-            plus2formSettings.EnergyGraphXmin = Me.EnergyFitChart.XMin_TXT.Text
-            plus2formSettings.EnergyGraphXmax = Me.EnergyFitChart.XMax_TXT.Text
+            formSettings.EnergyGraphAutosizeCHBX = Me.EnergyFitChart.AutosizeCHBX.Checked
+            formSettings.EnergyGraphXmin = Me.EnergyFitChart.XMin_TXT.Text
+            formSettings.EnergyGraphXmax = Me.EnergyFitChart.XMax_TXT.Text
         End If
 
-        plus2formSettings.MultiplyFactor = Me.MultiplyFactor
-        plus2formSettings.CalDueCHBX = Me.CalDueCHBX.Checked
-        plus2formSettings.ProcessLimMax = Me.LimitsMaxTXT.Text
-        plus2formSettings.ProcessLimMin = Me.LimitsMINTXT.Text
+        formSettings.MultiplyFactor = Me.MultiplyFactor
+        formSettings.CalDueCHBX = Me.CalDueCHBX.Checked
+        formSettings.ProcessLimMax = Me.LimitsMaxTXT.Text
+        formSettings.ProcessLimMin = Me.LimitsMINTXT.Text
 
         Settings.Save()
     End Sub
 
-    Private Sub ApplySettingsPlus2Form()
+    Private Sub ApplySettings()
         ' The key is set before Reload so the values come from this head's section rather than
         ' from whichever head was loaded last.
         Settings.SettingsKey = Me.HeadSerial
         Settings.Reload()
-        plus2formSettings = CType(Settings, My.MySettings)
-        Me.MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected
-        Me.NumberCHKBX.Checked = plus2formSettings.NumberSelected
-        Me.TrendCHKBX.Checked = plus2formSettings.TrendSelected
-        Me.NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
-        Me.BarsCHKBX.Checked = plus2formSettings.BarsSelected
-        Me.DisplayMode = plus2formSettings.DisplayMode
-        Me.AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
-        Me.AccAccCHBX.Checked = plus2formSettings.AccAccSelected
+        formSettings = CType(Settings, My.MySettings)
+        Me.MainTabCTRL.SelectedIndex = formSettings.MainTabSelected
+        Me.NumberCHKBX.Checked = formSettings.NumberSelected
+        Me.TrendCHKBX.Checked = formSettings.TrendSelected
+        Me.NeedleCHKBX.Checked = formSettings.NeedleSelected
+        Me.BarsCHKBX.Checked = formSettings.BarsSelected
+        Me.DisplayMode = formSettings.DisplayMode
+        Me.AccNaturalCHBX.Checked = formSettings.AccNatSelected
+        Me.AccAccCHBX.Checked = formSettings.AccAccSelected
 
         ' PowerAccelerationStatus is always the opposite of the natural response checkbox.
         If (Me.AccNaturalCHBX.Checked = True) Then Me.PowerAccelerationStatus = False Else Me.PowerAccelerationStatus = True
 
 
-        Me.StatHoursTXT.Text = plus2formSettings.StatHours
-        Me.StatMinTXT.Text = plus2formSettings.StatMin
-        Me.StatSecTXT.Text = plus2formSettings.StatSec
+        Me.StatHoursTXT.Text = formSettings.StatHours
+        Me.StatMinTXT.Text = formSettings.StatMin
+        Me.StatSecTXT.Text = formSettings.StatSec
         ' Only PowerFitStatMode is restored here, whatever the measure mode.
-        Me.StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
-        StatDuration = plus2formSettings.StatDuration
-        StatMode = plus2formSettings.PowerFitStatMode
-        SaveStatDir = plus2formSettings.DirectoryFileStat
+        Me.StatModeCMB.SelectedIndex = formSettings.PowerFitStatMode
+        StatDuration = formSettings.StatDuration
+        StatMode = formSettings.PowerFitStatMode
+        SaveStatDir = formSettings.DirectoryFileStat
 
-        MultiplyFactor = plus2formSettings.MultiplyFactor
+        MultiplyFactor = formSettings.MultiplyFactor
         MulFactorTXT.Text = MultiplyFactor.ToString()
 
-        Me.CalDueCHBX.Checked = plus2formSettings.CalDueCHBX
-        Me.LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
-        Me.LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+        Me.CalDueCHBX.Checked = formSettings.CalDueCHBX
+        Me.LimitsMaxTXT.Text = formSettings.ProcessLimMax
+        Me.LimitsMINTXT.Text = formSettings.ProcessLimMin
 
         ' DoEvents lets the restored control values repaint before Run continues.
         Application.DoEvents()
@@ -445,7 +445,7 @@ Partial Public Class PLUS2_64_Form
 
             System.Threading.Thread.Sleep(50)
             ' The serial is characters 2 to 7 of the reply. HeadSerial later becomes the settings
-            ' key, so it must be read before ApplySettingsPlus2Form runs.
+            ' key, so it must be read before ApplySettings runs.
             HeadSerial = BrutStringRead.Substring(2, 6)
 
             Me.Text = "ORION - 64 sample/second VERSION!!!!" & "      " & "Sensor Name: " & Me._headname & "  " & "Sensor Serial Number: " & Me._headserial
@@ -536,7 +536,7 @@ Partial Public Class PLUS2_64_Form
             ' FT_Close because it still needs the open handle.
             DataLogging1.StopSave(False)
             StopReadingData()
-            SaveSettingsPlus2Form()
+            SaveSettings()
             SendSerialCommand("*BLON:")
             FT_Close(COMHandle)
         End If
@@ -591,7 +591,7 @@ Partial Public Class PLUS2_64_Form
 #End Region
 
     Public Sub Run()
-        ApplySettingsPlus2Form()
+        ApplySettings()
         ReadEEPROM()
         System.Threading.Thread.Sleep(500)
         Application.DoEvents()
@@ -633,7 +633,7 @@ Partial Public Class PLUS2_64_Form
             Me.NeedleCHKBX.Enabled = False
         End If
 
-        If plus2formSettings.AccNatSelected Then
+        If formSettings.AccNatSelected Then
             Me.Plus2_64_Samples1.Acceleration = False
             SendSerialCommand("*SLOW:")
             Me.AccStatusLBL64.Text = "Response Time: NATURAL"
@@ -645,36 +645,36 @@ Partial Public Class PLUS2_64_Form
             Me.AccStatusLBL64.BackColor = Color.LightSteelBlue
         End If
 
-        EditLambdaForm.UserLambdaBTN1.Text = plus2formSettings.UserLambda1
+        EditLambdaForm.UserLambdaBTN1.Text = formSettings.UserLambda1
         ' "-----" marks an empty user wavelength slot; only slots holding a real value are
         ' enabled.
-        If String.Compare(plus2formSettings.UserLambda1, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN1.Enabled = True
-        EditLambdaForm.UserLambdaBTN2.Text = plus2formSettings.UserLambda2
-        If String.Compare(plus2formSettings.UserLambda2, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN2.Enabled = True
-        EditLambdaForm.UserLambdaBTN3.Text = plus2formSettings.UserLambda3
-        If String.Compare(plus2formSettings.UserLambda3, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN3.Enabled = True
-        EditLambdaForm.UserLambdaBTN4.Text = plus2formSettings.UserLambda4
-        If String.Compare(plus2formSettings.UserLambda4, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN4.Enabled = True
-        EditLambdaForm.UserLambdaBTN5.Text = plus2formSettings.UserLambda5
-        If String.Compare(plus2formSettings.UserLambda5, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN5.Enabled = True
-        EditLambdaForm.UserLambdaBTN6.Text = plus2formSettings.UserLambda6
-        If String.Compare(plus2formSettings.UserLambda6, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN6.Enabled = True
+        If String.Compare(formSettings.UserLambda1, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN1.Enabled = True
+        EditLambdaForm.UserLambdaBTN2.Text = formSettings.UserLambda2
+        If String.Compare(formSettings.UserLambda2, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN2.Enabled = True
+        EditLambdaForm.UserLambdaBTN3.Text = formSettings.UserLambda3
+        If String.Compare(formSettings.UserLambda3, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN3.Enabled = True
+        EditLambdaForm.UserLambdaBTN4.Text = formSettings.UserLambda4
+        If String.Compare(formSettings.UserLambda4, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN4.Enabled = True
+        EditLambdaForm.UserLambdaBTN5.Text = formSettings.UserLambda5
+        If String.Compare(formSettings.UserLambda5, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN5.Enabled = True
+        EditLambdaForm.UserLambdaBTN6.Text = formSettings.UserLambda6
+        If String.Compare(formSettings.UserLambda6, "-----") <> 0 Then EditLambdaForm.UserLambdaBTN6.Enabled = True
 
         ' A saved wavelength that is no Int16 number (another window's "CO2") only shows.
-        LambdaTextChanged(plus2formSettings.SelectedLambda)
+        LambdaTextChanged(formSettings.SelectedLambda)
 
         ' The button whose text matches the saved wavelength exactly, using a case-sensitive
         ' comparison, is checked. If several buttons match, all of them are checked.
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN1.Text) = 0 Then EditLambdaForm.UserLambdaBTN1.Checked = True
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN2.Text) = 0 Then EditLambdaForm.UserLambdaBTN2.Checked = True
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN3.Text) = 0 Then EditLambdaForm.UserLambdaBTN3.Checked = True
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN4.Text) = 0 Then EditLambdaForm.UserLambdaBTN4.Checked = True
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN5.Text) = 0 Then EditLambdaForm.UserLambdaBTN5.Checked = True
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN6.Text) = 0 Then EditLambdaForm.UserLambdaBTN6.Checked = True
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.FixedLambdaBTN1.Text) = 0 Then EditLambdaForm.FixedLambdaBTN1.Checked = True
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.FixedLambdaBTN2.Text) = 0 Then EditLambdaForm.FixedLambdaBTN2.Checked = True
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.FixedLambdaBTN3.Text) = 0 Then EditLambdaForm.FixedLambdaBTN3.Checked = True
-        If String.Compare(plus2formSettings.SelectedLambda, EditLambdaForm.FixedLambdaBTN4.Text) = 0 Then EditLambdaForm.FixedLambdaBTN4.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN1.Text) = 0 Then EditLambdaForm.UserLambdaBTN1.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN2.Text) = 0 Then EditLambdaForm.UserLambdaBTN2.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN3.Text) = 0 Then EditLambdaForm.UserLambdaBTN3.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN4.Text) = 0 Then EditLambdaForm.UserLambdaBTN4.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN5.Text) = 0 Then EditLambdaForm.UserLambdaBTN5.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.UserLambdaBTN6.Text) = 0 Then EditLambdaForm.UserLambdaBTN6.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.FixedLambdaBTN1.Text) = 0 Then EditLambdaForm.FixedLambdaBTN1.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.FixedLambdaBTN2.Text) = 0 Then EditLambdaForm.FixedLambdaBTN2.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.FixedLambdaBTN3.Text) = 0 Then EditLambdaForm.FixedLambdaBTN3.Checked = True
+        If String.Compare(formSettings.SelectedLambda, EditLambdaForm.FixedLambdaBTN4.Text) = 0 Then EditLambdaForm.FixedLambdaBTN4.Checked = True
 
         ' Gain ranges are set first, then the control maxima, decimals and unit, because these
         ' steps run in this order.

@@ -119,7 +119,7 @@ Partial Public Class PLUS2_64_Form
 
     Private PowerAccelerationStatus As Boolean
 
-    Dim plus2formSettings As My.MySettings
+    Dim formSettings As My.MySettings
 
     Dim LastEnergyFITValue1 As LASTENERGYFITSAMPLE  'this is the object for the last result when in energy mode
 

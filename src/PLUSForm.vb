@@ -66,7 +66,7 @@ Partial Public Class PLUSForm
     Private newpoint As Point
     Private oldpos As Integer
 
-    Dim plus2formSettings As My.MySettings
+    Dim formSettings As My.MySettings
     ''' <summary>
     ''' This dialog is not WithEvents and is not held in components, so nothing here disposes it
     ''' automatically.

@@ -202,30 +202,30 @@ Partial Public Class PcLinkFORM
     ''' the connected head. The key is set first, because writing before that would store the values
     ''' under whichever head's key was set last.
     ''' </summary>
-    Private Sub SaveSettingsPlus2Form()
+    Private Sub SaveSettings()
         Settings.SettingsKey = Me.HeadSerial
-        Me.plus2formSettings = CType(Settings, My.MySettings)
+        Me.formSettings = CType(Settings, My.MySettings)
 
         ' SALVO LE IMPOSTAZIONI
 
         If MainTabCTRL.SelectedIndex >= 0 Then
             ' SelectedIndex is -1 when no tab is selected, and in that case the last stored tab is
             ' kept.
-            plus2formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
+            formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
         End If
 
-        plus2formSettings.NumberSelected = NumberCHKBX.Checked
-        plus2formSettings.TrendSelected = TrendCHKBX.Checked
-        plus2formSettings.NeedleSelected = NeedleCHKBX.Checked
-        plus2formSettings.BarsSelected = BarsCHKBX.Checked
-        plus2formSettings.DisplayMode = Me.DisplayMode
-        plus2formSettings.StatHours = StatHoursTXT.Text
-        plus2formSettings.StatMin = StatMinTXT.Text
-        plus2formSettings.StatSec = StatSecTXT.Text
+        formSettings.NumberSelected = NumberCHKBX.Checked
+        formSettings.TrendSelected = TrendCHKBX.Checked
+        formSettings.NeedleSelected = NeedleCHKBX.Checked
+        formSettings.BarsSelected = BarsCHKBX.Checked
+        formSettings.DisplayMode = Me.DisplayMode
+        formSettings.StatHours = StatHoursTXT.Text
+        formSettings.StatMin = StatMinTXT.Text
+        formSettings.StatSec = StatSecTXT.Text
         ' Total seconds from the three boxes. For example, 1 h, 2 min and 30 s give 3600 + 120 +
         ' 30 = 3750. A box that is empty or not numeric counts as 0.
-        plus2formSettings.StatDuration = CInt(StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec))
-        plus2formSettings.DirectoryFileStat = Me.SaveStatDir
+        formSettings.StatDuration = CInt(StatPartToDouble(formSettings.StatHours) * 3600 + StatPartToDouble(formSettings.StatMin) * 60 + StatPartToDouble(formSettings.StatSec))
+        formSettings.DirectoryFileStat = Me.SaveStatDir
 
         'SALVO LE MODALITà NELLE RISPETTIVE VARIABILI PER LA POTENZA E L'ENERGIA
         If StatModeCMB.SelectedIndex >= 0 Then
@@ -233,86 +233,86 @@ Partial Public Class PcLinkFORM
             ' Any other measure mode stores neither, and nothing is stored when the combo has no
             ' selection.
             If Me.MeasureMode = 1 Or Me.MeasureMode = 3 Then
-                plus2formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
+                formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
             End If
             If Me.MeasureMode = 2 Then
-                plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+                formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
             End If
         End If
 
-        plus2formSettings.AccAccSelected = AccAccCHBX.Checked
-        plus2formSettings.AccNatSelected = AccNaturalCHBX.Checked
+        formSettings.AccAccSelected = AccAccCHBX.Checked
+        formSettings.AccNatSelected = AccNaturalCHBX.Checked
 
         ' The graph controls may not exist yet. Their stored values then stay as they were.
         If Not TrendGraph Is Nothing Then
-            plus2formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
-            plus2formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
-            plus2formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
-            plus2formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
-            plus2formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
+            formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
+            formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
+            formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
+            formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
+            formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
 
-            plus2formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
-            plus2formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
-            plus2formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
+            formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
+            formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
+            formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
 
-            plus2formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
-            plus2formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
+            formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
+            formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
 
         End If
 
         If Not EnergyFitChart Is Nothing Then
-            plus2formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
-            plus2formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
-            plus2formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
+            formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
+            formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
+            formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
         End If
 
-        plus2formSettings.MultiplyFactor = Me.MultiplyFactor
+        formSettings.MultiplyFactor = Me.MultiplyFactor
 
-        plus2formSettings.ProcessLimMax = Me.LimitsMaxTXT.Text
-        plus2formSettings.ProcessLimMin = Me.LimitsMINTXT.Text
+        formSettings.ProcessLimMax = Me.LimitsMaxTXT.Text
+        formSettings.ProcessLimMin = Me.LimitsMINTXT.Text
 
         ' Persists only under the key set at the top of this method.
         Settings.Save()
     End Sub
 
     ''' <summary>
-    ''' Restores the values saved by SaveSettingsPlus2Form for the head in HeadSerial, so HeadSerial
+    ''' Restores the values saved by SaveSettings for the head in HeadSerial, so HeadSerial
     ''' must be set before calling.
     ''' </summary>
-    Private Sub ApplySettingsPlus2Form()
+    Private Sub ApplySettings()
 
         'VADO A RIPRISTINARE LE IMPOSTAZIONI PRECEDENTI SALVATE
         Settings.SettingsKey = Me.HeadSerial
         ' Reload drops values cached for the previous key, so the properties read below come from
         ' this head's stored set.
         Settings.Reload()
-        Me.plus2formSettings = CType(Settings, My.MySettings)
-        Me.MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected
+        Me.formSettings = CType(Settings, My.MySettings)
+        Me.MainTabCTRL.SelectedIndex = formSettings.MainTabSelected
 
-        Me.NumberCHKBX.Checked = plus2formSettings.NumberSelected
-        Me.TrendCHKBX.Checked = plus2formSettings.TrendSelected
-        Me.NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
-        Me.BarsCHKBX.Checked = plus2formSettings.BarsSelected
+        Me.NumberCHKBX.Checked = formSettings.NumberSelected
+        Me.TrendCHKBX.Checked = formSettings.TrendSelected
+        Me.NeedleCHKBX.Checked = formSettings.NeedleSelected
+        Me.BarsCHKBX.Checked = formSettings.BarsSelected
 
-        Me.DisplayMode = plus2formSettings.DisplayMode
-        Me.AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
-        Me.AccAccCHBX.Checked = plus2formSettings.AccAccSelected
-        Me.StatHoursTXT.Text = plus2formSettings.StatHours
-        Me.StatMinTXT.Text = plus2formSettings.StatMin
-        Me.StatSecTXT.Text = plus2formSettings.StatSec
+        Me.DisplayMode = formSettings.DisplayMode
+        Me.AccNaturalCHBX.Checked = formSettings.AccNatSelected
+        Me.AccAccCHBX.Checked = formSettings.AccAccSelected
+        Me.StatHoursTXT.Text = formSettings.StatHours
+        Me.StatMinTXT.Text = formSettings.StatMin
+        Me.StatSecTXT.Text = formSettings.StatSec
 
         ' The combo index comes from the power/fit slot whatever the current measure mode.
-        StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
+        StatModeCMB.SelectedIndex = formSettings.PowerFitStatMode
 
-        Me.StatDuration = plus2formSettings.StatDuration
-        Me.StatMode = plus2formSettings.PowerFitStatMode ' SONO LA STESSA COSA
-        Me.SaveStatDir = plus2formSettings.DirectoryFileStat
+        Me.StatDuration = formSettings.StatDuration
+        Me.StatMode = formSettings.PowerFitStatMode ' SONO LA STESSA COSA
+        Me.SaveStatDir = formSettings.DirectoryFileStat
 
-        Me.MultiplyFactor = plus2formSettings.MultiplyFactor
+        Me.MultiplyFactor = formSettings.MultiplyFactor
         MulFactorTXT.Text = MultiplyFactor.ToString
 
-        Me.LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
-        Me.LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+        Me.LimitsMaxTXT.Text = formSettings.ProcessLimMax
+        Me.LimitsMINTXT.Text = formSettings.ProcessLimMin
 
     End Sub
 

@@ -909,7 +909,7 @@ Partial Public Class PcLinkFORM
 
         LambdaLBL.Text = Lambda
         LambdaTXT.Text = "Wavelength: " & Lambda
-        plus2formSettings.SelectedLambda = Lambda
+        formSettings.SelectedLambda = Lambda
 
         StartReadingData()
 

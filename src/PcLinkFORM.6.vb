@@ -58,7 +58,7 @@ Partial Public Class PcLinkFORM
 
             StopReadingData()
 
-            SaveSettingsPlus2Form()
+            SaveSettings()
 
             D2XX_Unit_NET.FT_Close(COMHandle)
 
@@ -212,7 +212,7 @@ Partial Public Class PcLinkFORM
 
     Public Sub Run()
 
-        ApplySettingsPlus2Form()
+        ApplySettings()
 
         ReadEEPROM()
 
@@ -222,7 +222,7 @@ Partial Public Class PcLinkFORM
 
         MeasureMode = 1
 
-        If plus2formSettings.AccNatSelected = True Then
+        If formSettings.AccNatSelected = True Then
             SendSerialCommand("*SLOW:")
             AccStatusLBL.Text = "Response Time: NATURAL"
             AccStatusLBL.BackColor = Color.FromArgb(247, 156, 66)
@@ -232,8 +232,8 @@ Partial Public Class PcLinkFORM
             AccStatusLBL.BackColor = Color.LightSteelBlue
         End If
 
-        LambdaLBL.Text = plus2formSettings.SelectedLambda
-        LambdaSelected(plus2formSettings.SelectedLambda)
+        LambdaLBL.Text = formSettings.SelectedLambda
+        LambdaSelected(formSettings.SelectedLambda)
         SetGainsOnMeasureMode()
         SetCTRLSMaxRanges()
 
@@ -469,13 +469,13 @@ Partial Public Class PcLinkFORM
             TrendGraph.YMinRealD = 0
             TrendGraph.X_Min = 0
 
-            TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
+            TrendGraph.AutosizeCHBX.Checked = formSettings.GraphAutosizeCHBX
 
-            If plus2formSettings.XCMBOXIndex < 0 Then
-                plus2formSettings.XCMBOXIndex = 4
+            If formSettings.XCMBOXIndex < 0 Then
+                formSettings.XCMBOXIndex = 4
             End If
 
-            TrendGraph.XXIntervalCMBOX.SelectedIndex = plus2formSettings.XCMBOXIndex
+            TrendGraph.XXIntervalCMBOX.SelectedIndex = formSettings.XCMBOXIndex
             TrendGraph.ResetGraphBTN.PerformClick()
 
             Graphnumber.BringToFront()
@@ -493,10 +493,10 @@ Partial Public Class PcLinkFORM
             Graphnumber.Visible = True
             NeedleGraph1.Visible = False
 
-            EnergyFitChart.AutosizeCHBX.Checked = plus2formSettings.EnergyGraphAutosizeCHBX
+            EnergyFitChart.AutosizeCHBX.Checked = formSettings.EnergyGraphAutosizeCHBX
 
-            EnergyFitChart.X_Max = Convert.ToInt16(plus2formSettings.EnergyGraphXmax)
-            EnergyFitChart.X_Min = Convert.ToInt16(plus2formSettings.EnergyGraphXmin)
+            EnergyFitChart.X_Max = Convert.ToInt16(formSettings.EnergyGraphXmax)
+            EnergyFitChart.X_Min = Convert.ToInt16(formSettings.EnergyGraphXmin)
             EnergyFitChart.ResetGraphBTN.PerformClick()
 
             TableLayoutPanel1.SetCellPosition(StatisticsCTRL1, New TableLayoutPanelCellPosition(1, 0))

@@ -71,7 +71,7 @@ Partial Public Class PcLinkFORM
     Dim y As Integer
     Dim oldpos As Integer
 
-    Dim plus2formSettings As My.MySettings
+    Dim formSettings As My.MySettings
 
     Dim SaveScreenShotDialog As SaveFileDialog
 

@@ -167,10 +167,10 @@ Partial Public Class PcPlugForm
 
             TrendGraph.YMinRealD = 0
             TrendGraph.X_Min = 0
-            TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
+            TrendGraph.AutosizeCHBX.Checked = formSettings.GraphAutosizeCHBX
             ' A negative saved index means no interval was stored; index 4 is used instead.
-            If plus2formSettings.XCMBOXIndex < 0 Then plus2formSettings.XCMBOXIndex = 4
-            TrendGraph.XXIntervalCMBOX.SelectedIndex = plus2formSettings.XCMBOXIndex
+            If formSettings.XCMBOXIndex < 0 Then formSettings.XCMBOXIndex = 4
+            TrendGraph.XXIntervalCMBOX.SelectedIndex = formSettings.XCMBOXIndex
             TrendGraph.ResetGraphBTN.PerformClick()
             Graphnumber.BringToFront()
             TrendGraph.BringToFront()
@@ -186,9 +186,9 @@ Partial Public Class PcPlugForm
             Graphnumber.Visible = True
             NeedleGraph1.Visible = False
 
-            EnergyFitChart.AutosizeCHBX.Checked = plus2formSettings.EnergyGraphAutosizeCHBX
-            EnergyFitChart.X_Max = Convert.ToInt16(plus2formSettings.EnergyGraphXmax)
-            EnergyFitChart.X_Min = Convert.ToInt16(plus2formSettings.EnergyGraphXmin)
+            EnergyFitChart.AutosizeCHBX.Checked = formSettings.EnergyGraphAutosizeCHBX
+            EnergyFitChart.X_Max = Convert.ToInt16(formSettings.EnergyGraphXmax)
+            EnergyFitChart.X_Min = Convert.ToInt16(formSettings.EnergyGraphXmin)
             EnergyFitChart.ResetGraphBTN.PerformClick()
             Graphnumber.BringToFront()
             EnergyFitChart.BringToFront()

@@ -260,78 +260,78 @@ Partial Public Class PcPlugForm
     ''' Save the settings for the actual form
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub SaveSettingsPlus2Form()
+    Private Sub SaveSettings()
 
         ' Settings are stored per sensor, keyed by the head serial read in
         ' OpenCommunicationPCPlug. The key must be set before Save, or the values land under the
         ' previous key.
         Settings.SettingsKey = HeadSerial 'the key will be the Sensor's serial number
 
-        plus2formSettings = Settings
+        formSettings = Settings
         'Selected Display
         If (MainTabCTRL.SelectedIndex >= 0) Then
             ' SelectedIndex is -1 when no tab is selected. Skipping the save then keeps a usable
             ' index for the restore.
-            plus2formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
+            formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
         End If
-        plus2formSettings.NumberSelected = NumberCHKBX.Checked
-        plus2formSettings.TrendSelected = TrendCHKBX.Checked
-        plus2formSettings.NeedleSelected = NeedleCHKBX.Checked
-        plus2formSettings.BarsSelected = BarsCHKBX.Checked
+        formSettings.NumberSelected = NumberCHKBX.Checked
+        formSettings.TrendSelected = TrendCHKBX.Checked
+        formSettings.NeedleSelected = NeedleCHKBX.Checked
+        formSettings.BarsSelected = BarsCHKBX.Checked
 
-        plus2formSettings.DisplayMode = DisplayMode
+        formSettings.DisplayMode = DisplayMode
 
         'Save files statistics
-        plus2formSettings.StatHours = StatHoursTXT.Text
-        plus2formSettings.StatMin = StatMinTXT.Text
-        plus2formSettings.StatSec = StatSecTXT.Text
+        formSettings.StatHours = StatHoursTXT.Text
+        formSettings.StatMin = StatMinTXT.Text
+        formSettings.StatSec = StatSecTXT.Text
         ' The total is in seconds. For example, 1 h, 2 min and 3 s give 3600 + 120 + 3 = 3723.
-        plus2formSettings.StatDuration = StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec)
-        plus2formSettings.DirectoryFileStat = SaveStatDir
+        formSettings.StatDuration = StatPartToDouble(formSettings.StatHours) * 3600 + StatPartToDouble(formSettings.StatMin) * 60 + StatPartToDouble(formSettings.StatSec)
+        formSettings.DirectoryFileStat = SaveStatDir
 
         If StatModeCMB.SelectedIndex >= 0 Then
 
             ' The stat mode is stored per measure mode. Modes 1 and 3 share PowerFitStatMode, and
             ' mode 2 uses EnergyStatMode.
             If (MeasureMode = 1 Or MeasureMode = 3) Then
-                plus2formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
+                formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
             End If
             If (MeasureMode = 2) Then
-                plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+                formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
 
             End If
         End If
 
 
         'Selected graph
-        plus2formSettings.AccAccSelected = AccAccCHBX.Checked
-        plus2formSettings.AccNatSelected = AccNaturalCHBX.Checked
+        formSettings.AccAccSelected = AccAccCHBX.Checked
+        formSettings.AccNatSelected = AccNaturalCHBX.Checked
         'Parameters of the graph
         If Not TrendGraph Is Nothing Then
-            plus2formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
-            plus2formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
-            plus2formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
-            plus2formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
-            plus2formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
-            plus2formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
-            plus2formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
-            plus2formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
-            plus2formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
-            plus2formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex 'Save the index of the selected xinterval
+            formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
+            formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
+            formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
+            formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
+            formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
+            formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
+            formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
+            formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
+            formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
+            formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex 'Save the index of the selected xinterval
         End If
 
         If Not EnergyFitChart Is Nothing Then
-            plus2formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
-            plus2formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
-            plus2formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
+            formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
+            formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
+            formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
         End If
 
 
-        plus2formSettings.MultiplyFactor = MultiplyFactor
+        formSettings.MultiplyFactor = MultiplyFactor
 
 
-        plus2formSettings.ProcessLimMax = LimitsMaxTXT.Text
-        plus2formSettings.ProcessLimMin = LimitsMINTXT.Text
+        formSettings.ProcessLimMax = LimitsMaxTXT.Text
+        formSettings.ProcessLimMin = LimitsMINTXT.Text
 
         ' The values are written under the SettingsKey set at the top of this method.
         Settings.Save()
@@ -339,22 +339,22 @@ Partial Public Class PcPlugForm
     End Sub
 
 
-    Private Sub ApplySettingsPlus2Form()
+    Private Sub ApplySettings()
         Settings.SettingsKey = HeadSerial 'the key will be the Sensor's serial number
         ' Reload is needed after changing SettingsKey so the values of this sensor's key replace
         ' those cached under the previous key.
         Settings.Reload()
-        plus2formSettings = Settings
-        MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected
-        NumberCHKBX.Checked = plus2formSettings.NumberSelected
-        TrendCHKBX.Checked = plus2formSettings.TrendSelected
-        NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
-        BarsCHKBX.Checked = plus2formSettings.BarsSelected
+        formSettings = Settings
+        MainTabCTRL.SelectedIndex = formSettings.MainTabSelected
+        NumberCHKBX.Checked = formSettings.NumberSelected
+        TrendCHKBX.Checked = formSettings.TrendSelected
+        NeedleCHKBX.Checked = formSettings.NeedleSelected
+        BarsCHKBX.Checked = formSettings.BarsSelected
 
-        DisplayMode = plus2formSettings.DisplayMode
+        DisplayMode = formSettings.DisplayMode
 
-        AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
-        AccAccCHBX.Checked = plus2formSettings.AccAccSelected
+        AccNaturalCHBX.Checked = formSettings.AccNatSelected
+        AccAccCHBX.Checked = formSettings.AccAccSelected
 
         ' Acceleration is on unless the natural option is checked.
         If AccNaturalCHBX.Checked = True Then
@@ -363,23 +363,23 @@ Partial Public Class PcPlugForm
         End If
 
 
-        StatHoursTXT.Text = plus2formSettings.StatHours
-        StatMinTXT.Text = plus2formSettings.StatMin
-        StatSecTXT.Text = plus2formSettings.StatSec
+        StatHoursTXT.Text = formSettings.StatHours
+        StatMinTXT.Text = formSettings.StatMin
+        StatSecTXT.Text = formSettings.StatSec
         ' The combo index and StatMode are both taken from PowerFitStatMode.
-        StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
-        StatDuration = plus2formSettings.StatDuration
-        StatMode = plus2formSettings.PowerFitStatMode
-        SaveStatDir = plus2formSettings.DirectoryFileStat
+        StatModeCMB.SelectedIndex = formSettings.PowerFitStatMode
+        StatDuration = formSettings.StatDuration
+        StatMode = formSettings.PowerFitStatMode
+        SaveStatDir = formSettings.DirectoryFileStat
 
 
-        MultiplyFactor = plus2formSettings.MultiplyFactor
+        MultiplyFactor = formSettings.MultiplyFactor
         ' The text box shows the restored factor.
         MulFactorTXT.Text = MultiplyFactor.ToString
 
 
-        LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
-        LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+        LimitsMaxTXT.Text = formSettings.ProcessLimMax
+        LimitsMINTXT.Text = formSettings.ProcessLimMin
 
 
     End Sub
@@ -562,7 +562,7 @@ Partial Public Class PcPlugForm
         If (GlobalErrorFlag = False And DeviceDisconnectedFlag = False) Then
             DataLogging1.StopSave(False)
             StopReadingData()
-            SaveSettingsPlus2Form()
+            SaveSettings()
             D2XX_Unit_NET.FT_Close(COMHandle)
         End If
     End Sub
@@ -589,14 +589,14 @@ Partial Public Class PcPlugForm
     ''' Settings are applied before the EEPROM read; the ranges, which use its full scale, after it.
     ''' </summary>
     Public Sub Run()
-        ApplySettingsPlus2Form()
+        ApplySettings()
         ReadEEPROM()
         Sleep(500)
         Application.DoEvents()
 
         MeasureMode = 1
 
-        If plus2formSettings.AccNatSelected = True Then
+        If formSettings.AccNatSelected = True Then
             SendSerialCommand("*SLOW:")
             AccStatusLBL.Text = "Response Time: NATURAL"
             AccStatusLBL.BackColor = Color.FromArgb(247, 156, 66)
@@ -606,7 +606,7 @@ Partial Public Class PcPlugForm
             AccStatusLBL.BackColor = Color.LightSteelBlue
         End If
 
-        LambdaSelected(plus2formSettings.SelectedLambda)
+        LambdaSelected(formSettings.SelectedLambda)
         SetGainRanges()
         SetCTRLSMaxRanges()
 

@@ -687,7 +687,7 @@ Partial Public Class PcPlugForm
         ' LambdaLBL.Text is what StartLogging and SaveStat write as the wavelength.
         LambdaLBL.Text = Lambda
         LambdaTXT.Text = "Wavelength: " & Lambda
-        plus2formSettings.SelectedLambda = Lambda
+        formSettings.SelectedLambda = Lambda
         StartReadingData()
     End Sub
 

@@ -133,7 +133,7 @@ Partial Public Class PcPlugForm
     Private oldpos As Integer
 
 
-    Private plus2formSettings As My.MySettings
+    Private formSettings As My.MySettings
 
 
     Private SaveScreenShotDialog As SaveFileDialog
@@ -149,7 +149,7 @@ Partial Public Class PcPlugForm
 #Region "settings RELATED STUFF"
 
     ''' <summary>
-    ''' This field is separate from plus2formSettings. Both have type My.MySettings, but these
+    ''' This field is separate from formSettings. Both have type My.MySettings, but these
     ''' declarations do not make them the same instance, so a change saved through one is not seen
     ''' through the other unless both refer to one object.
     ''' </summary>

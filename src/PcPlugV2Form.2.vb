@@ -218,74 +218,74 @@ Partial Public Class PcPlugV2Form
         End Get
 
     End Property
-    Private Sub SaveSettingsPlus2Form()
+    Private Sub SaveSettings()
 
         ' Settings are keyed by head serial, so each head keeps its own saved state. Set the key
         ' before Save, or the values go under whatever key was last used.
         Settings.SettingsKey = HeadSerial
 
-        plus2formSettings = CType(Settings, My.MySettings)
+        formSettings = CType(Settings, My.MySettings)
 
         ' set some properties in the object (current step)
         ' then save the settings...
 
-        If MainTabCTRL.SelectedIndex >= 0 Then plus2formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
-        plus2formSettings.NumberSelected = NumberCHKBX.Checked
-        plus2formSettings.TrendSelected = TrendCHKBX.Checked
-        plus2formSettings.NeedleSelected = NeedleCHKBX.Checked
-        plus2formSettings.BarsSelected = BarsCHKBX.Checked
-        plus2formSettings.DisplayMode = DisplayMode
-        plus2formSettings.StatHours = StatHoursTXT.Text
-        plus2formSettings.StatMin = StatMinTXT.Text
-        plus2formSettings.StatSec = StatSecTXT.Text
+        If MainTabCTRL.SelectedIndex >= 0 Then formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
+        formSettings.NumberSelected = NumberCHKBX.Checked
+        formSettings.TrendSelected = TrendCHKBX.Checked
+        formSettings.NeedleSelected = NeedleCHKBX.Checked
+        formSettings.BarsSelected = BarsCHKBX.Checked
+        formSettings.DisplayMode = DisplayMode
+        formSettings.StatHours = StatHoursTXT.Text
+        formSettings.StatMin = StatMinTXT.Text
+        formSettings.StatSec = StatSecTXT.Text
         ' Duration is stored in seconds. For example, "1", "30", "15" gives 3600 + 1800 + 15 =
         ' 5415. Empty or non-numeric text counts as 0.
-        plus2formSettings.StatDuration = CInt(StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec))
-        plus2formSettings.DirectoryFileStat = SaveStatDir
+        formSettings.StatDuration = CInt(StatPartToDouble(formSettings.StatHours) * 3600 + StatPartToDouble(formSettings.StatMin) * 60 + StatPartToDouble(formSettings.StatSec))
+        formSettings.DirectoryFileStat = SaveStatDir
         ' An index of -1 means nothing is selected, and then no stat mode is stored.
         If StatModeCMB.SelectedIndex >= 0 Then
             ' Power and fit modes (1 and 3) share one stored stat mode, and energy (2) has its
             ' own. Any other mode stores neither.
             If MeasureMode = 1 Or MeasureMode = 3 Then
-                plus2formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
+                formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
             End If
             If MeasureMode = 2 Then
-                plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+                formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
             End If
 
         End If
-        plus2formSettings.AccAccSelected = AccAccCHBX.Checked
-        plus2formSettings.AccNatSelected = AccNaturalCHBX.Checked
+        formSettings.AccAccSelected = AccAccCHBX.Checked
+        formSettings.AccNatSelected = AccNaturalCHBX.Checked
         ' When a graph is Nothing, its entries are left as they were in the settings object.
         If Not TrendGraph Is Nothing Then
-            plus2formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
-            plus2formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
-            plus2formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
-            plus2formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
-            plus2formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
-            plus2formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
-            plus2formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
-            plus2formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
-            plus2formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
-            plus2formSettings.GraphFixedChecked = TrendGraph.FIXED_CHBX.Checked
-            plus2formSettings.GraphScrollingChecked = TrendGraph.SCROLLING_CHBX.Checked
-            plus2formSettings.GraphAutosizingChecked = TrendGraph.AUTOSIZING_CHBX.Checked
-            plus2formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
+            formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
+            formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
+            formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
+            formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
+            formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
+            formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
+            formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
+            formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
+            formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
+            formSettings.GraphFixedChecked = TrendGraph.FIXED_CHBX.Checked
+            formSettings.GraphScrollingChecked = TrendGraph.SCROLLING_CHBX.Checked
+            formSettings.GraphAutosizingChecked = TrendGraph.AUTOSIZING_CHBX.Checked
+            formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
         End If
         If Not EnergyFitChart Is Nothing Then
-            plus2formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
-            plus2formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
-            plus2formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
+            formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
+            formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
+            formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
         End If
-        plus2formSettings.SelectedGain = SelectedGain
-        plus2formSettings.MultiplyFactor = MultiplyFactor
-        plus2formSettings.CalDueCHBX = CalDueCHBX.Checked
-        plus2formSettings.ProcessLimMax = LimitsMaxTXT.Text
-        plus2formSettings.ProcessLimMin = LimitsMINTXT.Text
+        formSettings.SelectedGain = SelectedGain
+        formSettings.MultiplyFactor = MultiplyFactor
+        formSettings.CalDueCHBX = CalDueCHBX.Checked
+        formSettings.ProcessLimMax = LimitsMaxTXT.Text
+        formSettings.ProcessLimMin = LimitsMINTXT.Text
         Settings.Save()
 
     End Sub
-    Private Sub ApplySettingsPlus2Form()
+    Private Sub ApplySettings()
 
         ' The key must be switched before Reload so the values are read for this head and not left
         ' over from a key loaded earlier.
@@ -295,18 +295,18 @@ Partial Public Class PcPlugV2Form
         Settings.Reload()
 
         ' get the form's mySettings object
-        plus2formSettings = CType(Settings, My.MySettings)
+        formSettings = CType(Settings, My.MySettings)
 
         ' apply the saved settings to the form's controls
-        MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected
-        NumberCHKBX.Checked = plus2formSettings.NumberSelected
-        TrendCHKBX.Checked = plus2formSettings.TrendSelected
-        NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
-        BarsCHKBX.Checked = plus2formSettings.BarsSelected
+        MainTabCTRL.SelectedIndex = formSettings.MainTabSelected
+        NumberCHKBX.Checked = formSettings.NumberSelected
+        TrendCHKBX.Checked = formSettings.TrendSelected
+        NeedleCHKBX.Checked = formSettings.NeedleSelected
+        BarsCHKBX.Checked = formSettings.BarsSelected
         ' This only stores the value and does not change any display by itself.
-        DisplayMode = plus2formSettings.DisplayMode
-        AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
-        AccAccCHBX.Checked = plus2formSettings.AccAccSelected
+        DisplayMode = formSettings.DisplayMode
+        AccNaturalCHBX.Checked = formSettings.AccNatSelected
+        AccAccCHBX.Checked = formSettings.AccAccSelected
         ' Natural accumulation turns acceleration off. Every other state, including both boxes
         ' unchecked, turns it on.
         If AccNaturalCHBX.Checked = True Then
@@ -314,27 +314,27 @@ Partial Public Class PcPlugV2Form
         Else
             PowerAccelerationStatus = True
         End If
-        StatHoursTXT.Text = plus2formSettings.StatHours
-        StatMinTXT.Text = plus2formSettings.StatMin
-        StatSecTXT.Text = plus2formSettings.StatSec
+        StatHoursTXT.Text = formSettings.StatHours
+        StatMinTXT.Text = formSettings.StatMin
+        StatSecTXT.Text = formSettings.StatSec
         ' The combo index and StatMode are both taken from the power/fit stat mode.
-        StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
+        StatModeCMB.SelectedIndex = formSettings.PowerFitStatMode
         ' This is the stored total in seconds, not recomputed from the three text boxes.
-        StatDuration = plus2formSettings.StatDuration
-        StatMode = plus2formSettings.PowerFitStatMode
-        SaveStatDir = plus2formSettings.DirectoryFileStat
-        MultiplyFactor = plus2formSettings.MultiplyFactor
+        StatDuration = formSettings.StatDuration
+        StatMode = formSettings.PowerFitStatMode
+        SaveStatDir = formSettings.DirectoryFileStat
+        MultiplyFactor = formSettings.MultiplyFactor
         MulFactorTXT.Text = MultiplyFactor.ToString
-        CalDueCHBX.Checked = plus2formSettings.CalDueCHBX
-        LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
-        LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+        CalDueCHBX.Checked = formSettings.CalDueCHBX
+        LimitsMaxTXT.Text = formSettings.ProcessLimMax
+        LimitsMINTXT.Text = formSettings.ProcessLimMin
         ' This processes pending window messages, including events raised by the control changes
         ' above, before the gain is applied.
         Application.DoEvents()
 
         ' Only gains 1 and 10 exist here. Any saved value other than 1 becomes 10, and Gain and
         ' SelectedGain are always set equal.
-        If plus2formSettings.SelectedGain = 1 Then
+        If formSettings.SelectedGain = 1 Then
             Gain = 1
             SelectedGain = 1
             Range1.CheckState = CheckState.Checked

@@ -30,7 +30,7 @@ Partial Class PcPlugV2Form
 
     Dim PowerAccelerationStatus As Boolean
 
-    Dim plus2formSettings As My.MySettings
+    Dim formSettings As My.MySettings
 
 
 
@@ -714,13 +714,13 @@ Partial Class PcPlugV2Form
 
                         Select Case fl - 1
                             Case 0
-                                plus2formSettings.FixedLambda1 = LambdaCoeffArray(i, 0)
+                                formSettings.FixedLambda1 = LambdaCoeffArray(i, 0)
                             Case 1
-                                plus2formSettings.FixedLambda2 = LambdaCoeffArray(i, 0)
+                                formSettings.FixedLambda2 = LambdaCoeffArray(i, 0)
                             Case 2
-                                plus2formSettings.FixedLambda3 = LambdaCoeffArray(i, 0)
+                                formSettings.FixedLambda3 = LambdaCoeffArray(i, 0)
                             Case 3
-                                plus2formSettings.FixedLambda4 = LambdaCoeffArray(i, 0)
+                                formSettings.FixedLambda4 = LambdaCoeffArray(i, 0)
 
                         End Select
 
@@ -782,37 +782,37 @@ jump:
 
     Private Sub UserLambda1Added(ByVal UserLambda As String)
 
-        plus2formSettings.UserLambda1 = UserLambda
+        formSettings.UserLambda1 = UserLambda
 
     End Sub
 
     Private Sub UserLambda2Added(ByVal UserLambda As String)
 
-        plus2formSettings.UserLambda2 = UserLambda
+        formSettings.UserLambda2 = UserLambda
 
     End Sub
 
     Private Sub UserLambda3Added(ByVal UserLambda As String)
 
-        plus2formSettings.UserLambda3 = UserLambda
+        formSettings.UserLambda3 = UserLambda
 
     End Sub
 
     Private Sub UserLambda4Added(ByVal UserLambda As String)
 
-        plus2formSettings.UserLambda4 = UserLambda
+        formSettings.UserLambda4 = UserLambda
 
     End Sub
 
     Private Sub UserLambda5Added(ByVal UserLambda As String)
 
-        plus2formSettings.UserLambda5 = UserLambda
+        formSettings.UserLambda5 = UserLambda
 
     End Sub
 
     Private Sub UserLambda6Added(ByVal UserLambda As String)
 
-        plus2formSettings.UserLambda6 = UserLambda
+        formSettings.UserLambda6 = UserLambda
 
     End Sub
 
@@ -854,7 +854,7 @@ jump:
 
         End If
 
-        plus2formSettings.SelectedLambda = Lambda
+        formSettings.SelectedLambda = Lambda
 
         If Not PcPlugV2EEPROM1.KEFUN = 9 Then
 

@@ -40,7 +40,7 @@ Partial Public Class PcPlugV2Form
         End If
 
         HeadName = SendSerialCommand("*HEADN:").Substring(2, 8)
-        ' HeadSerial keys the saved settings, so it is read before ApplySettingsPlus2Form.
+        ' HeadSerial keys the saved settings, so it is read before ApplySettings.
         HeadSerial = SendSerialCommand("*SERNU:").Substring(2, 6)
 
         Me.Text = "ORION      Sensor Name: " & HeadName & "  Sensor Serial Number: " & HeadSerial
@@ -108,7 +108,7 @@ Partial Public Class PcPlugV2Form
 
     Public Sub Run()
 
-        ApplySettingsPlus2Form()
+        ApplySettings()
         ' The logging rate the fields show.
         CalcSampling()
         ReadEEPROM()
@@ -118,7 +118,7 @@ Partial Public Class PcPlugV2Form
         MeasureMode = 1
         PowerCHBX.Checked = True
 
-        If plus2formSettings.AccNatSelected Then
+        If formSettings.AccNatSelected Then
             PcPlugV2Samples1.Acceleration = False
             SendSerialCommand("*SLOW:")
             AccStatusLBL.Text = "Response Time: NATURAL"
@@ -131,17 +131,17 @@ Partial Public Class PcPlugV2Form
         End If
 
         ' "-----" marks an empty user wavelength; the button of the saved wavelength is checked.
-        Dim UserLambdas As String() = {plus2formSettings.UserLambda1, plus2formSettings.UserLambda2, plus2formSettings.UserLambda3, plus2formSettings.UserLambda4, plus2formSettings.UserLambda5, plus2formSettings.UserLambda6}
+        Dim UserLambdas As String() = {formSettings.UserLambda1, formSettings.UserLambda2, formSettings.UserLambda3, formSettings.UserLambda4, formSettings.UserLambda5, formSettings.UserLambda6}
         Dim UserLambdaBTNs As CheckBox() = {EditLambdaForm.UserLambdaBTN1, EditLambdaForm.UserLambdaBTN2, EditLambdaForm.UserLambdaBTN3, EditLambdaForm.UserLambdaBTN4, EditLambdaForm.UserLambdaBTN5, EditLambdaForm.UserLambdaBTN6}
         For i As Integer = 0 To 5
             UserLambdaBTNs(i).Text = UserLambdas(i)
             If String.Compare(UserLambdas(i), "-----") <> 0 Then UserLambdaBTNs(i).Enabled = True
         Next
         For Each LambdaBTN As CheckBox In UserLambdaBTNs.Concat(FixedLambdaBTN_Array)
-            If String.Compare(plus2formSettings.SelectedLambda, LambdaBTN.Text) = 0 Then LambdaBTN.Checked = True
+            If String.Compare(formSettings.SelectedLambda, LambdaBTN.Text) = 0 Then LambdaBTN.Checked = True
         Next
 
-        LambdaTextChanged(plus2formSettings.SelectedLambda)
+        LambdaTextChanged(formSettings.SelectedLambda)
 
         SetGainRanges()
         DefineDecimals()
@@ -221,7 +221,7 @@ Partial Public Class PcPlugV2Form
             ' Logging and reading stop before the settings are saved and the meter is closed.
             DataLogging1.StopSave(False)
             StopReadingData()
-            SaveSettingsPlus2Form()
+            SaveSettings()
             FT_Close(COMHandle)
         End If
 
@@ -411,18 +411,18 @@ Partial Public Class PcPlugV2Form
                 TrendGraph.Visible = True
                 TrendGraph.YMinRealD = 0
                 TrendGraph.X_Min = 0
-                TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
-                If plus2formSettings.XCMBOXIndex < 0 Then plus2formSettings.XCMBOXIndex = 4
-                TrendGraph.XXIntervalCMBOX.SelectedIndex = plus2formSettings.XCMBOXIndex
+                TrendGraph.AutosizeCHBX.Checked = formSettings.GraphAutosizeCHBX
+                If formSettings.XCMBOXIndex < 0 Then formSettings.XCMBOXIndex = 4
+                TrendGraph.XXIntervalCMBOX.SelectedIndex = formSettings.XCMBOXIndex
                 TrendGraph.ResetGraphBTN.PerformClick()
                 TrendGraph.BringToFront()
             Else
                 ' Energy and FIT show one point per pulse or measurement.
                 TrendGraph.Visible = False
                 EnergyFitChart.Visible = True
-                EnergyFitChart.AutosizeCHBX.Checked = plus2formSettings.EnergyGraphAutosizeCHBX
-                EnergyFitChart.X_Max = Convert.ToInt16(plus2formSettings.EnergyGraphXmax)
-                EnergyFitChart.X_Min = Convert.ToInt16(plus2formSettings.EnergyGraphXmin)
+                EnergyFitChart.AutosizeCHBX.Checked = formSettings.EnergyGraphAutosizeCHBX
+                EnergyFitChart.X_Max = Convert.ToInt16(formSettings.EnergyGraphXmax)
+                EnergyFitChart.X_Min = Convert.ToInt16(formSettings.EnergyGraphXmin)
                 EnergyFitChart.ResetGraphBTN.PerformClick()
                 EnergyFitChart.BringToFront()
             End If

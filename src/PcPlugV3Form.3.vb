@@ -171,86 +171,86 @@ Partial Public Class PcPlugV3Form
 
 #End Region
 
-    Private Sub SaveSettingsPlus2Form()
+    Private Sub SaveSettings()
 
         ' SettingsKey keeps a separate stored set for each sensor serial. It must be set before
         ' Save so the values go under this sensor.
         Settings.SettingsKey = HeadSerial
 
-        plus2formSettings = CType(Settings, My.MySettings)
+        formSettings = CType(Settings, My.MySettings)
 
         ' An index of -1 means no tab is selected, and the previously stored value is kept.
         If MainTabCTRL.SelectedIndex >= 0 Then
-            plus2formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
+            formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
         End If
 
-        plus2formSettings.NumberSelected = NumberCHKBX.Checked
-        plus2formSettings.TrendSelected = TrendCHKBX.Checked
-        plus2formSettings.NeedleSelected = NeedleCHKBX.Checked
-        plus2formSettings.BarsSelected = BarsCHKBX.Checked
-        plus2formSettings.DisplayMode = DisplayMode
+        formSettings.NumberSelected = NumberCHKBX.Checked
+        formSettings.TrendSelected = TrendCHKBX.Checked
+        formSettings.NeedleSelected = NeedleCHKBX.Checked
+        formSettings.BarsSelected = BarsCHKBX.Checked
+        formSettings.DisplayMode = DisplayMode
 
-        plus2formSettings.StatHours = StatHoursTXT.Text
-        plus2formSettings.StatMin = StatMinTXT.Text
-        plus2formSettings.StatSec = StatSecTXT.Text
+        formSettings.StatHours = StatHoursTXT.Text
+        formSettings.StatMin = StatMinTXT.Text
+        formSettings.StatSec = StatSecTXT.Text
         ' The duration is in seconds. For example, 1 h, 2 min and 3 s gives 3600 + 120 + 3 = 3723.
         ' Fractions are allowed, so 0.5 min adds 30. Blank or non-numeric text counts as 0.
-        plus2formSettings.StatDuration = CInt(StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec))
+        formSettings.StatDuration = CInt(StatPartToDouble(formSettings.StatHours) * 3600 + StatPartToDouble(formSettings.StatMin) * 60 + StatPartToDouble(formSettings.StatSec))
 
-        plus2formSettings.DirectoryFileStat = SaveStatDir
+        formSettings.DirectoryFileStat = SaveStatDir
 
         ' SelectedIndex is -1 when nothing is chosen, and then nothing is stored. Modes 1 and 3
         ' share PowerFitStatMode, while mode 2 keeps its own EnergyStatMode.
         If StatModeCMB.SelectedIndex >= 0 Then
             If MeasureMode = 1 Or MeasureMode = 3 Then
-                plus2formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
+                formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
             End If
             If MeasureMode = 2 Then
-                plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+                formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
             End If
         End If
 
-        plus2formSettings.AccAccSelected = AccAccCHBX.Checked
-        plus2formSettings.AccNatSelected = AccNaturalCHBX.Checked
+        formSettings.AccAccSelected = AccAccCHBX.Checked
+        formSettings.AccNatSelected = AccNaturalCHBX.Checked
 
-        plus2formSettings.Filter50OFF = Filter50OFF.Checked
-        plus2formSettings.Filter50ON = Filter50ON.Checked
+        formSettings.Filter50OFF = Filter50OFF.Checked
+        formSettings.Filter50ON = Filter50ON.Checked
 
         ' The graph objects are Nothing if loading stopped before they were created.
         If TrendGraph IsNot Nothing Then
-            plus2formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
-            plus2formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
-            plus2formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
-            plus2formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
-            plus2formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
-            plus2formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
-            plus2formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
-            plus2formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
-            plus2formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
-            plus2formSettings.GraphFixedChecked = TrendGraph.FIXED_CHBX.Checked
-            plus2formSettings.GraphScrollingChecked = TrendGraph.SCROLLING_CHBX.Checked
-            plus2formSettings.GraphAutosizingChecked = TrendGraph.AUTOSIZING_CHBX.Checked
-            plus2formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
+            formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
+            formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
+            formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
+            formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
+            formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
+            formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
+            formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
+            formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
+            formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
+            formSettings.GraphFixedChecked = TrendGraph.FIXED_CHBX.Checked
+            formSettings.GraphScrollingChecked = TrendGraph.SCROLLING_CHBX.Checked
+            formSettings.GraphAutosizingChecked = TrendGraph.AUTOSIZING_CHBX.Checked
+            formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
         End If
 
         If EnergyFitChart IsNot Nothing Then
-            plus2formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
-            plus2formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
-            plus2formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
+            formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
+            formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
+            formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
         End If
 
-        plus2formSettings.MultiplyFactor = MultiplyFactor
+        formSettings.MultiplyFactor = MultiplyFactor
 
-        plus2formSettings.CalDueCHBX = CalDueCHBX.Checked
+        formSettings.CalDueCHBX = CalDueCHBX.Checked
 
-        plus2formSettings.ProcessLimMax = LimitsMaxTXT.Text
-        plus2formSettings.ProcessLimMin = LimitsMINTXT.Text
+        formSettings.ProcessLimMax = LimitsMaxTXT.Text
+        formSettings.ProcessLimMin = LimitsMINTXT.Text
 
         Settings.Save()
 
     End Sub
 
-    Private Sub ApplySettingsPlus2Form()
+    Private Sub ApplySettings()
 
         ' Reload runs after the key changes so the values come from this sensor's stored set and
         ' not from the ones already in memory.
@@ -258,20 +258,20 @@ Partial Public Class PcPlugV3Form
 
         Settings.Reload()
 
-        plus2formSettings = CType(Settings, My.MySettings)
+        formSettings = CType(Settings, My.MySettings)
 
-        MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected
-        NumberCHKBX.Checked = plus2formSettings.NumberSelected
-        TrendCHKBX.Checked = plus2formSettings.TrendSelected
-        NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
-        BarsCHKBX.Checked = plus2formSettings.BarsSelected
-        DisplayMode = plus2formSettings.DisplayMode
+        MainTabCTRL.SelectedIndex = formSettings.MainTabSelected
+        NumberCHKBX.Checked = formSettings.NumberSelected
+        TrendCHKBX.Checked = formSettings.TrendSelected
+        NeedleCHKBX.Checked = formSettings.NeedleSelected
+        BarsCHKBX.Checked = formSettings.BarsSelected
+        DisplayMode = formSettings.DisplayMode
 
-        AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
-        AccAccCHBX.Checked = plus2formSettings.AccAccSelected
+        AccNaturalCHBX.Checked = formSettings.AccNatSelected
+        AccAccCHBX.Checked = formSettings.AccAccSelected
 
-        Filter50OFF.Checked = plus2formSettings.Filter50OFF
-        Filter50ON.Checked = plus2formSettings.Filter50ON
+        Filter50OFF.Checked = formSettings.Filter50OFF
+        Filter50ON.Checked = formSettings.Filter50ON
 
         ' A checked natural-response box turns acceleration off; any other state turns it on.
         If AccNaturalCHBX.Checked = True Then
@@ -280,19 +280,19 @@ Partial Public Class PcPlugV3Form
             PowerAccelerationStatus = True
         End If
 
-        StatHoursTXT.Text = plus2formSettings.StatHours
-        StatMinTXT.Text = plus2formSettings.StatMin
-        StatSecTXT.Text = plus2formSettings.StatSec
-        StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
-        StatDuration = plus2formSettings.StatDuration
-        StatMode = plus2formSettings.PowerFitStatMode
-        SaveStatDir = plus2formSettings.DirectoryFileStat
-        MultiplyFactor = plus2formSettings.MultiplyFactor
+        StatHoursTXT.Text = formSettings.StatHours
+        StatMinTXT.Text = formSettings.StatMin
+        StatSecTXT.Text = formSettings.StatSec
+        StatModeCMB.SelectedIndex = formSettings.PowerFitStatMode
+        StatDuration = formSettings.StatDuration
+        StatMode = formSettings.PowerFitStatMode
+        SaveStatDir = formSettings.DirectoryFileStat
+        MultiplyFactor = formSettings.MultiplyFactor
         MulFactorTXT.Text = MultiplyFactor.ToString
-        CalDueCHBX.Checked = plus2formSettings.CalDueCHBX
+        CalDueCHBX.Checked = formSettings.CalDueCHBX
 
-        LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
-        LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+        LimitsMaxTXT.Text = formSettings.ProcessLimMax
+        LimitsMINTXT.Text = formSettings.ProcessLimMin
 
         ' This lets pending UI messages from the restored control states be processed before
         ' returning.
@@ -481,7 +481,7 @@ Partial Public Class PcPlugV3Form
             ' while the controls still hold their values.
             DataLogging1.StopSave(False)
             StopReadingData()
-            SaveSettingsPlus2Form()
+            SaveSettings()
             FT_Close(COMHandle)
         End If
 

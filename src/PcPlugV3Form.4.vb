@@ -46,7 +46,7 @@ Partial Public Class PcPlugV3Form
     ''' wavelength, ranges, then the tabs are enabled and reading starts.
     ''' </summary>
     Public Sub Run()
-        ApplySettingsPlus2Form()
+        ApplySettings()
         ReadEEPROM()
         ShowCalibrationDue()
         ShowFilter50()
@@ -56,7 +56,7 @@ Partial Public Class PcPlugV3Form
 
         If MeasureMode = 1 Then SendSerialCommand("*POWER:")
 
-        If plus2formSettings.AccNatSelected Then
+        If formSettings.AccNatSelected Then
             PcPlugV3Samples1.Acceleration = False
             SendSerialCommand("*SLOW:")
             AccStatusLBL.Text = "Response Time: NATURAL"
@@ -70,19 +70,19 @@ Partial Public Class PcPlugV3Form
 
         ' "-----" marks an empty user wavelength slot; only slots holding a value are enabled.
         Dim UserButtons() As CheckBox = {EditLambdaForm.UserLambdaBTN1, EditLambdaForm.UserLambdaBTN2, EditLambdaForm.UserLambdaBTN3, EditLambdaForm.UserLambdaBTN4, EditLambdaForm.UserLambdaBTN5, EditLambdaForm.UserLambdaBTN6}
-        Dim UserLambdas() As String = {plus2formSettings.UserLambda1, plus2formSettings.UserLambda2, plus2formSettings.UserLambda3, plus2formSettings.UserLambda4, plus2formSettings.UserLambda5, plus2formSettings.UserLambda6}
+        Dim UserLambdas() As String = {formSettings.UserLambda1, formSettings.UserLambda2, formSettings.UserLambda3, formSettings.UserLambda4, formSettings.UserLambda5, formSettings.UserLambda6}
         For i = 0 To 5
             UserButtons(i).Text = UserLambdas(i)
             If String.Compare(UserLambdas(i), "-----") <> 0 Then UserButtons(i).Enabled = True
         Next
 
-        LambdaLBL.Text = plus2formSettings.SelectedLambda & "nm"
-        LambdaTXT.Text = "Wavelength: " & plus2formSettings.SelectedLambda & "nm"
-        LambdaSelected(Convert.ToInt16(plus2formSettings.SelectedLambda))
+        LambdaLBL.Text = formSettings.SelectedLambda & "nm"
+        LambdaTXT.Text = "Wavelength: " & formSettings.SelectedLambda & "nm"
+        LambdaSelected(Convert.ToInt16(formSettings.SelectedLambda))
 
         ' The button showing the saved wavelength is checked.
         For Each Button In UserButtons.Concat(FixedLambdaBTN_Array)
-            If String.Compare(plus2formSettings.SelectedLambda, Button.Text) = 0 Then Button.Checked = True
+            If String.Compare(formSettings.SelectedLambda, Button.Text) = 0 Then Button.Checked = True
         Next
 
         SetGainRanges()
@@ -338,14 +338,14 @@ Partial Public Class PcPlugV3Form
         If Trend Then TableLayoutPanel1.Controls.Add(Graphnumber, 0, 0)
         If DisplayMode = 1 Then Number.SetLines()
         If Trend And MeasureMode = 1 Then
-            TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
-            If plus2formSettings.XCMBOXIndex < 0 Then plus2formSettings.XCMBOXIndex = 4
-            TrendGraph.XXIntervalCMBOX.SelectedIndex = plus2formSettings.XCMBOXIndex
+            TrendGraph.AutosizeCHBX.Checked = formSettings.GraphAutosizeCHBX
+            If formSettings.XCMBOXIndex < 0 Then formSettings.XCMBOXIndex = 4
+            TrendGraph.XXIntervalCMBOX.SelectedIndex = formSettings.XCMBOXIndex
             TrendGraph.ResetGraphBTN.PerformClick()
         ElseIf Trend Then
-            EnergyFitChart.AutosizeCHBX.Checked = plus2formSettings.EnergyGraphAutosizeCHBX
-            EnergyFitChart.X_Max = Convert.ToInt16(plus2formSettings.EnergyGraphXmax)
-            EnergyFitChart.X_Min = Convert.ToInt16(plus2formSettings.EnergyGraphXmin)
+            EnergyFitChart.AutosizeCHBX.Checked = formSettings.EnergyGraphAutosizeCHBX
+            EnergyFitChart.X_Max = Convert.ToInt16(formSettings.EnergyGraphXmax)
+            EnergyFitChart.X_Min = Convert.ToInt16(formSettings.EnergyGraphXmin)
             EnergyFitChart.ResetGraphBTN.PerformClick()
         End If
         Application.DoEvents()

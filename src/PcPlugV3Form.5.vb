@@ -776,13 +776,13 @@ Partial Public Class PcPlugV3Form
                             FixedLambdaBTN_Array(FixedLambdaBTN_Array_Index).Enabled = True
                             Select Case FixedLambdaBTN_Array_Index
                                 Case 0
-                                    plus2formSettings.FixedLambda1 = LambdaCoeffArray(i, 0)
+                                    formSettings.FixedLambda1 = LambdaCoeffArray(i, 0)
                                 Case 1
-                                    plus2formSettings.FixedLambda2 = LambdaCoeffArray(i, 0)
+                                    formSettings.FixedLambda2 = LambdaCoeffArray(i, 0)
                                 Case 2
-                                    plus2formSettings.FixedLambda3 = LambdaCoeffArray(i, 0)
+                                    formSettings.FixedLambda3 = LambdaCoeffArray(i, 0)
                                 Case 3
-                                    plus2formSettings.FixedLambda4 = LambdaCoeffArray(i, 0)
+                                    formSettings.FixedLambda4 = LambdaCoeffArray(i, 0)
                             End Select
                             FixedLambdaBTN_Array_Index += 1
                         End If
@@ -838,27 +838,27 @@ Partial Public Class PcPlugV3Form
     End Sub
 
     Private Sub UserLambda1Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda1 = UserLambda
+        formSettings.UserLambda1 = UserLambda
     End Sub
 
     Private Sub UserLambda2Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda2 = UserLambda
+        formSettings.UserLambda2 = UserLambda
     End Sub
 
     Private Sub UserLambda3Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda3 = UserLambda
+        formSettings.UserLambda3 = UserLambda
     End Sub
 
     Private Sub UserLambda4Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda4 = UserLambda
+        formSettings.UserLambda4 = UserLambda
     End Sub
 
     Private Sub UserLambda5Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda5 = UserLambda
+        formSettings.UserLambda5 = UserLambda
     End Sub
 
     Private Sub UserLambda6Added(ByVal UserLambda As String)
-        plus2formSettings.UserLambda6 = UserLambda
+        formSettings.UserLambda6 = UserLambda
     End Sub
 
     Private Sub LambdaTextChanged(ByVal LambdaValue As String)
@@ -890,7 +890,7 @@ Partial Public Class PcPlugV3Form
             CustomPanel4.Invalidate()
         End If
 
-        plus2formSettings.SelectedLambda = Lambda
+        formSettings.SelectedLambda = Lambda
 
         If Not (PcPlugV3EEPROM1.KEFUN = 9) Then
             If Lambda <= InterpolationLambdaMax And Lambda >= InterpolationLambdaMin Then

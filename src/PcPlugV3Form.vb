@@ -123,7 +123,7 @@ Partial Public Class PcPlugV3Form
     ''' Both this field and _settings are MySettings references. A value written through one is seen
     ''' through the other only when both point at the same instance.
     ''' </summary>
-    Dim plus2formSettings As My.MySettings
+    Dim formSettings As My.MySettings
 
     Private LastEnergyFITValue1 As LASTENERGYFITSAMPLE
 

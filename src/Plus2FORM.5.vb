@@ -177,89 +177,89 @@ Partial Public Class Plus2FORM
     ''' <summary>
     ''' Settings are kept per head: the head serial is the settings key.
     ''' </summary>
-    Private Sub SaveSettingsPlus2Form()
+    Private Sub SaveSettings()
         Settings.SettingsKey = Me.HeadSerial
-        plus2formSettings = CType(Settings, My.MySettings)
-        If (Me.MainTabCTRL.SelectedIndex >= 0) Then plus2formSettings.MainTabSelected = Me.MainTabCTRL.SelectedIndex
-        plus2formSettings.NumberSelected = Me.NumberCHKBX.Checked
-        plus2formSettings.TrendSelected = Me.TrendCHKBX.Checked
-        plus2formSettings.NeedleSelected = Me.NeedleCHKBX.Checked
-        plus2formSettings.BarsSelected = Me.BarsCHKBX.Checked
-        plus2formSettings.DisplayMode = Me.DisplayMode
+        formSettings = CType(Settings, My.MySettings)
+        If (Me.MainTabCTRL.SelectedIndex >= 0) Then formSettings.MainTabSelected = Me.MainTabCTRL.SelectedIndex
+        formSettings.NumberSelected = Me.NumberCHKBX.Checked
+        formSettings.TrendSelected = Me.TrendCHKBX.Checked
+        formSettings.NeedleSelected = Me.NeedleCHKBX.Checked
+        formSettings.BarsSelected = Me.BarsCHKBX.Checked
+        formSettings.DisplayMode = Me.DisplayMode
 
-        plus2formSettings.StatHours = Me.StatHoursTXT.Text
-        plus2formSettings.StatMin = Me.StatMinTXT.Text
-        plus2formSettings.StatSec = Me.StatSecTXT.Text
-        plus2formSettings.StatDuration = StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec)
-        plus2formSettings.DirectoryFileStat = Me.SaveStatDir
+        formSettings.StatHours = Me.StatHoursTXT.Text
+        formSettings.StatMin = Me.StatMinTXT.Text
+        formSettings.StatSec = Me.StatSecTXT.Text
+        formSettings.StatDuration = StatPartToDouble(formSettings.StatHours) * 3600 + StatPartToDouble(formSettings.StatMin) * 60 + StatPartToDouble(formSettings.StatSec)
+        formSettings.DirectoryFileStat = Me.SaveStatDir
 
         If (Me.StatModeCMB.SelectedIndex >= 0) Then
             ' Power and FIT share one statistics mode, energy keeps its own.
-            If Me.MeasureMode = 1 Or Me.MeasureMode = 3 Then plus2formSettings.PowerFitStatMode = Me.StatModeCMB.SelectedIndex
-            If Me.MeasureMode = 2 Then plus2formSettings.EnergyStatMode = Me.StatModeCMB.SelectedIndex
+            If Me.MeasureMode = 1 Or Me.MeasureMode = 3 Then formSettings.PowerFitStatMode = Me.StatModeCMB.SelectedIndex
+            If Me.MeasureMode = 2 Then formSettings.EnergyStatMode = Me.StatModeCMB.SelectedIndex
         End If
 
-        plus2formSettings.AccAccSelected = Me.AccAccCHBX.Checked
-        plus2formSettings.AccNatSelected = Me.AccNaturalCHBX.Checked
+        formSettings.AccAccSelected = Me.AccAccCHBX.Checked
+        formSettings.AccNatSelected = Me.AccNaturalCHBX.Checked
 
         If Not (Me.TrendGraph Is Nothing) Then
-            plus2formSettings.GraphYMax = Me.TrendGraph.YMax_TXTBX.Text
-            plus2formSettings.GraphYMin = Me.TrendGraph.YMin_TXTBX.Text
-            plus2formSettings.GraphXMinHour = Me.TrendGraph.GraphXMinH_TXT.Text
-            plus2formSettings.GraphXMinMin = Me.TrendGraph.GraphXMinM_TXT.Text
-            plus2formSettings.GraphXMinSec = Me.TrendGraph.GraphXMinS_TXT.Text
-            plus2formSettings.GraphXMaxHour = Me.TrendGraph.GraphXMaxH_TXT.Text
-            plus2formSettings.GraphXMaxMin = Me.TrendGraph.GraphXMaxM_TXT.Text
-            plus2formSettings.GraphXMaxSec = Me.TrendGraph.GraphXMaxS_TXT.Text
-            plus2formSettings.GraphAutosizeCHBX = Me.TrendGraph.AutosizeCHBX.Checked
-            plus2formSettings.GraphFixedChecked = Me.TrendGraph.FIXED_CHBX.Checked
-            plus2formSettings.GraphScrollingChecked = Me.TrendGraph.SCROLLING_CHBX.Checked
-            plus2formSettings.GraphAutosizingChecked = Me.TrendGraph.AUTOSIZING_CHBX.Checked
-            plus2formSettings.XCMBOXIndex = Me.TrendGraph.XXIntervalCMBOX.SelectedIndex
+            formSettings.GraphYMax = Me.TrendGraph.YMax_TXTBX.Text
+            formSettings.GraphYMin = Me.TrendGraph.YMin_TXTBX.Text
+            formSettings.GraphXMinHour = Me.TrendGraph.GraphXMinH_TXT.Text
+            formSettings.GraphXMinMin = Me.TrendGraph.GraphXMinM_TXT.Text
+            formSettings.GraphXMinSec = Me.TrendGraph.GraphXMinS_TXT.Text
+            formSettings.GraphXMaxHour = Me.TrendGraph.GraphXMaxH_TXT.Text
+            formSettings.GraphXMaxMin = Me.TrendGraph.GraphXMaxM_TXT.Text
+            formSettings.GraphXMaxSec = Me.TrendGraph.GraphXMaxS_TXT.Text
+            formSettings.GraphAutosizeCHBX = Me.TrendGraph.AutosizeCHBX.Checked
+            formSettings.GraphFixedChecked = Me.TrendGraph.FIXED_CHBX.Checked
+            formSettings.GraphScrollingChecked = Me.TrendGraph.SCROLLING_CHBX.Checked
+            formSettings.GraphAutosizingChecked = Me.TrendGraph.AUTOSIZING_CHBX.Checked
+            formSettings.XCMBOXIndex = Me.TrendGraph.XXIntervalCMBOX.SelectedIndex
         End If
 
         If Not (Me.EnergyFitChart Is Nothing) Then
-            plus2formSettings.EnergyGraphAutosizeCHBX = Me.EnergyFitChart.AutosizeCHBX.Checked
-            plus2formSettings.EnergyGraphXmin = Me.EnergyFitChart.XMin_TXT.Text
-            plus2formSettings.EnergyGraphXmax = Me.EnergyFitChart.XMax_TXT.Text
+            formSettings.EnergyGraphAutosizeCHBX = Me.EnergyFitChart.AutosizeCHBX.Checked
+            formSettings.EnergyGraphXmin = Me.EnergyFitChart.XMin_TXT.Text
+            formSettings.EnergyGraphXmax = Me.EnergyFitChart.XMax_TXT.Text
         End If
 
-        plus2formSettings.MultiplyFactor = Me.MultiplyFactor
-        plus2formSettings.CalDueCHBX = Me.CalDueCHBX.Checked
-        plus2formSettings.ProcessLimMax = Me.LimitsMaxTXT.Text
-        plus2formSettings.ProcessLimMin = Me.LimitsMINTXT.Text
+        formSettings.MultiplyFactor = Me.MultiplyFactor
+        formSettings.CalDueCHBX = Me.CalDueCHBX.Checked
+        formSettings.ProcessLimMax = Me.LimitsMaxTXT.Text
+        formSettings.ProcessLimMin = Me.LimitsMINTXT.Text
 
         Settings.Save()
     End Sub
 
-    Private Sub ApplySettingsPlus2Form()
+    Private Sub ApplySettings()
         Settings.SettingsKey = Me.HeadSerial
         Settings.Reload()
-        plus2formSettings = CType(Settings, My.MySettings)
-        Me.MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected
-        Me.NumberCHKBX.Checked = plus2formSettings.NumberSelected
-        Me.TrendCHKBX.Checked = plus2formSettings.TrendSelected
-        Me.NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
-        Me.BarsCHKBX.Checked = plus2formSettings.BarsSelected
-        Me.DisplayMode = plus2formSettings.DisplayMode
-        Me.AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
-        Me.AccAccCHBX.Checked = plus2formSettings.AccAccSelected
+        formSettings = CType(Settings, My.MySettings)
+        Me.MainTabCTRL.SelectedIndex = formSettings.MainTabSelected
+        Me.NumberCHKBX.Checked = formSettings.NumberSelected
+        Me.TrendCHKBX.Checked = formSettings.TrendSelected
+        Me.NeedleCHKBX.Checked = formSettings.NeedleSelected
+        Me.BarsCHKBX.Checked = formSettings.BarsSelected
+        Me.DisplayMode = formSettings.DisplayMode
+        Me.AccNaturalCHBX.Checked = formSettings.AccNatSelected
+        Me.AccAccCHBX.Checked = formSettings.AccAccSelected
         If (Me.AccNaturalCHBX.Checked = True) Then Me.PowerAccelerationStatus = False Else Me.PowerAccelerationStatus = True
 
-        Me.StatHoursTXT.Text = plus2formSettings.StatHours
-        Me.StatMinTXT.Text = plus2formSettings.StatMin
-        Me.StatSecTXT.Text = plus2formSettings.StatSec
-        Me.StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
-        StatDuration = plus2formSettings.StatDuration
-        StatMode = plus2formSettings.PowerFitStatMode
-        SaveStatDir = plus2formSettings.DirectoryFileStat
+        Me.StatHoursTXT.Text = formSettings.StatHours
+        Me.StatMinTXT.Text = formSettings.StatMin
+        Me.StatSecTXT.Text = formSettings.StatSec
+        Me.StatModeCMB.SelectedIndex = formSettings.PowerFitStatMode
+        StatDuration = formSettings.StatDuration
+        StatMode = formSettings.PowerFitStatMode
+        SaveStatDir = formSettings.DirectoryFileStat
 
-        MultiplyFactor = plus2formSettings.MultiplyFactor
+        MultiplyFactor = formSettings.MultiplyFactor
         MulFactorTXT.Text = MultiplyFactor.ToString()
 
-        Me.CalDueCHBX.Checked = plus2formSettings.CalDueCHBX
-        Me.LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
-        Me.LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+        Me.CalDueCHBX.Checked = formSettings.CalDueCHBX
+        Me.LimitsMaxTXT.Text = formSettings.ProcessLimMax
+        Me.LimitsMINTXT.Text = formSettings.ProcessLimMin
 
         Application.DoEvents()
     End Sub
@@ -423,7 +423,7 @@ Partial Public Class Plus2FORM
         If GlobalErrorFlag = False Then
             DataLogging1.StopSave(False)
             StopReadingData()
-            SaveSettingsPlus2Form()
+            SaveSettings()
             SendSerialCommand("*BLON:")
             FT_Close(COMHandle)
         End If
@@ -462,13 +462,13 @@ Partial Public Class Plus2FORM
 #End Region
 
     Public Sub Run()
-        ApplySettingsPlus2Form()
+        ApplySettings()
         ReadEEPROM()
         System.Threading.Thread.Sleep(500)
         Application.DoEvents()
         SetMeasurementMode()
 
-        If plus2formSettings.AccNatSelected Then
+        If formSettings.AccNatSelected Then
             Me.Plus2Samples1.Acceleration = False
             SendSerialCommand("*SLOW:")
             Me.AccStatusLBL.Text = "Response Time: NATURAL"
@@ -482,17 +482,17 @@ Partial Public Class Plus2FORM
 
         ' "-----" marks an empty user wavelength.
         Dim UserBTN As CheckBox() = {EditLambdaForm.UserLambdaBTN1, EditLambdaForm.UserLambdaBTN2, EditLambdaForm.UserLambdaBTN3, EditLambdaForm.UserLambdaBTN4, EditLambdaForm.UserLambdaBTN5, EditLambdaForm.UserLambdaBTN6}
-        Dim UserLambda As String() = {plus2formSettings.UserLambda1, plus2formSettings.UserLambda2, plus2formSettings.UserLambda3, plus2formSettings.UserLambda4, plus2formSettings.UserLambda5, plus2formSettings.UserLambda6}
+        Dim UserLambda As String() = {formSettings.UserLambda1, formSettings.UserLambda2, formSettings.UserLambda3, formSettings.UserLambda4, formSettings.UserLambda5, formSettings.UserLambda6}
         For i = 0 To 5
             UserBTN(i).Text = UserLambda(i)
             If String.Compare(UserLambda(i), "-----") <> 0 Then UserBTN(i).Enabled = True
         Next
 
-        Me.LambdaLBL.Text = plus2formSettings.SelectedLambda & "nm"
-        Me.LambdaTXT.Text = "Wavelength: " & plus2formSettings.SelectedLambda & "nm"
-        LambdaSelected(Convert.ToInt16(plus2formSettings.SelectedLambda))
+        Me.LambdaLBL.Text = formSettings.SelectedLambda & "nm"
+        Me.LambdaTXT.Text = "Wavelength: " & formSettings.SelectedLambda & "nm"
+        LambdaSelected(Convert.ToInt16(formSettings.SelectedLambda))
         For Each Btn In UserBTN.Concat(FixedLambdaBTN_Array)
-            If String.Compare(plus2formSettings.SelectedLambda, Btn.Text) = 0 Then Btn.Checked = True
+            If String.Compare(formSettings.SelectedLambda, Btn.Text) = 0 Then Btn.Checked = True
         Next
 
         SetGainRanges()
@@ -771,16 +771,16 @@ Partial Public Class Plus2FORM
         If TrendGraph.Visible Then
             TrendGraph.YMinRealD = 0
             TrendGraph.X_Min = 0
-            TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
-            If plus2formSettings.XCMBOXIndex < 0 Then plus2formSettings.XCMBOXIndex = 4
-            TrendGraph.XXIntervalCMBOX.SelectedIndex = plus2formSettings.XCMBOXIndex
+            TrendGraph.AutosizeCHBX.Checked = formSettings.GraphAutosizeCHBX
+            If formSettings.XCMBOXIndex < 0 Then formSettings.XCMBOXIndex = 4
+            TrendGraph.XXIntervalCMBOX.SelectedIndex = formSettings.XCMBOXIndex
             TrendGraph.ResetGraphBTN.PerformClick()
             TrendGraph.BringToFront()
         End If
         If EnergyFitChart.Visible Then
-            EnergyFitChart.AutosizeCHBX.Checked = plus2formSettings.EnergyGraphAutosizeCHBX
-            EnergyFitChart.X_Max = Convert.ToInt16(plus2formSettings.EnergyGraphXmax)
-            EnergyFitChart.X_Min = Convert.ToInt16(plus2formSettings.EnergyGraphXmin)
+            EnergyFitChart.AutosizeCHBX.Checked = formSettings.EnergyGraphAutosizeCHBX
+            EnergyFitChart.X_Max = Convert.ToInt16(formSettings.EnergyGraphXmax)
+            EnergyFitChart.X_Min = Convert.ToInt16(formSettings.EnergyGraphXmin)
             EnergyFitChart.ResetGraphBTN.PerformClick()
             EnergyFitChart.BringToFront()
         End If

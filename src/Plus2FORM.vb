@@ -71,7 +71,7 @@ Partial Public Class Plus2FORM
     ''' </summary>
     Dim FixedLambdaBTN_Array() As CheckBox
     Dim PowerAccelerationStatus As Boolean
-    Dim plus2formSettings As My.MySettings
+    Dim formSettings As My.MySettings
     Dim LastEnergyFITValue1 As LASTENERGYFITSAMPLE
 
     Dim Plus2_Status As PLUS2STATUS
@@ -92,7 +92,7 @@ Partial Public Class Plus2FORM
 
 
     ''' <summary>
-    ''' This is a separate field from plus2formSettings. The two point to the same settings object
+    ''' This is a separate field from formSettings. The two point to the same settings object
     ''' only if both are assigned the same instance.
     ''' </summary>
     Dim _settings As My.MySettings

@@ -61,12 +61,12 @@ Partial Public Class Plus2FORMOLD
         Plus2Samples1OLD.StatCTRL = StatisticsCTRL1
 
         AddHandler EditLambdaFormOLD.LambdaTextchanged, AddressOf LambdaTextChanged
-        AddHandler EditLambdaFormOLD.UserLambda1Added, Sub(UserLambda) plus2formSettings.UserLambda1 = UserLambda
-        AddHandler EditLambdaFormOLD.UserLambda2Added, Sub(UserLambda) plus2formSettings.UserLambda2 = UserLambda
-        AddHandler EditLambdaFormOLD.UserLambda3Added, Sub(UserLambda) plus2formSettings.UserLambda3 = UserLambda
-        AddHandler EditLambdaFormOLD.UserLambda4Added, Sub(UserLambda) plus2formSettings.UserLambda4 = UserLambda
-        AddHandler EditLambdaFormOLD.UserLambda5Added, Sub(UserLambda) plus2formSettings.UserLambda5 = UserLambda
-        AddHandler EditLambdaFormOLD.UserLambda6Added, Sub(UserLambda) plus2formSettings.UserLambda6 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda1Added, Sub(UserLambda) formSettings.UserLambda1 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda2Added, Sub(UserLambda) formSettings.UserLambda2 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda3Added, Sub(UserLambda) formSettings.UserLambda3 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda4Added, Sub(UserLambda) formSettings.UserLambda4 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda5Added, Sub(UserLambda) formSettings.UserLambda5 = UserLambda
+        AddHandler EditLambdaFormOLD.UserLambda6Added, Sub(UserLambda) formSettings.UserLambda6 = UserLambda
         AddHandler Plus2Samples1OLD.SetLedColorEnergy, AddressOf SetLedColorEnergy
         AddHandler Plus2Samples1OLD.SetLedColorFIT, AddressOf SetLedColorFIT
         AddHandler Plus2Samples1OLD.DeviceDisconnected, AddressOf DeviceDisconnected
@@ -87,14 +87,14 @@ Partial Public Class Plus2FORMOLD
     End Sub
 
     Public Sub Run()
-        ApplySettingsPlus2Form()
+        ApplySettings()
         ReadEEPROM()
         Thread.Sleep(500)
         Application.DoEvents()
         SetMeasurementMode()
         SendSerialCommand("*POWER:")
 
-        If plus2formSettings.AccNatSelected Then
+        If formSettings.AccNatSelected Then
             Plus2Samples1OLD.Acceleration = False
             SendSerialCommand("*SLOW:")
             AccStatusLBL.Text = "Response Time: NATURAL"
@@ -108,12 +108,12 @@ Partial Public Class Plus2FORMOLD
 
         ' The user wavelengths and the one selected are this head's saved ones.
         Dim UserButtons As CheckBox() = {EditLambdaFormOLD.UserLambdaBTN1, EditLambdaFormOLD.UserLambdaBTN2, EditLambdaFormOLD.UserLambdaBTN3, EditLambdaFormOLD.UserLambdaBTN4, EditLambdaFormOLD.UserLambdaBTN5, EditLambdaFormOLD.UserLambdaBTN6}
-        Dim UserLambdas As String() = {plus2formSettings.UserLambda1, plus2formSettings.UserLambda2, plus2formSettings.UserLambda3, plus2formSettings.UserLambda4, plus2formSettings.UserLambda5, plus2formSettings.UserLambda6}
+        Dim UserLambdas As String() = {formSettings.UserLambda1, formSettings.UserLambda2, formSettings.UserLambda3, formSettings.UserLambda4, formSettings.UserLambda5, formSettings.UserLambda6}
         For i As Integer = 0 To 5
             UserButtons(i).Text = UserLambdas(i)
             UserButtons(i).Enabled = UserLambdas(i) <> "-----"
         Next
-        Dim SelectedLambda As String = plus2formSettings.SelectedLambda
+        Dim SelectedLambda As String = formSettings.SelectedLambda
         LambdaTextChanged(SelectedLambda)
         For Each Btn In UserButtons.Concat({EditLambdaFormOLD.FixedLambdaBTN1, EditLambdaFormOLD.FixedLambdaBTN2, EditLambdaFormOLD.FixedLambdaBTN3, EditLambdaFormOLD.FixedLambdaBTN4})
             Btn.Checked = Btn.Text = SelectedLambda
@@ -191,7 +191,7 @@ Partial Public Class Plus2FORMOLD
         If GlobalErrorFlag = False Then
             DataLogging1.StopSave(False)
             StopReadingData()
-            SaveSettingsPlus2Form()
+            SaveSettings()
             SendSerialCommand("*BLON:")
             FT_Close(COMHandle)
         End If
@@ -341,8 +341,8 @@ Partial Public Class Plus2FORMOLD
         TableLayoutPanel1.ColumnStyles(0).Width = If(DisplayMode = 2, 310, 0)
         If DisplayMode = 1 Then Number.SetLines()
         If DisplayMode = 2 And MeasureMode = 1 Then
-            TrendGraph.AutosizeCHBX.Checked = plus2formSettings.GraphAutosizeCHBX
-            TrendGraph.XXIntervalCMBOX.SelectedIndex = If(plus2formSettings.XCMBOXIndex < 0, 4, plus2formSettings.XCMBOXIndex)
+            TrendGraph.AutosizeCHBX.Checked = formSettings.GraphAutosizeCHBX
+            TrendGraph.XXIntervalCMBOX.SelectedIndex = If(formSettings.XCMBOXIndex < 0, 4, formSettings.XCMBOXIndex)
             TrendGraph.ResetGraphBTN.PerformClick()
         End If
         Application.DoEvents()

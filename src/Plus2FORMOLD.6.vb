@@ -188,7 +188,7 @@ Partial Public Class Plus2FORMOLD
         CustomPanel4.BackColor2 = CustomPanel4.BackColor
         LambdaTXT.BackColor = CustomPanel4.BackColor
         CustomPanel4.Invalidate()
-        plus2formSettings.SelectedLambda = Lambda
+        formSettings.SelectedLambda = Lambda
         Dim Points = Enumerable.Range(0, 6).Where(Function(k) LambdaCoeffArray(k) <> 0).OrderBy(Function(k) LambdaNominal(k)).ToArray()
         If Lambda >= InterpolationLambdaMin And Lambda <= InterpolationLambdaMax Then
             For k As Integer = 1 To Points.Length - 1

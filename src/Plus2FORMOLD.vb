@@ -77,7 +77,7 @@ Partial Public Class Plus2FORMOLD
     Private newpoint As System.Drawing.Point
     Private oldpos As Integer
 
-    Private plus2formSettings As My.MySettings
+    Private formSettings As My.MySettings
 
     Private LastEnergyFITValue1 As LASTENERGYFITSAMPLE
 
@@ -104,7 +104,7 @@ Partial Public Class Plus2FORMOLD
     Public Event Head_Disconnected As Head_DisconnectedEventHandler
 
     ''' <summary>
-    ''' _settings and plus2formSettings are two separate My.MySettings fields, so code that reads
+    ''' _settings and formSettings are two separate My.MySettings fields, so code that reads
     ''' one does not see an assignment made to the other.
     ''' </summary>
     Private _settings As My.MySettings

@@ -191,7 +191,7 @@ Partial Public Class Plus2FORMOLD
 
 #Region "USER SETTINGS"
 
-    Private Sub SaveSettingsPlus2Form()
+    Private Sub SaveSettings()
 
         ' Settings are stored under the head serial, so each head keeps its own section; Save
         ' below writes to whichever key is set at that moment.
@@ -199,100 +199,100 @@ Partial Public Class Plus2FORMOLD
 
         ' This holds the same instance as Settings, typed so the named settings can be used;
         ' writes through either name land in one object.
-        plus2formSettings = Settings
+        formSettings = Settings
 
         ' Niente da registrare se abbiamo rimosso tutte le pagine al file
         If (Not MainTabCTRL.SelectedIndex < 0) Then
-            plus2formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
+            formSettings.MainTabSelected = MainTabCTRL.SelectedIndex
         End If
-        plus2formSettings.NumberSelected = NumberCHKBX.Checked
-        plus2formSettings.TrendSelected = TrendCHKBX.Checked
-        plus2formSettings.NeedleSelected = NeedleCHKBX.Checked
-        plus2formSettings.BarsSelected = BarsCHKBX.Checked
+        formSettings.NumberSelected = NumberCHKBX.Checked
+        formSettings.TrendSelected = TrendCHKBX.Checked
+        formSettings.NeedleSelected = NeedleCHKBX.Checked
+        formSettings.BarsSelected = BarsCHKBX.Checked
 
-        plus2formSettings.DisplayMode = DisplayMode
+        formSettings.DisplayMode = DisplayMode
 
-        plus2formSettings.StatHours = StatHoursTXT.Text
-        plus2formSettings.StatMin = StatMinTXT.Text
-        plus2formSettings.StatSec = StatSecTXT.Text
+        formSettings.StatHours = StatHoursTXT.Text
+        formSettings.StatMin = StatMinTXT.Text
+        formSettings.StatSec = StatSecTXT.Text
         ' Total statistics time in seconds, e.g. 1 h, 2 min, 3 s gives 3600 + 120 + 3 = 3723;
         ' text in these boxes that is empty or not numeric counts as 0.
-        plus2formSettings.StatDuration = StatPartToDouble(plus2formSettings.StatHours) * 3600 + StatPartToDouble(plus2formSettings.StatMin) * 60 + StatPartToDouble(plus2formSettings.StatSec)
-        plus2formSettings.DirectoryFileStat = SaveStatDir
+        formSettings.StatDuration = StatPartToDouble(formSettings.StatHours) * 3600 + StatPartToDouble(formSettings.StatMin) * 60 + StatPartToDouble(formSettings.StatSec)
+        formSettings.DirectoryFileStat = SaveStatDir
 
         ' Each measure mode has its own stat-mode slot: modes 1 and 3 share the power slot, mode 2
         ' uses the energy slot, and mode 0 stores nothing.
         If Not StatModeCMB.SelectedIndex < 0 Then
 
             If MeasureMode = 1 Or MeasureMode = 3 Then
-                plus2formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
+                formSettings.PowerFitStatMode = StatModeCMB.SelectedIndex
             End If
 
             If MeasureMode = 2 Then
-                plus2formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
+                formSettings.EnergyStatMode = StatModeCMB.SelectedIndex
             End If
 
         End If
 
-        plus2formSettings.AccAccSelected = AccAccCHBX.Checked
-        plus2formSettings.AccNatSelected = AccNaturalCHBX.Checked
+        formSettings.AccAccSelected = AccAccCHBX.Checked
+        formSettings.AccNatSelected = AccNaturalCHBX.Checked
 
 #Region " GRAPH MODIFICATION"
 
         ' When a graph control is absent its block is skipped, and the values already held in the
         ' settings object are saved unchanged.
         If Not TrendGraph Is Nothing Then
-            plus2formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
-            plus2formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
-            plus2formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
-            plus2formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
-            plus2formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
+            formSettings.GraphYMax = TrendGraph.YMax_TXTBX.Text
+            formSettings.GraphYMin = TrendGraph.YMin_TXTBX.Text
+            formSettings.GraphXMinHour = TrendGraph.GraphXMinH_TXT.Text
+            formSettings.GraphXMinMin = TrendGraph.GraphXMinM_TXT.Text
+            formSettings.GraphXMinSec = TrendGraph.GraphXMinS_TXT.Text
 
-            plus2formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
-            plus2formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
-            plus2formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
+            formSettings.GraphXMaxHour = TrendGraph.GraphXMaxH_TXT.Text
+            formSettings.GraphXMaxMin = TrendGraph.GraphXMaxM_TXT.Text
+            formSettings.GraphXMaxSec = TrendGraph.GraphXMaxS_TXT.Text
 
-            plus2formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
-            plus2formSettings.GraphFixedChecked = TrendGraph.FIXED_CHBX.Checked
-            plus2formSettings.GraphScrollingChecked = TrendGraph.SCROLLING_CHBX.Checked
-            plus2formSettings.GraphAutosizingChecked = TrendGraph.AUTOSIZING_CHBX.Checked
-            plus2formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
+            formSettings.GraphAutosizeCHBX = TrendGraph.AutosizeCHBX.Checked
+            formSettings.GraphFixedChecked = TrendGraph.FIXED_CHBX.Checked
+            formSettings.GraphScrollingChecked = TrendGraph.SCROLLING_CHBX.Checked
+            formSettings.GraphAutosizingChecked = TrendGraph.AUTOSIZING_CHBX.Checked
+            formSettings.XCMBOXIndex = TrendGraph.XXIntervalCMBOX.SelectedIndex
         End If
 
         If Not EnergyFitChart Is Nothing Then
-            plus2formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
-            plus2formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
-            plus2formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
+            formSettings.EnergyGraphAutosizeCHBX = EnergyFitChart.AutosizeCHBX.Checked
+            formSettings.EnergyGraphXmin = EnergyFitChart.XMin_TXT.Text
+            formSettings.EnergyGraphXmax = EnergyFitChart.XMax_TXT.Text
         End If
 
 #End Region
 
-        plus2formSettings.MultiplyFactor = MultiplyFactor
-        plus2formSettings.ProcessLimMax = LimitsMaxTXT.Text
-        plus2formSettings.ProcessLimMin = LimitsMINTXT.Text
+        formSettings.MultiplyFactor = MultiplyFactor
+        formSettings.ProcessLimMax = LimitsMaxTXT.Text
+        formSettings.ProcessLimMin = LimitsMINTXT.Text
 
         ' Only this call persists the values; assignments above stay in memory until it runs.
         Settings.Save()
 
     End Sub
 
-    Private Sub ApplySettingsPlus2Form()
+    Private Sub ApplySettings()
 
         ' The key must be set before Reload, and Reload must run before any read, so the values
         ' come from this head's stored section and not from the cached values of a head loaded
         ' earlier on the same instance.
         Settings.SettingsKey = HeadSerial
         Settings.Reload()
-        plus2formSettings = Settings
+        formSettings = Settings
 
-        MainTabCTRL.SelectedIndex = plus2formSettings.MainTabSelected
-        NumberCHKBX.Checked = plus2formSettings.NumberSelected
-        TrendCHKBX.Checked = plus2formSettings.TrendSelected
-        NeedleCHKBX.Checked = plus2formSettings.NeedleSelected
-        BarsCHKBX.Checked = plus2formSettings.BarsSelected
-        DisplayMode = plus2formSettings.DisplayMode
-        AccNaturalCHBX.Checked = plus2formSettings.AccNatSelected
-        AccAccCHBX.Checked = plus2formSettings.AccAccSelected
+        MainTabCTRL.SelectedIndex = formSettings.MainTabSelected
+        NumberCHKBX.Checked = formSettings.NumberSelected
+        TrendCHKBX.Checked = formSettings.TrendSelected
+        NeedleCHKBX.Checked = formSettings.NeedleSelected
+        BarsCHKBX.Checked = formSettings.BarsSelected
+        DisplayMode = formSettings.DisplayMode
+        AccNaturalCHBX.Checked = formSettings.AccNatSelected
+        AccAccCHBX.Checked = formSettings.AccAccSelected
 
         ' Acceleration is on whenever natural mode is unchecked, so this must follow the checkbox
         ' restore above.
@@ -301,17 +301,17 @@ Partial Public Class Plus2FORMOLD
         Else : PowerAccelerationStatus = True
         End If
 
-        StatHoursTXT.Text = plus2formSettings.StatHours
-        StatMinTXT.Text = plus2formSettings.StatMin
-        StatSecTXT.Text = plus2formSettings.StatSec
-        StatModeCMB.SelectedIndex = plus2formSettings.PowerFitStatMode
-        StatDuration = plus2formSettings.StatDuration
-        StatMode = plus2formSettings.PowerFitStatMode
-        SaveStatDir = plus2formSettings.DirectoryFileStat
-        MultiplyFactor = plus2formSettings.MultiplyFactor
+        StatHoursTXT.Text = formSettings.StatHours
+        StatMinTXT.Text = formSettings.StatMin
+        StatSecTXT.Text = formSettings.StatSec
+        StatModeCMB.SelectedIndex = formSettings.PowerFitStatMode
+        StatDuration = formSettings.StatDuration
+        StatMode = formSettings.PowerFitStatMode
+        SaveStatDir = formSettings.DirectoryFileStat
+        MultiplyFactor = formSettings.MultiplyFactor
         MulFactorTXT.Text = MultiplyFactor.ToString
-        LimitsMaxTXT.Text = plus2formSettings.ProcessLimMax
-        LimitsMINTXT.Text = plus2formSettings.ProcessLimMin
+        LimitsMaxTXT.Text = formSettings.ProcessLimMax
+        LimitsMINTXT.Text = formSettings.ProcessLimMin
 
 
         ' Lets queued messages from the control changes above be processed before returning.
