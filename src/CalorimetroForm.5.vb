@@ -387,8 +387,8 @@ Partial Public Class CalorimetroForm
         ' CopyFromScreen captures whatever is on screen within the window's bounds.
         Dim bnd As Rectangle = Me.Bounds
         Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
-        Using grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
-            grahp.CopyFromScreen(bnd.Location, New Point(0, 0), bnd.Size)
+        Using g As Graphics = Graphics.FromImage(ScreenShotbmp)
+            g.CopyFromScreen(bnd.Location, New Point(0, 0), bnd.Size)
         End Using
         SaveScreenShotDialog = New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True}
         If SaveScreenShotDialog.ShowDialog() = DialogResult.OK AndAlso SaveScreenShotDialog.FileName <> "" Then

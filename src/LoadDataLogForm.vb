@@ -681,10 +681,10 @@ Public Class LoadDataLogForm
         Dim bnd As Rectangle = Me.Bounds
         If Me.ScreenShotbmp IsNot Nothing Then Me.ScreenShotbmp.Dispose()
         Me.ScreenShotbmp = New Bitmap(bnd.Width, bnd.Height)
-        Dim grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
-        grahp.CopyFromScreen(New System.Drawing.Point(bnd.Left, bnd.Top), New System.Drawing.Point(0, 0), bnd.Size)
-        grahp.Flush()
-        grahp.Dispose()
+        Dim g As Graphics = Graphics.FromImage(ScreenShotbmp)
+        g.CopyFromScreen(New System.Drawing.Point(bnd.Left, bnd.Top), New System.Drawing.Point(0, 0), bnd.Size)
+        g.Flush()
+        g.Dispose()
         Me.Label6.Visible = True
         Me.DateLBL.Visible = True
         Me.Label2.Visible = True

@@ -303,8 +303,8 @@ Partial Public Class PLUS2_64_Form
     ''' </summary>
     Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ScreenShotBTN.Click
         Dim ScreenShotbmp As New Bitmap(Bounds.Width, Bounds.Height)
-        Using grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
-            grahp.CopyFromScreen(Bounds.Location, Point.Empty, Bounds.Size)
+        Using g As Graphics = Graphics.FromImage(ScreenShotbmp)
+            g.CopyFromScreen(Bounds.Location, Point.Empty, Bounds.Size)
         End Using
         Dim fdlg As New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True, .InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments}
         If fdlg.ShowDialog() = DialogResult.OK AndAlso fdlg.FileName <> "" Then ScreenShotbmp.Save(fdlg.FileName, Imaging.ImageFormat.Bmp)

@@ -966,8 +966,8 @@ Partial Public Class PcPlugForm
     Private Sub ScreenShotBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScreenShotBTN.Click
         Dim bnd As Rectangle = Me.Bounds
         Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
-        Using grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
-            grahp.CopyFromScreen(bnd.Location, New Point(0, 0), bnd.Size)
+        Using g As Graphics = Graphics.FromImage(ScreenShotbmp)
+            g.CopyFromScreen(bnd.Location, New Point(0, 0), bnd.Size)
         End Using
         SaveScreenShotDialog = New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True}
         If SaveScreenShotDialog.ShowDialog() = Windows.Forms.DialogResult.OK And SaveScreenShotDialog.FileName <> "" Then

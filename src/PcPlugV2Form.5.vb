@@ -632,8 +632,8 @@ Partial Public Class PcPlugV2Form
     Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ScreenShotBTN.Click
         Dim bnd As Rectangle = Me.Bounds
         Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
-        Using grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
-            grahp.CopyFromScreen(bnd.Location, Point.Empty, bnd.Size)
+        Using g As Graphics = Graphics.FromImage(ScreenShotbmp)
+            g.CopyFromScreen(bnd.Location, Point.Empty, bnd.Size)
         End Using
         Dim fdlg As New SaveFileDialog() With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True, .InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments}
         If fdlg.ShowDialog() = DialogResult.OK AndAlso fdlg.FileName <> "" Then ScreenShotbmp.Save(fdlg.FileName, System.Drawing.Imaging.ImageFormat.Bmp)

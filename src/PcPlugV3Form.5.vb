@@ -721,8 +721,8 @@ Partial Public Class PcPlugV3Form
     ''' </summary>
     Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ScreenShotBTN.Click
         Dim Shot As New Bitmap(Bounds.Width, Bounds.Height)
-        Using Grahp As Graphics = Graphics.FromImage(Shot)
-            Grahp.CopyFromScreen(Bounds.Location, New Point(0, 0), Bounds.Size)
+        Using g As Graphics = Graphics.FromImage(Shot)
+            g.CopyFromScreen(Bounds.Location, New Point(0, 0), Bounds.Size)
         End Using
         Dim fdlg As New SaveFileDialog With {.Filter = "BMP Files (*.bmp*)|*.bmp", .OverwritePrompt = True}
         If fdlg.ShowDialog() = DialogResult.OK AndAlso fdlg.FileName <> "" Then Shot.Save(fdlg.FileName, System.Drawing.Imaging.ImageFormat.Bmp)

@@ -1089,8 +1089,8 @@ Partial Public Class Plus2FORM
     Private Sub ScreenShotBTN_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScreenShotBTN.Click
         Dim bnd As Rectangle = Me.Bounds
         Dim ScreenShotbmp As New Bitmap(bnd.Width, bnd.Height)
-        Using grahp As Graphics = Graphics.FromImage(ScreenShotbmp)
-            grahp.CopyFromScreen(New Point(bnd.Left, bnd.Top), New Point(0, 0), bnd.Size)
+        Using g As Graphics = Graphics.FromImage(ScreenShotbmp)
+            g.CopyFromScreen(New Point(bnd.Left, bnd.Top), New Point(0, 0), bnd.Size)
         End Using
         Dim fdlg As New SaveFileDialog()
         fdlg.Filter = "BMP Files (*.bmp*)|*.bmp"
