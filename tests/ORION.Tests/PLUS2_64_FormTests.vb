@@ -117,7 +117,7 @@ Public Class PLUS2_64_FormTests
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & extension)
     End Function
 
-    ' 1. Opening: head in the title, EEPROM read (progress bar done, ranges from FSSCH), tabs enabled,
+    ' Opening: head in the title, EEPROM read (progress bar done, ranges from FSSCH), tabs enabled,
     ' measuring.
     <Fact>
     Public Sub OpensWithTheHeadAndEEPROMAndMeasures()
@@ -127,7 +127,7 @@ Public Class PLUS2_64_FormTests
         Assert.True(Until(Function() Math.Abs(Double.Parse(P.Shown().Split(" "c)(0), Globalization.CultureInfo.InvariantCulture) / 2.5 - 1) < 0.05), P.Shown())
     End Sub
 
-    ' 2. Number, trend (small number and chart), needle with its tuning; the thermometer.
+    ' Number, trend (small number and chart), needle with its tuning; the thermometer.
     <Fact>
     Public Sub ShowsTheReadingInEachDisplayMode()
         PickWavelength("10600") ' coefficient 0.98
@@ -153,7 +153,7 @@ Public Class PLUS2_64_FormTests
         Assert.Equal(25.3, CDbl(OnForm(W, Function() GetType(Thermometer2).GetField("_value", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(thermometer))), 3)
     End Sub
 
-    ' 2. What the meter reports: overflow of the range (dashes) and a hot head (COOL HEAD!).
+    ' What the meter reports: overflow of the range (dashes) and a hot head (COOL HEAD!).
     <Fact>
     Public Sub ShowsOverflowAndCool()
         Plus2In64Mode.Click(W.Range100)
@@ -167,7 +167,7 @@ Public Class PLUS2_64_FormTests
         Assert.True(Until(Function() OnForm(W, Function() Not W.PanelCOOL.Visible) And Not P.Shown().StartsWith("-")))
     End Sub
 
-    ' 3. Ranges: x1 and x10 in W, x100 in mW, auto following the power.
+    ' Ranges: x1 and x10 in W, x100 in mW, auto following the power.
     <Fact>
     Public Sub RangesScaleTheReading()
         PickWavelength("10600")
@@ -183,7 +183,7 @@ Public Class PLUS2_64_FormTests
         Assert.True(P.Shows("4.900 W"))
     End Sub
 
-    ' 3. Energy mode shows each pulse in J; power mode comes back in W.
+    ' Energy mode shows each pulse in J; power mode comes back in W.
     <Fact>
     Public Sub EnergyModeShowsEachPulse()
         PickWavelength("10600")
@@ -198,7 +198,7 @@ Public Class PLUS2_64_FormTests
         Assert.True(P.Shows("2.450 W"))
     End Sub
 
-    ' 3. Response time: natural sends *SLOW:, accelerated *FAST:; reading goes on after each.
+    ' Response time: natural sends *SLOW:, accelerated *FAST:; reading goes on after each.
     <Fact>
     Public Sub ResponseTimeSwitchesTheMeter()
         PickWavelength("10600")
@@ -231,7 +231,7 @@ Public Class PLUS2_64_FormTests
                           End Function))
     End Sub
 
-    ' 4. A fixed wavelength and a user wavelength change the reading by their coefficient.
+    ' A fixed wavelength and a user wavelength change the reading by their coefficient.
     <Fact>
     Public Sub WavelengthsCorrectTheReading()
         PickWavelength("10600")
@@ -245,7 +245,7 @@ Public Class PLUS2_64_FormTests
         Assert.True(P.Shows("2.520 W"))
     End Sub
 
-    ' 5. ZERO asks first, shows the zeroing notice and zeroes the meter; OFFSET takes the reading off.
+    ' ZERO asks first, shows the zeroing notice and zeroes the meter; OFFSET takes the reading off.
     <Fact>
     Public Sub ZeroAndOffset()
         PickWavelength("10600")
@@ -268,7 +268,7 @@ Public Class PLUS2_64_FormTests
         Assert.False(OnForm(W, Function() number.OffsetLBL.Visible))
     End Sub
 
-    ' 6. Process limits: ticked, max and min entered: lines on the number, band on the graph, red
+    ' Process limits: ticked, max and min entered: lines on the number, band on the graph, red
     ' outside.
     <Fact>
     Public Sub ProcessLimitsMarkTheReading()
@@ -285,7 +285,7 @@ Public Class PLUS2_64_FormTests
         Assert.True(Until(Function() OnForm(W, Function() Not number.ProcessMaxLine.Visible And number.NumericValueLBL.ForeColor <> Drawing.Color.Red)))
     End Sub
 
-    ' 7. Statistics: type and duration, SAVE to a file with the blinking label, STOP, RESET; Off
+    ' Statistics: type and duration, SAVE to a file with the blinking label, STOP, RESET; Off
     ' allows no saving.
     <Fact>
     Public Sub StatisticsSaveAFile()
@@ -318,7 +318,7 @@ Public Class PLUS2_64_FormTests
                                          End Function))
     End Sub
 
-    ' 7. The statistics fit the window's slot: each label as tall as its font and as wide as its text.
+    ' The statistics fit the window's slot: each label as tall as its font and as wide as its text.
     <Fact>
     Public Sub StatisticsAreReadableInTheirSlot()
         Dim stats = P.Display(Of StatisticsCTRL)()
@@ -328,7 +328,7 @@ Public Class PLUS2_64_FormTests
         Assert.True(clipped = "", clipped)
     End Sub
 
-    ' 8. The rate and duration fields refuse what the code rules out.
+    ' The rate and duration fields refuse what the code rules out.
     <Fact>
     Public Sub LoggingRefusesBadRates()
         For Each typed In {("LogSecondsTXT", "0.1", "Minimum logging time is 0.25 s"), ("LogHoursTXT", "3", "exceeds maximum allowed of 2 hrs"), ("LogHoursTXT", "", "Please complete all sampling rate fields"), ("TDLogHoursTXT", "601", "600 hrs")}
@@ -342,7 +342,7 @@ Public Class PLUS2_64_FormTests
         Next
     End Sub
 
-    ' 8. A timed log: SAVE, the blinking label, the log stops by itself and freezes the graph; the file
+    ' A timed log: SAVE, the blinking label, the log stops by itself and freezes the graph; the file
     ' opens in the viewer with "Load logged data".
     <Fact>
     Public Sub TimedLogStopsByItselfAndLoads()
@@ -373,7 +373,7 @@ Public Class PLUS2_64_FormTests
         OnForm(viewer, Sub() viewer.Close())
     End Sub
 
-    ' 9. Scale factor (and its refusals), more and fewer decimals, average.
+    ' Scale factor (and its refusals), more and fewer decimals, average.
     <Fact>
     Public Sub ScaleFactorDecimalsAndAverage()
         PickWavelength("10600")
@@ -405,7 +405,7 @@ Public Class PLUS2_64_FormTests
         Assert.False(OnForm(W, Function() W.AverageLBL64.Visible))
     End Sub
 
-    ' 9. Beam area: a circle or a rectangle turns the reading into a power density.
+    ' Beam area: a circle or a rectangle turns the reading into a power density.
     <Fact>
     Public Sub BeamAreaGivesPowerDensity()
         PickWavelength("10600")
@@ -428,7 +428,7 @@ Public Class PLUS2_64_FormTests
         Assert.True(P.Shows("2.450 W"))
     End Sub
 
-    ' 9. The EEPROM view behind its password, a screenshot to a bitmap file, the calibration date.
+    ' The EEPROM view behind its password, a screenshot to a bitmap file, the calibration date.
     <Fact>
     Public Sub EEPROMViewScreenshotAndCalibrationDue()
         Dim password = Answer("EEPROM Password", "OK")
@@ -450,7 +450,7 @@ End Class
 ' The jobs that end the window, each on a meter of its own.
 Public Class PLUS2_64_FormEndTests
 
-    ' 10. Activating the window highlights its panel; closing it saves this head's settings and frees
+    ' Activating the window highlights its panel; closing it saves this head's settings and frees
     ' the panel (the only meter: ORION closes); the next opening restores them. An expired
     ' calibration blinks until "Don't remember me again" is ticked.
     <Fact>
@@ -485,7 +485,7 @@ Public Class PLUS2_64_FormEndTests
         End Try
     End Sub
 
-    ' 10. A head taken off while measuring: the notice, the window closes, StartForm shows NO HEAD
+    ' A head taken off while measuring: the notice, the window closes, StartForm shows NO HEAD
     ' until it is fitted again.
     <Fact>
     Public Sub ARemovedHeadIsReported()
@@ -504,7 +504,7 @@ Public Class PLUS2_64_FormEndTests
         End Try
     End Sub
 
-    ' 10. A meter unplugged while measuring: one notice, the window closes, StartForm lets it go.
+    ' A meter unplugged while measuring: one notice, the window closes, StartForm lets it go.
     <Fact>
     Public Sub AnUnpluggedMeterIsReportedOnce()
         Dim session As New Plus2In64Mode("FT6405", "640005")

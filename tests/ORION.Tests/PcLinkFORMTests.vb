@@ -111,7 +111,7 @@ Public Class PcLinkFORMTests
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & extension)
     End Function
 
-    ' 1. Head name and serial in the title, the EEPROM read (bar full, then hidden), the gain and the
+    ' Head name and serial in the title, the EEPROM read (bar full, then hidden), the gain and the
     ' wavelength slots (*SETLAM n:) from it, the tabs enabled and the live reading.
     <Fact>
     Public Sub OpeningReadsTheHeadAndTheEepromAndMeasures()
@@ -129,7 +129,7 @@ Public Class PcLinkFORMTests
         OnForm(m, Sub() m.Close())
     End Sub
 
-    ' 2. Number, trend and needle (with its tuning) show the live reading; the temperature, the
+    ' Number, trend and needle (with its tuning) show the live reading; the temperature, the
     ' overflow and the hot head the meter reports.
     <Fact>
     Public Sub DisplaysShowTheReadingAndTheMeterState()
@@ -161,7 +161,7 @@ Public Class PcLinkFORMTests
         Assert.True(Until(Function() P.Reading() = "2.500" And Not OnForm(W, Function() W.PanelCOOL.Visible Or stats.OverflowLBL.Visible)))
     End Sub
 
-    ' 3. The range is the meter's; energy gives one reading in J per pulse, also for equal pulses.
+    ' The range is the meter's; energy gives one reading in J per pulse, also for equal pulses.
     <Fact>
     Public Sub RangeAndMeasureMode()
         OnForm(W, Sub() PcLinkProgram.Click(W.Range100))
@@ -184,7 +184,7 @@ Public Class PcLinkFORMTests
         Assert.True(Until(Function() P.Reading() = "2.500" And OnForm(W, Function() Shown(Of DisplayNumber)().MeasureLBL.Text) = "W"))
     End Sub
 
-    ' 4. A calibrated slot of the menu is selected with "*SETLAM n:"; the meter's coefficient changes the reading.
+    ' A calibrated slot of the menu is selected with "*SETLAM n:"; the meter's coefficient changes the reading.
     <Fact>
     Public Sub WavelengthChangesTheReading()
         Try
@@ -199,7 +199,7 @@ Public Class PcLinkFORMTests
         Assert.True(Until(Function() P.Reading() = "2.500"), P.Reading())
     End Sub
 
-    ' 5. Zero ADC asks first, shows the zeroing notice and zeroes the meter; the offset subtracts
+    ' Zero ADC asks first, shows the zeroing notice and zeroes the meter; the offset subtracts
     ' the reading of the moment it is ticked.
     <Fact>
     Public Sub ZeroAndOffset()
@@ -225,7 +225,7 @@ Public Class PcLinkFORMTests
         P.Meter.Power = 2.5
     End Sub
 
-    ' 6. Limits take effect with the box and with Enter (max above min only); a reading outside them
+    ' Limits take effect with the box and with Enter (max above min only); a reading outside them
     ' turns red and the lines show on the number and the graph.
     <Fact>
     Public Sub ProcessLimits()
@@ -252,7 +252,7 @@ Public Class PcLinkFORMTests
         Assert.False(OnForm(W, Function() number.ProcessMaxLine.Visible))
     End Sub
 
-    ' 7. A 2 s repeated statistic saved to a file, with the blinking label, then stopped.
+    ' A 2 s repeated statistic saved to a file, with the blinking label, then stopped.
     <Fact>
     Public Sub StatisticsSavedToAFile()
         Dim file = NewFile(".txt"), stats = Shown(Of StatisticsCTRL)()
@@ -278,7 +278,7 @@ Public Class PcLinkFORMTests
         Assert.Equal("2.500|2.500", row(3) & "|" & row(4))
     End Sub
 
-    ' 8. A timed log at 0.5 s for 2 s stops by itself, freezes the graph and opens in the viewer;
+    ' A timed log at 0.5 s for 2 s stops by itself, freezes the graph and opens in the viewer;
     ' empty fields, rates below 0.25 s or above 2 h, logs above 600 h and windows shorter than the
     ' rate are refused.
     <Fact>
@@ -341,7 +341,7 @@ Public Class PcLinkFORMTests
         OnForm(viewer, Sub() viewer.Close())
     End Sub
 
-    ' 9. Scale factor, decimals, average, beam area and density, the EEPROM behind its password and
+    ' Scale factor, decimals, average, beam area and density, the EEPROM behind its password and
     ' the screenshot.
     <Fact>
     Public Sub AdvancedSettings()
@@ -425,7 +425,7 @@ End Class
 ' Closing, highlighting and losing the meter, each with a program of its own.
 Public Class PcLinkFORMClosingTests
 
-    ' 10. Activating the window highlights its panel; closing saves the settings, closes the meter
+    ' Activating the window highlights its panel; closing saves the settings, closes the meter
     ' and frees the panel (one meter: ORION closes); the next opening restores the settings.
     <Fact>
     Public Sub ClosingSavesTheSettingsAndTheNextOpeningRestoresThem()

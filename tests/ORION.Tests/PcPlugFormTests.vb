@@ -117,7 +117,7 @@ Public Class PcPlugFormTests
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N").Remove(8) & extension)
     End Function
 
-    ' 1. The head's part number and serial in the title, the EEPROM read (bar full, then hidden), the
+    ' The head's part number and serial in the title, the EEPROM read (bar full, then hidden), the
     ' wavelength names and the gain from it, the tabs enabled and the live reading.
     <Fact>
     Public Sub OpeningReadsTheHeadAndTheEepromAndMeasures()
@@ -132,7 +132,7 @@ Public Class PcPlugFormTests
                   End Sub)
     End Sub
 
-    ' 2. Number, trend and needle (with its tuning) show the live reading; the temperature, the
+    ' Number, trend and needle (with its tuning) show the live reading; the temperature, the
     ' overflow and the hot head the meter reports.
     <Fact>
     Public Sub DisplaysShowTheReadingAndTheMeterState()
@@ -164,7 +164,7 @@ Public Class PcPlugFormTests
         Assert.True(Until(Function() P.Reading() = "2.500" And Not OnForm(W, Function() W.PanelCOOL.Visible Or stats.OverflowLBL.Visible)))
     End Sub
 
-    ' 3. The range is the meter's; energy gives one reading per pulse, also for equal pulses; the
+    ' The range is the meter's; energy gives one reading per pulse, also for equal pulses; the
     ' response time goes to the meter.
     <Fact>
     Public Sub RangeMeasureModeAndResponseTime()
@@ -195,7 +195,7 @@ Public Class PcPlugFormTests
         Assert.Equal("Response Time: ACCELERATED", OnForm(W, Function() W.AccStatusLBL.Text))
     End Sub
 
-    ' 4. A wavelength of the EEPROM's menu selects the meter's coefficient; the reading follows.
+    ' A wavelength of the EEPROM's menu selects the meter's coefficient; the reading follows.
     <Fact>
     Public Sub WavelengthChangesTheReading()
         Try
@@ -208,7 +208,7 @@ Public Class PcPlugFormTests
         Assert.True(Until(Function() P.Reading() = "2.500"))
     End Sub
 
-    ' 5. Zero ADC asks first, shows the zeroing notice and zeroes the meter; the offset subtracts
+    ' Zero ADC asks first, shows the zeroing notice and zeroes the meter; the offset subtracts
     ' the reading of the moment it is ticked.
     <Fact>
     Public Sub ZeroAndOffset()
@@ -234,7 +234,7 @@ Public Class PcPlugFormTests
         P.Meter.Power = 2.5
     End Sub
 
-    ' 6. Limits take effect with the box and with Enter; a reading outside them turns red and the
+    ' Limits take effect with the box and with Enter; a reading outside them turns red and the
     ' lines show on the number and the graph.
     <Fact>
     Public Sub ProcessLimits()
@@ -261,7 +261,7 @@ Public Class PcPlugFormTests
         Assert.False(OnForm(W, Function() number.ProcessMaxLine.Visible))
     End Sub
 
-    ' 7. A 2 s repeated statistic saved to a file, with the blinking label, then stopped.
+    ' A 2 s repeated statistic saved to a file, with the blinking label, then stopped.
     <Fact>
     Public Sub StatisticsSavedToAFile()
         Dim file = NewFile(".txt"), stats = Shown(Of StatisticsCTRL)()
@@ -286,7 +286,7 @@ Public Class PcPlugFormTests
         Assert.Equal("2.500|2.500", row(3) & "|" & row(4))
     End Sub
 
-    ' 8. A timed log at 0.5 s for 2 s stops by itself, freezes the graph and opens in the viewer;
+    ' A timed log at 0.5 s for 2 s stops by itself, freezes the graph and opens in the viewer;
     ' rates below 0.25 s and windows shorter than the rate are refused.
     <Fact>
     Public Sub DataLoggingStopsByItselfAndLoads()
@@ -330,7 +330,7 @@ Public Class PcPlugFormTests
         OnForm(viewer, Sub() viewer.Close())
     End Sub
 
-    ' 9. Scale factor, decimals, average, beam area and density, the EEPROM behind its password and
+    ' Scale factor, decimals, average, beam area and density, the EEPROM behind its password and
     ' the screenshot.
     <Fact>
     Public Sub AdvancedSettings()
@@ -408,7 +408,7 @@ End Class
 ' Closing, highlighting and losing the meter, each with a program of its own.
 Public Class PcPlugFormClosingTests
 
-    ' 10. Activating the window highlights its panel; closing saves the settings, closes the meter
+    ' Activating the window highlights its panel; closing saves the settings, closes the meter
     ' and frees the panel (one meter: ORION closes); the next opening restores the settings.
     <Fact>
     Public Sub ClosingSavesTheSettingsAndTheNextOpeningRestoresThem()

@@ -107,7 +107,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() Near(2.5, Shown(W))), "shown " & Shown(W))
     End Sub
 
-    ' 1. Opening: head in the title, EEPROM read (bar gone, range captions, wavelength table,
+    ' Opening: head in the title, EEPROM read (bar gone, range captions, wavelength table,
     ' calibration date), tabs enabled and the power shown.
     <Fact>
     Public Sub OpeningReadsHeadEepromAndMeasures()
@@ -125,7 +125,7 @@ Public Class PcPlugV3FormTests
                   End Sub)
     End Sub
 
-    ' 2. The live reading in each display mode, the needle's tuning, the thermometer and the
+    ' The live reading in each display mode, the needle's tuning, the thermometer and the
     ' overflow and cool indicators.
     <Fact>
     Public Sub DisplayModesThermometerOverflowAndCool()
@@ -156,7 +156,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() Not OnForm(W, Function() W.PanelCOOL.Visible) AndAlso Near(2.5, Shown(W))))
     End Sub
 
-    ' 3. Ranges x1 / x10 / x100 / auto (x100 reads in mW).
+    ' Ranges x1 / x10 / x100 / auto (x100 reads in mW).
     <Fact>
     Public Sub RangesScaleTheReading()
         Meter.Power = 0.5
@@ -169,7 +169,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() unit() = "W" AndAlso Near(2.5, Shown(W))))
     End Sub
 
-    ' 3. Energy per pulse (J) and FIT (W per measurement) with their LEDs; back to power.
+    ' Energy per pulse (J) and FIT (W per measurement) with their LEDs; back to power.
     <Fact>
     Public Sub EnergyAndFitReadings()
         Dim number = Part(Of DisplayNumber)(W, "Number"), chart = Part(Of EnergyFitGraph)(W, "EnergyFitChart")
@@ -192,7 +192,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() OnForm(W, Function() Not number.EnergyLed1.Visible AndAlso W.AccNaturalCHBX.Enabled) AndAlso Near(2.5, Shown(W))))
     End Sub
 
-    ' 3. Response time: natural (*SLOW:) or accelerated (*FAST:).
+    ' Response time: natural (*SLOW:) or accelerated (*FAST:).
     <Fact>
     Public Sub ResponseTime()
         Click(W, W.AccNaturalCHBX)
@@ -203,7 +203,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() Near(2.5, Shown(W))))
     End Sub
 
-    ' 4. A fixed wavelength corrects the reading by its coefficient; a user wavelength is added
+    ' A fixed wavelength corrects the reading by its coefficient; a user wavelength is added
     ' within the table's range only.
     <Fact>
     Public Sub WavelengthCorrectsTheReading()
@@ -225,7 +225,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() OnForm(W, Function() W.LambdaTXT.Text) = "Wavelength: 1550nm" AndAlso Near(2.5 * 0.997, Shown(W), 0.002)), "1550 nm: " & Shown(W))
     End Sub
 
-    ' 5. Zero ADC after its confirmation (cancel does nothing); offset on and off.
+    ' Zero ADC after its confirmation (cancel does nothing); offset on and off.
     <Fact>
     Public Sub ZeroAndOffset()
         Meter.Zeroed = False
@@ -248,7 +248,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() Not OnForm(W, Function() number.OffsetLBL.Visible) AndAlso Near(2.5, Shown(W))))
     End Sub
 
-    ' 6. Process limits: max and min with Enter, the box ticked: the number turns red outside them
+    ' Process limits: max and min with Enter, the box ticked: the number turns red outside them
     ' and shows them as lines, the graph gets them.
     <Fact>
     Public Sub ProcessLimits()
@@ -263,7 +263,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() OnForm(W, Function() Not number.ProcessMaxLine.Visible)))
     End Sub
 
-    ' 7. Statistics: type, duration with Enter, save (the blinking label) and stop: a file with results.
+    ' Statistics: type, duration with Enter, save (the blinking label) and stop: a file with results.
     <Fact>
     Public Sub StatisticsToAFile()
         Dim file = TempFile(".txt")
@@ -289,7 +289,7 @@ Public Class PcPlugV3FormTests
         Assert.True(lines.Length >= 5, String.Join(vbLf, lines))
     End Sub
 
-    ' 8. Data logging: rate rules, a timed run that stops by itself (blinking label meanwhile), the
+    ' Data logging: rate rules, a timed run that stops by itself (blinking label meanwhile), the
     ' file opened by "Load logged data".
     <Fact>
     Public Sub TimedLogStopsByItselfAndLoads()
@@ -340,7 +340,7 @@ Public Class PcPlugV3FormTests
         Click(W, W.LogTimedCHBX)
     End Sub
 
-    ' 9. Scale factor (> 0), decimals, average (0.2 to 99 s).
+    ' Scale factor (> 0), decimals, average (0.2 to 99 s).
     <Fact>
     Public Sub ScaleFactorDecimalsAndAverage()
         Type(W, W.MulFactorTXT, "2")
@@ -368,7 +368,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() OnForm(W, Function() Not W.AverageLBL.Visible AndAlso W.AverageTXT.Text = "0")))
     End Sub
 
-    ' 9. Beam area: the reading becomes a power density (circular or rectangular), sizes in range.
+    ' Beam area: the reading becomes a power density (circular or rectangular), sizes in range.
     <Fact>
     Public Sub BeamAreaGivesPowerDensity()
         Dim unit = Function() OnForm(W, Function() Part(Of DisplayNumber)(W, "Number").MeasureLBL.Text)
@@ -387,7 +387,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() unit() = "W" AndAlso Near(2.5, Shown(W))))
     End Sub
 
-    ' 9. EEPROM view behind its password, a screenshot file, the 50 Hz filter.
+    ' EEPROM view behind its password, a screenshot file, the 50 Hz filter.
     <Fact>
     Public Sub EepromScreenshotAndFilter()
         Dim box = Answer("EEPROM Password", "Cancel")
@@ -423,7 +423,7 @@ End Class
 Public Class PcPlugV3FormClosingTests
     Inherits V3Window
 
-    ' 10. Activating highlights the panel; closing saves this head's settings, closes the meter and
+    ' Activating highlights the panel; closing saves this head's settings, closes the meter and
     ' frees the panel (with one meter ORION closes); the next opening restores them.
     <Fact>
     Public Sub ClosingSavesSettingsAndOpeningRestoresThem()
@@ -465,7 +465,7 @@ Public Class PcPlugV3FormClosingTests
         End Try
     End Sub
 
-    ' 10. The head removed while measuring: the reader's message, then the window closes, StartForm
+    ' The head removed while measuring: the reader's message, then the window closes, StartForm
     ' shows NO HEAD, and the meter plugged in again can be connected.
     <Fact>
     Public Sub HeadRemovedClosesTheWindow()
@@ -489,7 +489,7 @@ Public Class PcPlugV3FormClosingTests
         End Try
     End Sub
 
-    ' 10. The meter unplugged: the reader's message, the window closes and StartForm frees its panel.
+    ' The meter unplugged: the reader's message, the window closes and StartForm frees its panel.
     <Fact>
     Public Sub UnpluggedMeterFreesThePanel()
         Dim meter = Plug("PCPlug_V3", "FTV3C3", "PM10D20U", "310004", "7")

@@ -15,10 +15,10 @@ Public Class Plus2Window
         Meter.Zeroed = True
         Meter.Power = 0.5
         Start = StartProgram()
-        Assert.True(Until(Function() OnForm(Start, Function() Start.ConnectBTN.Enabled)), "step 1")
+        Assert.True(Until(Function() OnForm(Start, Function() Start.ConnectBTN.Enabled)), "CONNECT enabled")
         Connect(Start, 1)
         W = Window(Of Plus2FORM)()
-        Assert.True(Until(Function() OnForm(W, Function() W.MainTabCTRL.Enabled), 60), "step 2")
+        Assert.True(Until(Function() OnForm(W, Function() W.MainTabCTRL.Enabled), 60), "tabs enabled")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -87,11 +87,11 @@ Public Class Plus2FORMTests
     Private Sub PickUserWavelength(slot As Integer, nm As String)
         Dim picker = Part(Of LambdaEdit)(W, "EditLambdaForm")
         ClickLater(W, W.SelectLambdaBTN)
-        Assert.True(Until(Function() OnForm(picker, Function() picker.Visible)), "step 3")
+        Assert.True(Until(Function() OnForm(picker, Function() picker.Visible)), "wavelength picker shown")
         OnForm(picker, Sub() picker.UserLambdaTXT.Text = nm)
         Press(picker, picker.Controls.Find("EditUserLambdaBTN" & slot, True)(0))
         Press(picker, picker.Controls.Find("UserLambdaBTN" & slot, True)(0))
-        Assert.True(Until(Function() OnForm(W, Function() W.LambdaLBL.Text) = nm & "nm"), "step 4")
+        Assert.True(Until(Function() OnForm(W, Function() W.LambdaLBL.Text) = nm & "nm"), "wavelength chosen")
     End Sub
 
     <Fact>
@@ -114,12 +114,12 @@ Public Class Plus2FORMTests
         OnForm(W, Sub() graph.Freeze_CHBX.Checked = False)
         Press(W, graph.AUTOSIZING_CHBX)
         Dim points = OnForm(W, Function() graph.Chart1.Series(0).Points.Count)
-        Assert.True(Until(Function() OnForm(W, Function() graph.Visible AndAlso graph.Chart1.Series(0).Points.Count > points + 5)), "step 5")
-        Assert.True(Until(Function() OnForm(W, Function() Val(Part(Of NumberForGraph)(W, "Graphnumber").NumValueLBL.Text)) = 500), "step 6")
+        Assert.True(Until(Function() OnForm(W, Function() graph.Visible AndAlso graph.Chart1.Series(0).Points.Count > points + 5)), "trend points added")
+        Assert.True(Until(Function() OnForm(W, Function() Val(Part(Of NumberForGraph)(W, "Graphnumber").NumValueLBL.Text)) = 500), "trend number shows 500")
         ' The needle, and its tuning on the present reading
         Dim needle = Part(Of NeedleGraph)(W, "NeedleGraph1")
         Press(W, W.NeedleCHKBX)
-        Assert.True(Until(Function() OnForm(W, Function() needle.Visible AndAlso Not graph.Visible AndAlso Val(needle.NumberLBL.Text) = 500)), "step 7")
+        Assert.True(Until(Function() OnForm(W, Function() needle.Visible AndAlso Not graph.Visible AndAlso Val(needle.NumberLBL.Text) = 500)), "needle shows 500")
         Press(W, needle.StartBTN)
         Assert.True(OnForm(W, Function() needle.TuninginprogressLBL.Visible AndAlso needle.StartBTN.Text = "STOP TUNING"))
         Press(W, needle.ResetBTN)
@@ -131,15 +131,15 @@ Public Class Plus2FORMTests
         ' 5 W is too much for the fixed x100 range
         Press(W, W.Range100)
         Meter.Power = 5
-        Assert.True(Until(Function() Shown().StartsWith("-----") AndAlso OnForm(W, Function() Part(Of StatisticsCTRL)(W, "StatisticsCTRL1").OverflowLBL.Visible)), "step 8")
+        Assert.True(Until(Function() Shown().StartsWith("-----") AndAlso OnForm(W, Function() Part(Of StatisticsCTRL)(W, "StatisticsCTRL1").OverflowLBL.Visible)), "overflow shown")
         Meter.Power = 0.5
         Assert.True(Reads(500, "mW"), Shown())
         Press(W, W.RangeAuto)
         ' A hot head asks to be cooled
         Meter.Temperature = 80
-        Assert.True(Until(Function() OnForm(W, Function() W.PanelCOOL.Visible AndAlso W.COOL_LBL.Text = "COOL HEAD!")), "step 9")
+        Assert.True(Until(Function() OnForm(W, Function() W.PanelCOOL.Visible AndAlso W.COOL_LBL.Text = "COOL HEAD!")), "COOL HEAD! shown")
         Meter.Temperature = 25.3
-        Assert.True(Until(Function() Not OnForm(W, Function() W.PanelCOOL.Visible)), "step 10")
+        Assert.True(Until(Function() Not OnForm(W, Function() W.PanelCOOL.Visible)), "COOL HEAD! gone")
         Assert.True(Reads(500, "mW"), Shown())
     End Sub
 
@@ -160,7 +160,7 @@ Public Class Plus2FORMTests
         Press(W, W.EnergyCHBX)
         Dim chart = Part(Of EnergyFitGraph)(W, "EnergyFitChart")
         Dim pulses = OnForm(W, Function() chart.Chart1.Series(0).Points.Count)
-        Assert.True(Until(Function() Shown().EndsWith(" J") AndAlso OnForm(W, Function() Part(Of DisplayNumber)(W, "Number").EnergyLed1.BackColor = Color.Lime)), "step 11")
+        Assert.True(Until(Function() Shown().EndsWith(" J") AndAlso OnForm(W, Function() Part(Of DisplayNumber)(W, "Number").EnergyLed1.BackColor = Color.Lime)), "energy in J, LED lit")
         Meter.Pulse(1.0)
         Assert.True(Reads(1.0, "J", 0.03), Shown())
         Assert.Equal(pulses + 1, OnForm(W, Function() chart.Chart1.Series(0).Points.Count))
@@ -191,9 +191,9 @@ Public Class Plus2FORMTests
     Public Sub AFixedOrUserWavelengthCorrectsTheReading()
         Dim picker = Part(Of LambdaEdit)(W, "EditLambdaForm")
         ClickLater(W, W.SelectLambdaBTN)
-        Assert.True(Until(Function() OnForm(picker, Function() picker.Visible)), "step 12")
+        Assert.True(Until(Function() OnForm(picker, Function() picker.Visible)), "wavelength picker shown")
         Press(picker, picker.FixedLambdaBTN2)
-        Assert.True(Until(Function() OnForm(W, Function() W.LambdaLBL.Text & " " & W.LambdaTXT.Text) = "10600nm Wavelength: 10600nm"), "step 13")
+        Assert.True(Until(Function() OnForm(W, Function() W.LambdaLBL.Text & " " & W.LambdaTXT.Text) = "10600nm Wavelength: 10600nm"), "10600nm chosen")
         Assert.True(Reads(490, "mW"), Shown()) ' CF 0.98
         ' 1300 nm lies between the 1064 nm (1.000) and 1310 nm (0.998) rows
         PickUserWavelength(2, "1300")
@@ -216,8 +216,8 @@ Public Class Plus2FORMTests
         ClickLater(W, W.ZeroADCBTN)
         Assert.Contains("reset ADC", box.Result)
         ' The zeroing notice comes and goes
-        Assert.True(Until(Function() Application.OpenForms.OfType(Of ZeroingForm)().Any(Function(z) z.Visible)), "step 14")
-        Assert.True(Until(Function() Meter.Zeroed AndAlso Not Application.OpenForms.OfType(Of ZeroingForm)().Any(Function(z) z.Visible)), "step 15")
+        Assert.True(Until(Function() Application.OpenForms.OfType(Of ZeroingForm)().Any(Function(z) z.Visible)), "zeroing notice shown")
+        Assert.True(Until(Function() Meter.Zeroed AndAlso Not Application.OpenForms.OfType(Of ZeroingForm)().Any(Function(z) z.Visible)), "meter zeroed, notice gone")
         Assert.True(Reads(500, "mW"), Shown())
         ' Offset: the present reading becomes the zero
         Press(W, W.OffSetCHKBX)
@@ -239,7 +239,7 @@ Public Class Plus2FORMTests
         Assert.True(Reads(500, "mW"), Shown())
         Assert.Equal(SystemColors.ControlText, OnForm(W, Function() number.NumericValueLBL.ForeColor))
         Meter.Power = 0.7
-        Assert.True(Until(Function() OnForm(W, Function() number.NumericValueLBL.ForeColor) = Color.Red), "step 16")
+        Assert.True(Until(Function() OnForm(W, Function() number.NumericValueLBL.ForeColor) = Color.Red), "number red outside the limits")
         ' A maximum not above the minimum is ignored
         Type(W, W.LimitsMaxTXT, "300")
         Assert.Equal(600.0, OnForm(W, Function() graph.ProcessLimitMax))
@@ -265,9 +265,9 @@ Public Class Plus2FORMTests
         Dim dialog = Answer("Save", "Save", file)
         ClickLater(W, W.StatSaveBTN)
         dialog.Wait()
-        Assert.True(Until(Function() OnForm(W, Function() W.StatSaveBTN.Text = "STOP" AndAlso W.StatSavingLBL.Visible AndAlso Not W.StatModeCMB.Enabled)), "step 17")
+        Assert.True(Until(Function() OnForm(W, Function() W.StatSaveBTN.Text = "STOP" AndAlso W.StatSavingLBL.Visible AndAlso Not W.StatModeCMB.Enabled)), "statistics saving")
         Dim colour = OnForm(W, Function() W.StatSavingLBL.BackColor)
-        Assert.True(Until(Function() OnForm(W, Function() W.StatSavingLBL.BackColor) <> colour, 5), "step 18")
+        Assert.True(Until(Function() OnForm(W, Function() W.StatSavingLBL.BackColor) <> colour, 5), "saving label blinks")
         Thread.Sleep(2500)
         Press(W, W.StatSaveBTN)
         Assert.True(OnForm(W, Function() W.StatSaveBTN.Text = "SAVE..." AndAlso Not W.StatSavingLBL.Visible AndAlso W.StatModeCMB.Enabled))
@@ -301,8 +301,8 @@ Public Class Plus2FORMTests
         Dim dialog = Answer("Save", "Save", file)
         ClickLater(W, W.SaveLogBTN)
         dialog.Wait()
-        Assert.True(Until(Function() OnForm(W, Function() W.SaveLogBTN.Text = "STOP" AndAlso W.LogSavingLBL.Visible AndAlso Not W.LogSecondsTXT.Enabled)), "step 19")
-        Assert.True(Until(Function() OnForm(W, Function() W.SaveLogBTN.Text = "SAVE..." AndAlso Not W.LogSavingLBL.Visible), 15), "step 20")
+        Assert.True(Until(Function() OnForm(W, Function() W.SaveLogBTN.Text = "STOP" AndAlso W.LogSavingLBL.Visible AndAlso Not W.LogSecondsTXT.Enabled)), "logging")
+        Assert.True(Until(Function() OnForm(W, Function() W.SaveLogBTN.Text = "SAVE..." AndAlso Not W.LogSavingLBL.Visible), 15), "timed log stopped")
         Assert.True(OnForm(W, Function() Part(Of Graph)(W, "TrendGraph").Freeze_CHBX.Checked))
         Dim rows = IO.File.ReadAllLines(file).Skip(3).ToArray()
         Assert.InRange(rows.Length, 6, 8)
@@ -312,7 +312,7 @@ Public Class Plus2FORMTests
         dialog = Answer("Open logged data file", "Open", file)
         ClickLater(W, W.LoadLoggedDataBTN)
         dialog.Wait()
-        Assert.True(Until(Function() Application.OpenForms.OfType(Of LoadDataLogForm)().Any(Function(v) v.Visible)), "step 21")
+        Assert.True(Until(Function() Application.OpenForms.OfType(Of LoadDataLogForm)().Any(Function(v) v.Visible)), "log viewer open")
         Dim viewer = Application.OpenForms.OfType(Of LoadDataLogForm)().First()
         OnForm(viewer, Sub() viewer.Close())
     End Sub
@@ -370,7 +370,7 @@ Public Class Plus2FORMTests
         Dim dialog = Answer("Save", "Save", file)
         ClickLater(W, W.ScreenShotBTN)
         dialog.Wait()
-        Assert.True(Until(Function() IO.File.Exists(file) AndAlso New IO.FileInfo(file).Length > 0), "step 26")
+        Assert.True(Until(Function() IO.File.Exists(file) AndAlso New IO.FileInfo(file).Length > 0), "screenshot file written")
     End Sub
 
     <Fact>
