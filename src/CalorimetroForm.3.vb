@@ -341,13 +341,13 @@ Partial Class CalorimetroForm
 
         ' Link setup: 9600 baud, 8 data bits, 1 stop bit, no parity and no flow control. The read
         ' timeout is 500 ms and the write timeout 100 ms.
-        FT_Status = FT_SetBaudRate(COMHandle, 9600)
+        FT_Status = FT_SetBaudRate(COMHandle, FT_BAUD_9600)
         FT_Status = FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
         FT_Status = FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
         FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
         ' Purge mask 3 clears both the receive and transmit buffers, so no stale bytes are mixed
         ' with the first reply.
-        FT_Status = FT_Purge(COMHandle, 3)
+        FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
 
         If FT_Status <> FT_OK Then 'CONNESSIONE NON RIUSCITA
             FT_Close(COMHandle)

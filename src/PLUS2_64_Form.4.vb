@@ -345,7 +345,7 @@ Partial Public Class PLUS2_64_Form
         FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
         ' A purge mask of 3 clears both the receive and transmit buffers, so old bytes cannot be
         ' mistaken for the reply to the first command.
-        FT_Status = FT_Purge(COMHandle, 3)
+        FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
         If (FT_Status <> FT_OK) Then
             FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)

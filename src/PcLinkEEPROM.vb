@@ -84,8 +84,8 @@ Public Class PcLinkEEPROM
                 If String.IsNullOrWhiteSpace(EEPROM_DATA) Then
                     ' Clears the D2XX receive (1) and transmit (2) buffers so stale bytes do not
                     ' prefix the retried reply.
-                    FT_Purge(COMHDL, 1)
-                    FT_Purge(COMHDL, 2)
+                    FT_Purge(COMHDL, FT_PURGE_RX)
+                    FT_Purge(COMHDL, FT_PURGE_TX)
                     MessageBox.Show("ERROR ACCESS BLOCK EEPROM")
                     FT_Status = FT_Write_String(COMHDL, Command, Command.Length, BW)
                     Thread.Sleep(50)

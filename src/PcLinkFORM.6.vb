@@ -101,11 +101,11 @@ Partial Public Class PcLinkFORM
             Exit Sub
         End If
 
-        FT_Status = FT_SetBaudRate(COMHandle, 9600)
+        FT_Status = FT_SetBaudRate(COMHandle, FT_BAUD_9600)
         FT_Status = FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
         FT_Status = FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
         FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
-        FT_Status = FT_Purge(COMHandle, 3)
+        FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
 
         If FT_Status <> FT_OK Then
             FT_Close(COMHandle)

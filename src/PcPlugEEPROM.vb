@@ -102,8 +102,8 @@ Public Class PcPlugEEPROM
                 ' transmit), the user is told, and the command is sent exactly once more. Whatever
                 ' that second read holds is returned, even if it is empty again.
                 If (String.IsNullOrWhiteSpace(BytesReadBuff)) Then
-                    D2XX_Unit_NET.FT_Purge(COMHDL, 1)
-                    D2XX_Unit_NET.FT_Purge(COMHDL, 2)
+                    D2XX_Unit_NET.FT_Purge(COMHDL, FT_PURGE_RX)
+                    D2XX_Unit_NET.FT_Purge(COMHDL, FT_PURGE_TX)
 
                     ' This dialog is modal and shows while the lock is still held, so other
                     ' callers wait until it is closed.

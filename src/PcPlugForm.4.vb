@@ -402,7 +402,7 @@ Partial Public Class PcPlugForm
         Dim binStatus As String
 
         TableInit() 'initialize table of gain
-        FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, 1, COMHandle) 'open a communication
+        FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, FT_OPEN_BY_SERIAL_NUMBER, COMHandle) 'open a communication
         If FT_Status <> FT_OK Then
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True

@@ -154,8 +154,8 @@ Public Class PcPlugV2EEPROM
                 If String.IsNullOrWhiteSpace(myreadstring) Then
                     ' Emptying both driver buffers before the resend keeps stale bytes from the
                     ' first attempt out of the second reply.
-                    D2XX_Unit_NET.FT_Purge(COMHDL, 1)
-                    D2XX_Unit_NET.FT_Purge(COMHDL, 2)
+                    D2XX_Unit_NET.FT_Purge(COMHDL, FT_PURGE_RX)
+                    D2XX_Unit_NET.FT_Purge(COMHDL, FT_PURGE_TX)
 
                     ' This dialog is modal, so the resend happens only after the user dismisses
                     ' it.

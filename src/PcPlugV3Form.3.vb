@@ -315,7 +315,7 @@ Partial Public Class PcPlugV3Form
         Try
             ' Any status other than FT_OK goes to the Catch, which reports the error and closes
             ' the form.
-            FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, 1, COMHandle)
+            FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, FT_OPEN_BY_SERIAL_NUMBER, COMHandle)
             If FT_Status <> FT_OK Then
                 Throw New Exception
             Else
@@ -324,7 +324,7 @@ Partial Public Class PcPlugV3Form
                 FT_Status = FT_SetDataCharacteristics(COMHandle, FT_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
                 FT_Status = FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
                 FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
-                FT_Status = FT_Purge(COMHandle, 3)
+                FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
                 If FT_Status <> FT_OK Then
                     Throw New Exception
                 Else

@@ -281,7 +281,7 @@ Partial Public Class Plus2FORM
             FT_Status = FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
             FT_Status = FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
             FT_Status = FT_SetTimeouts(COMHandle, 500, 100)
-            FT_Status = FT_Purge(COMHandle, 3)
+            FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
             If FT_Status <> FT_OK Then Throw New Exception
 
             If String.IsNullOrWhiteSpace(SendSerialCommand("*COMMAND:")) Then Throw New Exception
