@@ -350,7 +350,6 @@ Partial Class CalorimetroForm
         FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
 
         If FT_Status <> FT_OK Then 'CONNESSIONE NON RIUSCITA
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -384,7 +383,6 @@ Partial Class CalorimetroForm
 
         ' CONTROLLO DELLE RISPOSTE
         If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 3 Then
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -415,7 +413,6 @@ Partial Class CalorimetroForm
 
             ' CONTROLLO DELLE RISPOSTE
             If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 8 Then
-                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -438,7 +435,6 @@ Partial Class CalorimetroForm
 
             ' CONTROLLO DELLE RISPOSTE
             If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 6 Then
-                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -454,7 +450,6 @@ Partial Class CalorimetroForm
             Me.Text = "ORION      " & "Sensor Name: " & _headname & "  Sensor Serial Number: " & _headserial
 
         Else
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()

@@ -75,7 +75,7 @@ Partial Public Class CalorimetroForm
 
         ' Teardown runs only while the device is still reachable. Logging stops, then reading,
         ' then settings are saved, and the handle is closed last. After an error or disconnect
-        ' nothing here touches the device.
+        ' nothing here talks to the device.
         If (GlobalErrorFlag = False And DeviceDisconnectedFlag = False) Then
 
             DataLogging1.StopSave(False)
@@ -87,6 +87,8 @@ Partial Public Class CalorimetroForm
             D2XX_Unit_NET.FT_Close(COMHandle)
 
         End If
+        ' A failed opening sets GlobalErrorFlag; the handle it may have opened is closed here.
+        If GlobalErrorFlag AndAlso COMHandle <> 0 Then D2XX_Unit_NET.FT_Close(COMHandle)
 
     End Sub
 

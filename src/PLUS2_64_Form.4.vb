@@ -347,7 +347,6 @@ Partial Public Class PLUS2_64_Form
         ' mistaken for the reply to the first command.
         FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
         If (FT_Status <> FT_OK) Then
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -377,7 +376,6 @@ Partial Public Class PLUS2_64_Form
         BrutStringRead = Space(RXread)
         FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
         If String.IsNullOrWhiteSpace(BrutStringRead) Then
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -392,7 +390,6 @@ Partial Public Class PLUS2_64_Form
         BrutStringRead = Space(RXread)
         FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
         If String.IsNullOrWhiteSpace(BrutStringRead) OrElse BrutStringRead.Length < 7 Then
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -417,7 +414,6 @@ Partial Public Class PLUS2_64_Form
             BrutStringRead = Space(RXread)
             FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
             If String.IsNullOrWhiteSpace(BrutStringRead) OrElse BrutStringRead.Length < 10 Then
-                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -436,7 +432,6 @@ Partial Public Class PLUS2_64_Form
             FT_Status = FT_Read_String(COMHandle, BrutStringRead, RXread, bytesreadFT)
 
             If String.IsNullOrWhiteSpace(BrutStringRead) OrElse BrutStringRead.Length < 8 Then
-                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -451,7 +446,6 @@ Partial Public Class PLUS2_64_Form
             Me.Text = "ORION - 64 sample/second VERSION!!!!" & "      " & "Sensor Name: " & Me._headname & "  " & "Sensor Serial Number: " & Me._headserial
 
         Else
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -540,6 +534,8 @@ Partial Public Class PLUS2_64_Form
             SendSerialCommand("*BLON:")
             FT_Close(COMHandle)
         End If
+        ' A failed opening sets GlobalErrorFlag; the handle it may have opened is closed here.
+        If GlobalErrorFlag AndAlso COMHandle <> 0 Then FT_Close(COMHandle)
     End Sub
 
     Private Sub PLUS2_64_Form_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed

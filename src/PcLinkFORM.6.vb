@@ -63,6 +63,8 @@ Partial Public Class PcLinkFORM
             D2XX_Unit_NET.FT_Close(COMHandle)
 
         End If
+        ' A failed opening sets GlobalErrorFlag; the handle it may have opened is closed here.
+        If GlobalErrorFlag AndAlso COMHandle <> 0 Then D2XX_Unit_NET.FT_Close(COMHandle)
 
     End Sub
 
@@ -108,7 +110,6 @@ Partial Public Class PcLinkFORM
         FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
 
         If FT_Status <> FT_OK Then
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -130,7 +131,6 @@ Partial Public Class PcLinkFORM
         FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
         If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 3 Then
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -150,7 +150,6 @@ Partial Public Class PcLinkFORM
             FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
             If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 8 Then
-                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -167,7 +166,6 @@ Partial Public Class PcLinkFORM
             FT_Status = FT_Read_String(COMHandle, strInput, dwBytesToWrite, Rxcount)
 
             If String.IsNullOrWhiteSpace(strInput) OrElse strInput.Length < 6 Then
-                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -179,7 +177,6 @@ Partial Public Class PcLinkFORM
             Me.Text = "ORION      " & "Sensor Name: " & _headname & "  Sensor Serial Number: " & _headserial
 
         Else
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()

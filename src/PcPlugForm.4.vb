@@ -420,7 +420,6 @@ Partial Public Class PcPlugForm
         FT_Status = FT_Purge(COMHandle, FT_PURGE_RX Or FT_PURGE_TX)
         ' Each setup call above overwrites FT_Status, so this check sees the purge result.
         If (FT_Status <> FT_OK) Then
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -448,7 +447,6 @@ Partial Public Class PcPlugForm
 
         FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
         If (String.IsNullOrWhiteSpace(RcvBuffer) OrElse RcvBuffer.Length < 3) Then
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -474,7 +472,6 @@ Partial Public Class PcPlugForm
 
             FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
             If (String.IsNullOrWhiteSpace(RcvBuffer) OrElse RcvBuffer.Length < 8) Then
-                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -493,7 +490,6 @@ Partial Public Class PcPlugForm
 
             FT_Status = FT_Read_String(COMHandle, RcvBuffer, BytesReaded, BytesReturned)
             If (String.IsNullOrWhiteSpace(RcvBuffer) OrElse RcvBuffer.Length < 6) Then
-                FT_Close(COMHandle)
                 MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 GlobalErrorFlag = True
                 Me.Close()
@@ -507,7 +503,6 @@ Partial Public Class PcPlugForm
 
             Me.Text = "ORION      Sensor Name: " + HeadPN + "     Sensor Serial Number: " + _headserial
         Else
-            FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GlobalErrorFlag = True
             Me.Close()
@@ -558,13 +553,15 @@ Partial Public Class PcPlugForm
     End Sub
 
     Private Sub PcPlugForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        ' After an error or a disconnect nothing here touches the meter.
+        ' After an error or a disconnect nothing here talks to the meter.
         If (GlobalErrorFlag = False And DeviceDisconnectedFlag = False) Then
             DataLogging1.StopSave(False)
             StopReadingData()
             SaveSettings()
             D2XX_Unit_NET.FT_Close(COMHandle)
         End If
+        ' A failed opening sets GlobalErrorFlag; the handle it may have opened is closed here.
+        If GlobalErrorFlag AndAlso COMHandle <> 0 Then D2XX_Unit_NET.FT_Close(COMHandle)
     End Sub
 
     Private Sub PcPlugForm_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed

@@ -20,7 +20,6 @@ Partial Public Class PcPlugV2Form
         Dim devstatus As String = String.Empty
 
         FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, FT_OPEN_BY_SERIAL_NUMBER, COMHandle)
-        Dim deviceOpened As Boolean = FT_Status = FT_OK
         If FT_Status = FT_OK Then
             FT_Status = FT_SetBaudRate(COMHandle, 38400)
             FT_Status = FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
@@ -31,9 +30,8 @@ Partial Public Class PcPlugV2Form
         End If
 
         If FT_Status <> FT_OK OrElse String.IsNullOrWhiteSpace(devstatus) OrElse (Convert.ToInt16(devstatus.Substring(devstatus.Length - 4, 3)) And 1) = 0 Then
-            If deviceOpened Then FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' FormClosing then leaves the meter alone.
+            ' FormClosing then only closes the handle.
             GlobalErrorFlag = True
             Me.Close()
             Exit Sub
@@ -224,6 +222,8 @@ Partial Public Class PcPlugV2Form
             SaveSettings()
             FT_Close(COMHandle)
         End If
+        ' A failed opening sets GlobalErrorFlag; the handle it may have opened is closed here.
+        If GlobalErrorFlag AndAlso COMHandle <> 0 Then FT_Close(COMHandle)
 
     End Sub
 

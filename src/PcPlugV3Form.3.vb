@@ -311,7 +311,6 @@ Partial Public Class PcPlugV3Form
     Private Sub OpenCommunicationPcPlugV3(ByVal LP_dev_serialnumber As String)
 
         TableInit()
-        Dim deviceOpened As Boolean = False
         Try
             ' Any status other than FT_OK goes to the Catch, which reports the error and closes
             ' the form.
@@ -319,7 +318,6 @@ Partial Public Class PcPlugV3Form
             If FT_Status <> FT_OK Then
                 Throw New Exception
             Else
-                deviceOpened = True
                 FT_Status = FT_SetBaudRate(COMHandle, 38400)
                 FT_Status = FT_SetDataCharacteristics(COMHandle, FT_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
                 FT_Status = FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
@@ -385,12 +383,9 @@ Partial Public Class PcPlugV3Form
                 End If
             End If
         Catch ex As Exception
-            If deviceOpened Then
-                FT_Close(COMHandle)
-            End If
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' With this flag set, FormClosing skips stopping the logging, stopping the reading,
-            ' saving the settings and calling FT_Close.
+            ' With this flag set, FormClosing skips stopping the logging, stopping the reading and
+            ' saving the settings, and only closes the handle.
             GlobalErrorFlag = True
             Me.Close()
         End Try
@@ -484,6 +479,8 @@ Partial Public Class PcPlugV3Form
             SaveSettings()
             FT_Close(COMHandle)
         End If
+        ' A failed opening sets GlobalErrorFlag; the handle it may have opened is closed here.
+        If GlobalErrorFlag AndAlso COMHandle <> 0 Then FT_Close(COMHandle)
 
     End Sub
 

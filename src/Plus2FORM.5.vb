@@ -272,11 +272,9 @@ Partial Public Class Plus2FORM
     ''' answer, or has no head, closes the window.
     ''' </summary>
     Private Sub OpenCommunicationPlus2(ByVal LP_dev_serialnumber As String)
-        Dim deviceOpened As Boolean = False
         Try
             FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, FT_OPEN_BY_SERIAL_NUMBER, COMHandle)
             If FT_Status <> FT_OK Then Throw New Exception
-            deviceOpened = True
             FT_Status = FT_SetBaudRate(COMHandle, 38400)
             FT_Status = FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
             FT_Status = FT_SetFlowControl(COMHandle, FT_FLOW_NONE, 0, 0)
@@ -293,9 +291,8 @@ Partial Public Class Plus2FORM
 
             Me.Text = "ORION      Sensor Name: " & HeadName & "     Sensor Serial Number: " & Me._headserial
         Catch ex As Exception
-            If deviceOpened Then FT_Close(COMHandle)
             MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' FormClosing then leaves the meter alone.
+            ' FormClosing then only closes the handle.
             GlobalErrorFlag = True
             Me.Close()
         End Try
@@ -427,6 +424,8 @@ Partial Public Class Plus2FORM
             SendSerialCommand("*BLON:")
             FT_Close(COMHandle)
         End If
+        ' A failed opening sets GlobalErrorFlag; the handle it may have opened is closed here.
+        If GlobalErrorFlag AndAlso COMHandle <> 0 Then FT_Close(COMHandle)
     End Sub
 
     Private Sub Plus2FORM_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed

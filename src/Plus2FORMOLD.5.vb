@@ -14,7 +14,6 @@ Partial Public Class Plus2FORMOLD
     ''' </summary>
     Private Function OpenCommunicationPlus2(ByVal LP_dev_serialnumber As String) As Boolean
         FT_Status = FT_OpenBySerialNumber(LP_dev_serialnumber, FT_OPEN_BY_SERIAL_NUMBER, COMHandle)
-        Dim deviceOpened As Boolean = FT_Status = FT_OK
         If FT_Status = FT_OK Then
             FT_SetBaudRate(COMHandle, 38400)
             FT_SetDataCharacteristics(COMHandle, FT_DATA_BITS_8, FT_STOP_BITS_1, FT_PARITY_NONE)
@@ -32,7 +31,6 @@ Partial Public Class Plus2FORMOLD
                 Return True
             End If
         End If
-        If deviceOpened Then FT_Close(COMHandle)
         MessageBox.Show("Critical Error in communication with sensor. ORION will be closed", "COM ERROR!", MessageBoxButtons.OK, MessageBoxIcon.Error)
         GlobalErrorFlag = True
         Return False
@@ -195,6 +193,8 @@ Partial Public Class Plus2FORMOLD
             SendSerialCommand("*BLON:")
             FT_Close(COMHandle)
         End If
+        ' A failed opening sets GlobalErrorFlag; the handle it may have opened is closed here.
+        If GlobalErrorFlag AndAlso COMHandle <> 0 Then FT_Close(COMHandle)
     End Sub
 
     Private Sub Plus2FORMOLD_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
