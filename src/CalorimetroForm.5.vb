@@ -547,9 +547,9 @@ Partial Public Class CalorimetroForm
     Private Sub CalcStatDuration() 'calculate statistic duration
 
         ' The same Int16 rules apply here: an empty field counts as 0, a non-integer field throws.
-        Dim StatSeconds As Integer = If(StatSecTXT.Text.Trim() = "", 0, System.Convert.ToInt16(StatSecTXT.Text))
-        Dim StatMinutes As Integer = If(StatMinTXT.Text.Trim() = "", 0, System.Convert.ToInt16(StatMinTXT.Text))
-        Dim StatHours As Integer = If(StatHoursTXT.Text.Trim() = "", 0, System.Convert.ToInt16(StatHoursTXT.Text))
+        Dim StatSeconds As Integer = StatBoxToInt16(StatSecTXT.Text)
+        Dim StatMinutes As Integer = StatBoxToInt16(StatMinTXT.Text)
+        Dim StatHours As Integer = StatBoxToInt16(StatHoursTXT.Text)
 
         If StatSeconds > 60 Then
             StatMinutes += Int(StatSeconds / 60)

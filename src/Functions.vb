@@ -20,4 +20,12 @@ Module Functions
         If IsNumeric(text) Then Return CDbl(text)
         Return 0
     End Function
+
+    ''' <summary>
+    ''' One statistics-duration box as a whole number when its duration is worked out; an empty
+    ''' box counts as 0.
+    ''' </summary>
+    Public Function StatBoxToInt16(ByVal text As String) As Integer
+        Return If(text.Trim() = "", 0, Convert.ToInt16(text))
+    End Function
 End Module

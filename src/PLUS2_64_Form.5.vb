@@ -665,9 +665,9 @@ Partial Public Class PLUS2_64_Form
     End Sub
     Private Sub CalcStatDuration()
         Dim tmpSec, tmpMin, tmpHur As Int32
-        tmpSec = If(StatSecTXT.Text.Trim() = "", 0, Convert.ToInt16(StatSecTXT.Text))
-        tmpMin = If(StatMinTXT.Text.Trim() = "", 0, Convert.ToInt16(StatMinTXT.Text))
-        tmpHur = If(StatHoursTXT.Text.Trim() = "", 0, Convert.ToInt16(StatHoursTXT.Text))
+        tmpSec = StatBoxToInt16(StatSecTXT.Text)
+        tmpMin = StatBoxToInt16(StatMinTXT.Text)
+        tmpHur = StatBoxToInt16(StatHoursTXT.Text)
         If tmpSec > 60 Then
             tmpMin = tmpMin + Int(tmpSec / 60)
             tmpSec = tmpSec Mod 60

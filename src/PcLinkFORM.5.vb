@@ -733,9 +733,9 @@ Partial Public Class PcLinkFORM
         Dim hours As Integer
 
 
-        seconds = If(StatSecTXT.Text.Trim() = "", 0, Convert.ToInt16(StatSecTXT.Text))
-        minutes = If(StatMinTXT.Text.Trim() = "", 0, Convert.ToInt16(StatMinTXT.Text))
-        hours = If(StatHoursTXT.Text.Trim() = "", 0, Convert.ToInt16(StatHoursTXT.Text))
+        seconds = StatBoxToInt16(StatSecTXT.Text)
+        minutes = StatBoxToInt16(StatMinTXT.Text)
+        hours = StatBoxToInt16(StatHoursTXT.Text)
         If (seconds > 60) Then
             minutes = minutes + Int(seconds / 60)
             seconds = seconds Mod 60

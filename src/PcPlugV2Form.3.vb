@@ -259,9 +259,9 @@ Partial Class PcPlugV2Form
     Private Sub CalcStatDuration()
 
         ' An empty field counts as 0. Convert.ToInt16 throws on a non-numeric field, or on a value beyond 32767.
-        Dim seconds As Integer = If(StatSecTXT.Text.Trim() = "", 0, Convert.ToInt16(StatSecTXT.Text))
-        Dim minutes As Integer = If(StatMinTXT.Text.Trim() = "", 0, Convert.ToInt16(StatMinTXT.Text))
-        Dim hours As Integer = If(StatHoursTXT.Text.Trim() = "", 0, Convert.ToInt16(StatHoursTXT.Text))
+        Dim seconds As Integer = StatBoxToInt16(StatSecTXT.Text)
+        Dim minutes As Integer = StatBoxToInt16(StatMinTXT.Text)
+        Dim hours As Integer = StatBoxToInt16(StatHoursTXT.Text)
 
         ' Normalization runs only above 60, so exactly 60 is kept as entered. The total is still
         ' right. Example: 1 h 2 min 5 s gives 3725 s.

@@ -263,9 +263,9 @@ Partial Public Class PcPlugV3Form
     ''' 60 into hours (90 s shows as 1 min 30 s).
     ''' </summary>
     Private Sub CalcStatDuration()
-        Dim tmpSec As Integer = If(StatSecTXT.Text.Trim() = "", 0, Convert.ToInt16(StatSecTXT.Text))
-        Dim tmpMin As Integer = If(StatMinTXT.Text.Trim() = "", 0, Convert.ToInt16(StatMinTXT.Text))
-        Dim tmpHur As Integer = If(StatHoursTXT.Text.Trim() = "", 0, Convert.ToInt16(StatHoursTXT.Text))
+        Dim tmpSec As Integer = StatBoxToInt16(StatSecTXT.Text)
+        Dim tmpMin As Integer = StatBoxToInt16(StatMinTXT.Text)
+        Dim tmpHur As Integer = StatBoxToInt16(StatHoursTXT.Text)
         If tmpSec > 60 Then
             tmpMin += tmpSec \ 60
             tmpSec = tmpSec Mod 60

@@ -647,9 +647,9 @@ Partial Public Class Plus2FORM
 
     Private Sub CalcStatDuration()
 
-        Dim TempS As Integer = If(Me.StatSecTXT.Text.Trim() = "", 0, Convert.ToInt16(Me.StatSecTXT.Text))
-        Dim TempMin As Integer = If(Me.StatMinTXT.Text.Trim() = "", 0, Convert.ToInt16(Me.StatMinTXT.Text))
-        Dim TempH As Integer = If(Me.StatHoursTXT.Text.Trim() = "", 0, Convert.ToInt16(Me.StatHoursTXT.Text))
+        Dim TempS As Integer = StatBoxToInt16(Me.StatSecTXT.Text)
+        Dim TempMin As Integer = StatBoxToInt16(Me.StatMinTXT.Text)
+        Dim TempH As Integer = StatBoxToInt16(Me.StatHoursTXT.Text)
 
         If TempS > 60 Then
             TempMin = TempMin + Int(TempS / 60)

@@ -327,9 +327,9 @@ Partial Public Class Plus2FORMOLD
     ''' Seconds over 60 carry into minutes, minutes over 60 into hours; the duration is in seconds.
     ''' </summary>
     Private Sub CalcStatDuration()
-        Dim tmpSec As Int32 = If(StatSecTXT.Text.Trim() = "", 0, Convert.ToInt16(StatSecTXT.Text))
-        Dim tmpMin As Int32 = If(StatMinTXT.Text.Trim() = "", 0, Convert.ToInt16(StatMinTXT.Text))
-        Dim tmpHur As Int32 = If(StatHoursTXT.Text.Trim() = "", 0, Convert.ToInt16(StatHoursTXT.Text))
+        Dim tmpSec As Int32 = StatBoxToInt16(StatSecTXT.Text)
+        Dim tmpMin As Int32 = StatBoxToInt16(StatMinTXT.Text)
+        Dim tmpHur As Int32 = StatBoxToInt16(StatHoursTXT.Text)
         If tmpSec > 60 Then
             tmpMin += tmpSec \ 60
             tmpSec = tmpSec Mod 60
