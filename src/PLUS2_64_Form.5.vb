@@ -207,9 +207,7 @@ Partial Public Class PLUS2_64_Form
             End If
         Else
             ' With the box now unchecked, SetProcessLimits takes its off branch on every target.
-            If (ProcessMax > ProcessMin) And (ProcessMin < ProcessMax) Then
-                Call SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            Call SetProcessLimits(ProcessMax, ProcessMin, False)
         End If
     End Sub
 

@@ -241,10 +241,7 @@ Partial Public Class PcLinkFORM
 
             ' SetProcessLimits reads the checkbox itself, so with the box unchecked this call
             ' takes its off branch and turns the limits off everywhere.
-            If ((ProcessMax > ProcessMin) And (ProcessMin < ProcessMax)) Then
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-                Exit Sub
-            End If
+            SetProcessLimits(ProcessMax, ProcessMin, False)
 
         End If
     End Sub

@@ -27,15 +27,12 @@ Partial Public Class PcPlugForm
         If SetLimitsCHBX.Checked Then
             GetProcessLimits()
             ' Both halves test the same thing: limits apply only when max is strictly above min.
-            ' Unchecking also passes through this test, so with max not above min the displays
-            ' keep their previous active state.
             If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
                 SetProcessLimits(ProcessMax, ProcessMin, False)
             End If
         Else
-            If ProcessMax > ProcessMin And ProcessMin < ProcessMax Then
-                SetProcessLimits(ProcessMax, ProcessMin, False)
-            End If
+            ' SetProcessLimits reads the checkbox itself, so this call switches the limits off.
+            SetProcessLimits(ProcessMax, ProcessMin, False)
         End If
     End Sub
 

@@ -198,8 +198,9 @@ Partial Public Class PcPlugV3Form
 
     Private Sub SetLimitsCHBX_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SetLimitsCHBX.CheckedChanged
         If SetLimitsCHBX.Checked Then GetProcessLimits()
-        ' Limits apply only when max is above min (blank fields read 0).
-        If ProcessMax > ProcessMin Then SetProcessLimits(ProcessMax, ProcessMin, False)
+        ' Limits apply only when max is above min (blank fields read 0); unticked, they go off
+        ' whatever the fields hold.
+        If ProcessMax > ProcessMin Or Not SetLimitsCHBX.Checked Then SetProcessLimits(ProcessMax, ProcessMin, False)
     End Sub
 
     Private Sub LimitsMaxTXT_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles LimitsMINTXT.KeyPress, LimitsMaxTXT.KeyPress

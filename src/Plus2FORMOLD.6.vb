@@ -267,7 +267,8 @@ Partial Public Class Plus2FORMOLD
 #Region "LIMITS"
     Private Sub SetLimitsCHBX_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SetLimitsCHBX.CheckedChanged
         If SetLimitsCHBX.Checked Then GetProcessLimits()
-        If ProcessMax > ProcessMin Then SetProcessLimits(ProcessMax, ProcessMin, False)
+        ' Unticked, SetProcessLimits takes its off branch whatever the fields hold.
+        If ProcessMax > ProcessMin Or Not SetLimitsCHBX.Checked Then SetProcessLimits(ProcessMax, ProcessMin, False)
     End Sub
 
     Private Sub LimitsMaxTXT_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles LimitsMINTXT.KeyPress, LimitsMaxTXT.KeyPress

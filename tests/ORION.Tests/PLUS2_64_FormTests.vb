@@ -281,6 +281,7 @@ Public Class PLUS2_64_FormTests
         Assert.True(Until(Function() OnForm(W, Function() number.ProcessMaxLine.Visible And number.ProcessMinLine.Visible And trend.ProcessLimitMax = 3 And trend.ProcessLimitMin = 2 And number.NumericValueLBL.ForeColor <> Drawing.Color.Red)))
         P.Meter.Power = 3.5
         Assert.True(Until(Function() OnForm(W, Function() number.NumericValueLBL.ForeColor = Drawing.Color.Red)))
+        Plus2In64Mode.Enter(W.LimitsMaxTXT, "1") ' max not above min: unticking still turns them off
         Plus2In64Mode.Click(W.SetLimitsCHBX)
         Assert.True(Until(Function() OnForm(W, Function() Not number.ProcessMaxLine.Visible And number.NumericValueLBL.ForeColor <> Drawing.Color.Red)))
     End Sub

@@ -246,6 +246,7 @@ Public Class PcLinkFORMTests
             Assert.True(Until(Function() OnForm(W, Function() number.NumericValueLBL.ForeColor) = Color.Red))
             OnForm(W, Sub() PcLinkProgram.Type(W.LimitsMaxTXT, "3"))
             Assert.True(Until(Function() OnForm(W, Function() number.NumericValueLBL.ForeColor) <> Color.Red))
+            OnForm(W, Sub() PcLinkProgram.Type(W.LimitsMaxTXT, "0")) ' max not above min: unticking still turns them off
         Finally
             OnForm(W, Sub() W.SetLimitsCHBX.Checked = False)
         End Try

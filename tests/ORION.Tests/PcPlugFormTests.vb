@@ -255,6 +255,7 @@ Public Class PcPlugFormTests
             Assert.True(Until(Function() OnForm(W, Function() number.NumericValueLBL.ForeColor) = Color.Red))
             OnForm(W, Sub() PcPlugProgram.Type(W.LimitsMaxTXT, "3"))
             Assert.True(Until(Function() OnForm(W, Function() number.NumericValueLBL.ForeColor) <> Color.Red))
+            OnForm(W, Sub() PcPlugProgram.Type(W.LimitsMaxTXT, "0")) ' max not above min: unticking still turns them off
         Finally
             OnForm(W, Sub() W.SetLimitsCHBX.Checked = False)
         End Try

@@ -259,6 +259,7 @@ Public Class PcPlugV3FormTests
         Assert.True(Until(Function() OnForm(W, Function() number.NumericValueLBL.ForeColor = Color.Red AndAlso number.ProcessMaxLine.Visible AndAlso trend.ProcessLimitMax = 2 AndAlso trend.ProcessLimitMin = 1)))
         Type(W, W.LimitsMaxTXT, "3")
         Assert.True(Until(Function() OnForm(W, Function() number.NumericValueLBL.ForeColor <> Color.Red)))
+        Type(W, W.LimitsMaxTXT, "0") ' max not above min: unticking still turns them off
         Click(W, W.SetLimitsCHBX)
         Assert.True(Until(Function() OnForm(W, Function() Not number.ProcessMaxLine.Visible)))
     End Sub

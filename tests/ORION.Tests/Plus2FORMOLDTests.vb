@@ -330,8 +330,7 @@ Public Class Plus2FORMOLDTests
         ' Max not above min: nothing changes.
         Enter(W.LimitsMaxTXT, "300")
         Assert.Equal(450.0, OnForm(W, Function() Shown(Of Graph)().ProcessLimitMax))
-        Enter(W.LimitsMaxTXT, "450")
-        Click(W.SetLimitsCHBX)
+        Click(W.SetLimitsCHBX) ' with max not above min: unticking still turns them off
         Assert.False(OnForm(W, Function() n.ProcessMaxLine.Visible OrElse n.ProcessMinLine.Visible))
         Assert.True(Until(Function() OnForm(W, Function() n.NumericValueLBL.ForeColor <> Drawing.Color.Red)))
     End Sub
