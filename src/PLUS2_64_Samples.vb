@@ -941,7 +941,8 @@ finceckA:
             retvalue = syn
         Else
             If Acceleration = False Then
-                retvalue = Vfilt1(pointer_buff_campioni_new)
+                ' The pointers have moved on: the _meno1 slot holds the value just computed.
+                retvalue = Vfilt1(pointer_buff_campioni_new_meno1)
             Else
                 retvalue = derder
             End If
