@@ -308,11 +308,11 @@ Public Class PLUS2_64_Samples
             _sample = value
             ' Only mode 1 passes Sample to DataLoggingClass, which must therefore be set before
             ' power readings start. Every value, including the 0 set during an energy pulse, is
-            ' also written to the text file.
+            ' also written to the text file, when it could be created.
             If _measuremode = 1 Then
                 DataLoggingClass.Sample = _sample
             End If
-            objwriter.Write(_sample.ToString & vbNewLine)
+            If objwriter IsNot Nothing Then objwriter.Write(_sample.ToString & vbNewLine)
         End Set
     End Property
 
@@ -383,7 +383,11 @@ Public Class PLUS2_64_Samples
         COMHDL = com_handle
         ReadDataThread = New Thread(AddressOf ReadData)
         FILE_NAME = "D:\Data" & com_handle & ".txt" ' one file per open meter: two windows can't share one writer
-        objwriter = New System.IO.StreamWriter(FILE_NAME)
+        ' A PC without the folder (no D: drive) or without write access reads without the file.
+        Try
+            objwriter = New System.IO.StreamWriter(FILE_NAME)
+        Catch ex As Exception
+        End Try
     End Sub
 
     ''' <summary>
@@ -398,7 +402,7 @@ Public Class PLUS2_64_Samples
         If InitAlgo3flag Then
             InitAlgo3()     'Inizializzazione algoritmo 3
         End If
-        If objwriter.BaseStream Is Nothing Then objwriter = New System.IO.StreamWriter(FILE_NAME, True)
+        If objwriter IsNot Nothing AndAlso objwriter.BaseStream Is Nothing Then objwriter = New System.IO.StreamWriter(FILE_NAME, True)
         ' A Thread can be started only once, so a stopped or aborted one is replaced with a new
         ' instance.
         If ReadDataThread.ThreadState = System.Threading.ThreadState.Unstarted Then
@@ -422,7 +426,7 @@ Public Class PLUS2_64_Samples
         End If
 
         D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Write_String(COMHDL, "*COMMAND:", 9, bytes_written)
-        objwriter.Close()
+        If objwriter IsNot Nothing Then objwriter.Close()
         System.Threading.Thread.Sleep(500)
         ' The stream's last binary frames are dropped: the next command's reply is read as a string,
         ' which under Mono cannot hold bytes that are no valid characters.

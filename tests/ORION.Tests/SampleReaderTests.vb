@@ -122,6 +122,27 @@ Public Class SampleReaderTests
         End Try
     End Sub
 
+    ' On a PC without the folder of the reader's data file (no D: drive) the meter still reads.
+    <Fact>
+    Public Sub Plus2StreamReaderReadsWithoutItsDataFolder()
+        Dim meter = Plug("Plus2", "FTSR07", "PM10D20U", "123460", "09")
+        meter.Zeroed = True
+        Dim handle = Open("FTSR07", 38400), here = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Try
+            Dim reader = Plus2Reader(New ORION.Plus2EEPROM(handle), handle)
+            reader.SelectedGain = 100
+            meter.Power = 0.5
+            reader.StartReading(True)
+            Assert.True(Until(Function() Near(0.5, reader.Sample)))
+            reader.StopReading()
+        Finally
+            Environment.CurrentDirectory = here
+            ORION.FT_Close(handle)
+            meter.Stop()
+        End Try
+    End Sub
+
     ' PcPlugV3Form: one pulse integrated to joules, announced by the V3 window's energy events.
     <Fact>
     Public Sub PcPlugV3StreamReaderIntegratesAPulse()
