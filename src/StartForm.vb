@@ -372,6 +372,7 @@ Public Class StartForm
         Select Case LPDeviceDescription
             Case "PCPlug_V3"
                 D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_SetBaudRate(LPDeviceHandle, 38400)
+                PcPlugV3Baudrate38400 = True
                 Dim bytesWritten As Integer = 0
                 Dim bytesReceived As Integer = 0
                 Dim rx As String = Space(9)

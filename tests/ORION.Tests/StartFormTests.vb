@@ -99,6 +99,27 @@ Public Class StartFormTests
         End Try
     End Sub
 
+    ' A PCPlug_V3 at 38400 plugged in after one that answered only at 9600 opens in its window.
+    <Fact>
+    Public Sub AV3AfterAnOldFirmwareV3OpensAt38400()
+        Dim old = Plug("PCPlug_V3", "FTBR01", "PM10D20U", "444445", "3"), newer As MeterSim.Meter = Nothing
+        Dim start = StartProgram()
+        Try
+            Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Sensors found: 1"))
+            old.Stop()
+            Assert.True(Until(Function() OnForm(start, Function() start.SensorFoundLBL.Text) = "Checking for available sensors..."))
+            newer = Plug("PCPlug_V3", "FTBR02", "PM10D20U", "444446", "07")
+            Assert.True(Until(Function() OnForm(start, Function() start.Connect1CHBX.Checked AndAlso start.ConnectBTN.Enabled)))
+            Connect(start, 1)
+            Dim w = Window(Of PcPlugV3Form)()
+            OnForm(w, Sub() w.Close())
+        Finally
+            Quit(start)
+            old.Stop()
+            newer?.Stop()
+        End Try
+    End Sub
+
     ' Activating a window highlights its panel; closing one frees its panel; a removed head shows
     ' NO HEAD until it is fitted again; closing the only meter's window closes ORION.
     <Fact>
