@@ -490,6 +490,7 @@ Public Class StartForm
 
                     D2XX_Unit_NET.FT_Status = D2XX_Unit_NET.FT_Close(LPDeviceHandle)
                 Catch ex As Exception
+                    D2XX_Unit_NET.FT_Close(LPDeviceHandle)
                     MessageBox.Show("Device not replying" & Chr(13) & Chr(10) & "Is it turned ON?", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End Try

@@ -234,6 +234,12 @@ Public Class StartFormTests
             Dim start = StartProgram()
             Try
                 Assert.Equal("Device not replying" & vbCrLf & "Is it turned ON?", notReplying.Result)
+                Using probe = silent.Accept() ' the probe's handle is closed: its connection ends
+                    probe.Blocking = True
+                    probe.ReceiveTimeout = 5000
+                    Dim buffer(255) As Byte
+                    Do While probe.Receive(buffer) > 0 : Loop
+                End Using
             Finally
                 Quit(start)
                 File.Delete(socketFile)
