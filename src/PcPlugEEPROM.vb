@@ -224,10 +224,10 @@ Public Class PcPlugEEPROM
                 Dim aux As String = AccessBlockCOM("*WSENS:", 7)
                 If String.IsNullOrEmpty(aux) Then
                     MessageBox.Show("ERROR WSENS", "ERROR", MessageBoxButtons.OK)
+                    Return _wsens
                 End If
 
-                ' The final character of the reply is dropped before parsing. An empty reply makes
-                ' Remove(-1) throw ArgumentOutOfRangeException.
+                ' The final character of the reply is dropped before parsing.
                 aux = aux.Remove(aux.Length - 1)
                 ' InvariantCulture makes '.' the decimal point whatever the PC locale, e.g. "12.5"
                 ' gives 12.5. A comma is accepted as a group separator, so "1,5" parses as 15.
@@ -245,6 +245,7 @@ Public Class PcPlugEEPROM
                 Dim aux As String = AccessBlockCOM("*PMSEW:", 7)
                 If String.IsNullOrEmpty(aux) Then
                     MessageBox.Show("ERROR PMSEW", "ERROR", MessageBoxButtons.OK)
+                    Return _pmsew
                 End If
 
                 aux = aux.Remove(aux.Length - 1)
@@ -262,6 +263,7 @@ Public Class PcPlugEEPROM
                 Dim aux As String = AccessBlockCOM("*FSSCH:", 7)
                 If String.IsNullOrEmpty(aux) Then
                     MessageBox.Show("ERROR FSSCH", "ERROR", MessageBoxButtons.OK)
+                    Return _fssch
                 End If
 
                 aux = aux.Remove(aux.Length - 1)
