@@ -112,6 +112,7 @@ Public Class StartFormTests
             Assert.True(Until(Function() OnForm(start, Function() start.Connect1CHBX.Checked AndAlso start.ConnectBTN.Enabled)))
             Connect(start, 1)
             Dim w = Window(Of PcPlugV3Form)()
+            Assert.True(Until(Function() OnForm(w, Function() Not w.ReadingEEPROMProgBar.Visible), 60)) ' read, as at 38400
             OnForm(w, Sub() w.Close())
         Finally
             Quit(start)
