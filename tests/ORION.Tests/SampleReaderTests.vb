@@ -128,15 +128,16 @@ Public Class SampleReaderTests
         Dim meter = Plug("Plus2", "FTSR07", "PM10D20U", "123460", "09")
         meter.Zeroed = True
         Dim handle = Open("FTSR07", 38400), here = Environment.CurrentDirectory
+        Dim reader As ORION.PLUS2_64_Samples = Nothing
         Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         Try
-            Dim reader = Plus2Reader(New ORION.Plus2EEPROM(handle), handle)
+            reader = Plus2Reader(New ORION.Plus2EEPROM(handle), handle)
             reader.SelectedGain = 100
             meter.Power = 0.5
             reader.StartReading(True)
             Assert.True(Until(Function() Near(0.5, reader.Sample)))
-            reader.StopReading()
         Finally
+            reader?.StopReading()
             Environment.CurrentDirectory = here
             ORION.FT_Close(handle)
             meter.Stop()
